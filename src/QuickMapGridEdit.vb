@@ -1,0 +1,214 @@
+Imports MemberGridMaint.PolyMap
+Imports System.Drawing.Drawing2D
+Imports MemberGridMaint.AgencyAssistance
+Imports MemberGridMaint.GridSelection
+Imports MemberGridMaint.MembersAssistance
+Imports System.Threading
+Imports System.Drawing.Printing
+Imports System.Security.Principal
+Imports MemberGridMaint.Globals
+Imports MemberGridMaint.QuickMapStart
+Imports MemberGridMaint.TopoMaps
+Imports MemberGridMaint.GridManagement.classGridManagement
+
+Partial Public Class QuickMapGridEdit
+    Inherits System.Windows.Forms.Form
+#Region " Form Variables and Initialization "
+    ''' <summary>
+    ''' A WithEvents field binds Handles clauses to whatever control it currently refers to.
+    ''' Assigning a new control moves those handlers to it, and renaming the field breaks every
+    ''' Handles clause that names it.
+    ''' </summary>
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Map As System.Windows.Forms.PictureBox
+    Friend WithEvents StatusBar As System.Windows.Forms.StatusBar
+    ''' <summary>
+    ''' These fields are public, so code outside the form can read and set them before or after it
+    ''' is shown.
+    ''' </summary>
+    Public m_Data As FormLoadDataParams
+    Public m_szLockString As String
+
+    Private m_OrthoStreetsNewStreetsLayer As System.Drawing.Image
+    Public m_OrthoImage As System.Drawing.Image
+    Public m_OrthoZoom As Integer
+    Public m_OrthoStreets As System.Drawing.Image
+    Friend WithEvents TabPageOrtho As System.Windows.Forms.TabPage
+    Friend WithEvents btnAddRemoveGridList As System.Windows.Forms.Button
+    Friend WithEvents txtNEW_BIRTH As System.Windows.Forms.TextBox
+    Friend WithEvents txtNEW_DEATH As System.Windows.Forms.TextBox
+    Friend WithEvents txtUPDATE_BIRTH As System.Windows.Forms.TextBox
+    Friend WithEvents btnImageColorReset As System.Windows.Forms.Button
+    Friend WithEvents txtUPDATE_DEATH As System.Windows.Forms.TextBox
+    Friend WithEvents btnModifyDateTimeValues As System.Windows.Forms.Button
+    Friend WithEvents CheckBoxCountyQuads As System.Windows.Forms.CheckBox
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents CheckBox_HideExpired As System.Windows.Forms.CheckBox
+
+
+    Private m_FormModeGridlets As Boolean
+
+    ''' <summary>
+    ''' This starts as MouseButtons.None, which is the zero value.
+    ''' </summary>
+    Private m_MapMouseDownButton As MouseButtons
+
+    Private m_polyLastCountyPolyClicked As MapPoly
+
+    Friend WithEvents ComboBoxLorvemexQuad As System.Windows.Forms.ComboBox
+    Friend WithEvents LabelLorvemexQuad2 As System.Windows.Forms.Label
+    Friend WithEvents btnJumpToLorvemexQuad As System.Windows.Forms.Button
+    Friend WithEvents btnManageGrids As System.Windows.Forms.Button
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents btnFade As System.Windows.Forms.Button
+    Friend WithEvents CheckBox_AlternateRoadLayer As System.Windows.Forms.CheckBox
+    Friend WithEvents txtImageTransparency As System.Windows.Forms.TextBox
+    Friend WithEvents tabStreet As System.Windows.Forms.TabPage
+    Friend WithEvents btnViewTR As System.Windows.Forms.Button
+    Friend WithEvents btnViewTRS As System.Windows.Forms.Button
+    Friend WithEvents ComboBoxGridsGridlets As System.Windows.Forms.ComboBox
+    Friend WithEvents CheckBox_HideGridlets As System.Windows.Forms.CheckBox
+    Friend WithEvents btnGrid_REMOVE As System.Windows.Forms.Button
+    Friend WithEvents btnGrid_ADD As System.Windows.Forms.Button
+    Friend WithEvents btnZoomOUT As System.Windows.Forms.Button
+    Friend WithEvents txtImageRed As System.Windows.Forms.TextBox
+
+    Public m_szDefaultRemarks As String
+
+#End Region
+
+#Region " Mouse Variables "
+    Private m_bZooming As Boolean
+    ''' <summary>
+    ''' Point is a structure, so this starts at (0, 0) and is never Nothing.
+    ''' </summary>
+    Private m_ZoomStartPoint As Point
+#End Region
+
+#Region " Search Variables "
+    Friend WithEvents tbImageRed As System.Windows.Forms.TrackBar
+#End Region
+
+#Region " JumpToXXX Variables "
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Private m_polyJumpToQuad As MapPoly
+#End Region
+
+#Region " Mapping Variables "
+    Private m_Cursor_Move As Cursor
+    Private m_Cursor_ZoomIn As Cursor
+    Private m_Cursor_ZoomOut As Cursor
+    Private m_Cursor_Identify As Cursor
+    Private m_Cursor_IdentifyPlace As Cursor
+    Private m_Cursor_Bullseye As Cursor
+    ''' <summary>
+    ''' All eight names share the one As Cursor clause.
+    ''' </summary>
+    Private m_Cursor_Measure, m_Cursor_GS_Add, m_Cursor_GS_Del, m_Cursor_GS_Modify, m_Cursor_GS_ModRemarks, m_Cursor_GS_Copy, m_Cursor_GS_Undo, m_Cursor_FlagAdd As Cursor
+    Private m_Pen_CountyGrids As Drawing.Pen
+    Private m_Pen_CountyQuads As Drawing.Pen
+    ''' <summary>
+    ''' All six names are Pen. Pens, brushes, fonts, cursors and images hold GDI handles, and one
+    ''' that is replaced keeps its handle until it is disposed or finalized.
+    ''' </summary>
+    Private m_Pen_New_Grid, m_Pen_Existing_Grid, m_Pen_Expired_Grid, m_Pen_New_Poly, m_Pen_Existing_Poly, m_Pen_Expired_Poly As Drawing.Pen
+    Private m_Brush_CountyGrids As HatchBrush
+#End Region
+
+    ''' <summary>
+    ''' Windows Forms controls may be touched only from the thread that created them, so anything
+    ''' this thread changes on the form has to go through Invoke or BeginInvoke.
+    ''' </summary>
+    Private m_Flasher As Thread
+
+    Private m_PrintBitmap As Bitmap
+
+    Private m_nReportSortOrder As GridSelection.GridSortOrder
+    ''' <summary>
+    ''' Fields keep their values between print jobs. A page counter left at the end of one job
+    ''' carries into the next unless it is reset.
+    ''' </summary>
+    Private m_nPrintPageNumber As Integer
+    Private m_nGridListReport_IDX As Integer
+
+    Private m_PrintData As ArrayList
+    ''' <summary>
+    ''' All four flags are Boolean and start False until set.
+    ''' </summary>
+    Private m_bReportGridDates, m_bReportGridTimes, m_bReportIncludeExpiredGrids, m_bReportGridRemarks As Boolean
+
+    Private components As System.ComponentModel.IContainer
+
+    Friend WithEvents lblServer As System.Windows.Forms.Label
+    Friend WithEvents Label34 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents tbImageGreen As System.Windows.Forms.TrackBar
+    Friend WithEvents CheckBoxGridDates As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBoxGridNames As System.Windows.Forms.CheckBox
+    Friend WithEvents Label35 As System.Windows.Forms.Label
+    Friend WithEvents btnSearchPanel As System.Windows.Forms.Button
+    Friend WithEvents btnSaveChanges As System.Windows.Forms.Button
+    Friend WithEvents btnZoomCounty As System.Windows.Forms.Button
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents btnZoom3 As System.Windows.Forms.Button
+    Friend WithEvents btnZoom4 As System.Windows.Forms.Button
+    Friend WithEvents btnZoom5 As System.Windows.Forms.Button
+    Friend WithEvents btnZoom2 As System.Windows.Forms.Button
+    Friend WithEvents btnZoom1 As System.Windows.Forms.Button
+    Friend WithEvents btnModeMove As System.Windows.Forms.Button
+    Friend WithEvents btnModeIdentify As System.Windows.Forms.Button
+    Friend WithEvents btnModeIdentifyPlace As System.Windows.Forms.Button
+    Friend WithEvents btnModeBullseye As System.Windows.Forms.Button
+    Friend WithEvents tbImageBlue As System.Windows.Forms.TrackBar
+    Friend WithEvents tbImageGamma As System.Windows.Forms.TrackBar
+    Friend WithEvents txtImageGreen As System.Windows.Forms.TextBox
+    Friend WithEvents txtImageBlue As System.Windows.Forms.TextBox
+    Friend WithEvents txtImageGamma As System.Windows.Forms.TextBox
+    Friend WithEvents tbImageTransparency As System.Windows.Forms.TrackBar
+
+    Friend WithEvents btnModeMeasure As System.Windows.Forms.Button
+    Friend WithEvents PanelBottom As System.Windows.Forms.Panel
+    Friend WithEvents PanelLeft As System.Windows.Forms.Panel
+    Friend WithEvents CheckBox_HideGrids As System.Windows.Forms.CheckBox
+    Friend WithEvents btnIntersectionCopy As System.Windows.Forms.Button
+    Friend WithEvents btnFindIntersection As System.Windows.Forms.Button
+    Friend WithEvents btnSearchIntersection As System.Windows.Forms.Button
+    Friend WithEvents ListBoxIntersections As System.Windows.Forms.ListBox
+    Friend WithEvents TabIntersection As System.Windows.Forms.TabPage
+    Friend WithEvents btnSearchCross As System.Windows.Forms.Button
+    Friend WithEvents lbl235243 As System.Windows.Forms.Label
+    Friend WithEvents btnSwapStreetAndCross As System.Windows.Forms.Button
+    Friend WithEvents txtSearch_State As System.Windows.Forms.TextBox
+    Friend WithEvents txtSearch_County As System.Windows.Forms.TextBox
+    Friend WithEvents txtSearch_Address As System.Windows.Forms.TextBox
+    Friend WithEvents txtSearch_Street As System.Windows.Forms.TextBox
+    Friend WithEvents txtSearch_Cross As System.Windows.Forms.TextBox
+    Friend WithEvents ComboSearch_Place As System.Windows.Forms.ComboBox
+    Friend WithEvents btnSearchStreet As System.Windows.Forms.Button
+    Friend WithEvents Label36 As System.Windows.Forms.Label
+    Friend WithEvents ListBoxStreetSearch As System.Windows.Forms.ListBox
+    Friend WithEvents btnImageShow As System.Windows.Forms.Button
+    Friend WithEvents btnImageHide As System.Windows.Forms.Button
+    Friend WithEvents btnImageShowVGIN As System.Windows.Forms.Button
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox_JumpToGrid As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox_JumpToQuad As System.Windows.Forms.GroupBox
+    Friend WithEvents Label_JumpToGrid_Note As System.Windows.Forms.Label
+    Friend WithEvents tabFlags As System.Windows.Forms.TabPage
+    Friend WithEvents btnFlagsAddLatLong As System.Windows.Forms.Button
+    Friend WithEvents Label37 As System.Windows.Forms.Label
+    Friend WithEvents cbOrthoStreets As System.Windows.Forms.CheckBox
+    Friend WithEvents txtFlagLatitude As System.Windows.Forms.TextBox
+    Friend WithEvents Label38 As System.Windows.Forms.Label
+    Friend WithEvents txtFlagLongitude As System.Windows.Forms.TextBox
+    Friend WithEvents lbFlags As System.Windows.Forms.ListBox
+    Friend WithEvents cbFlagAutoName As System.Windows.Forms.CheckBox
+
+End Class
