@@ -30,7 +30,6 @@ Partial Public Class QuickMapGridEdit
     'Required by the Windows Form Designer
 
 
-    Private m_bReadOnly As Boolean = False
 
 
     Private m_bPosting As Boolean = False
@@ -38,6 +37,9 @@ Partial Public Class QuickMapGridEdit
 
     Private m_MapCoords As New PolyMap.MapCoordinates
 
+    ''' <summary>
+    ''' Set by SetCurrentAltitude and passed to Map_Zoom as a string.
+    ''' </summary>
     Private m_nAltitude As Integer = -1
 
 
@@ -71,6 +73,10 @@ Partial Public Class QuickMapGridEdit
     ''' </summary>
     Private m_dtReferenceDate As Date = Now
     Private m_bUseNowForReferenceDate As Boolean = True
+    ''' <summary>
+    ''' The date shown on the map. Load sets it to tomorrow, one day past GetToday(False); if today is
+    ''' day N, the view starts at day N+1.
+    ''' </summary>
     Private m_dtDateView As Date = Now
 
     Private m_bFormLoadFinished As Boolean = False
@@ -110,8 +116,14 @@ Partial Public Class QuickMapGridEdit
 
     ''' <summary>
     ''' A bound of 9 gives ten elements, indexes 0 to 9, in each brush array.
+    ''' Index layout used by the load code: 0 and 5 are Percent20 in the expired colour. 1 to 4 are
+    ''' Percent20, DiagonalCross, LightHorizontal and Cross in the existing colour. 6 to 9 use the
+    ''' same four styles in the new colour. Backgrounds are transparent so the map shows through.
     ''' </summary>
     Private m_Brushes_Grids(9) As HatchBrush
+    ''' <summary>
+    ''' Same 0 to 9 layout as m_Brushes_Grids, using the polygon pen colours.
+    ''' </summary>
     Private m_Brushes_Poly(9) As HatchBrush
 
 

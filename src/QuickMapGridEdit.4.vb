@@ -24,37 +24,6 @@ Partial Public Class QuickMapGridEdit
   ''' </summary>
   Public m_bReadOnly As Boolean
 
-  Private m_MapCoords As MemberGridMaint.PolyMap.MapCoordinates
-
-  ''' <summary>
-  ''' Set by SetCurrentAltitude and passed to Map_Zoom as a string.
-  ''' </summary>
-  Private m_nAltitude As Integer
-
-  ' form mode
-  Private m_FormMode As QuickMapMode
-
-  ' dates
-  Private m_DATES As CDateData
-  ''' <summary>
-  ''' The date shown on the map. Load sets it to tomorrow, one day past GetToday(False); if today is
-  ''' day N, the view starts at day N+1.
-  ''' </summary>
-  Private m_dtDateView As DateTime
-
-  ' for resize events and load problems
-  Private m_bFormLoadFinished As Boolean
-
-  ' search tab open
-  Private m_bSearchTabOpen As Boolean
-
-  ' status bar info
-  Private m_StatusBarPanel_Info As System.Windows.Forms.StatusBarPanel
-  Private m_StatusBarPanel_Lat As System.Windows.Forms.StatusBarPanel
-  Private m_StatusBarPanel_Long As System.Windows.Forms.StatusBarPanel
-  Private m_StatusBarPanel_Altitude As System.Windows.Forms.StatusBarPanel
-  Private m_StatusBarPanel_GS As System.Windows.Forms.StatusBarPanel
-
   ' cursors
   Private m_Cursor_Move As Windows.Forms.Cursor
   Private m_Cursor_ZoomIn As Windows.Forms.Cursor
@@ -83,16 +52,6 @@ Partial Public Class QuickMapGridEdit
 
   ' brushes (filling)
   Private m_Brush_CountyGrids As System.Drawing.Drawing2D.HatchBrush
-  ''' <summary>
-  ''' Index layout used by the load code: 0 and 5 are Percent20 in the expired colour. 1 to 4 are
-  ''' Percent20, DiagonalCross, LightHorizontal and Cross in the existing colour. 6 to 9 use the
-  ''' same four styles in the new colour. Backgrounds are transparent so the map shows through.
-  ''' </summary>
-  Private m_Brushes_Grids() As System.Drawing.Drawing2D.HatchBrush
-  ''' <summary>
-  ''' Same 0 to 9 layout as m_Brushes_Grids, using the polygon pen colours.
-  ''' </summary>
-  Private m_Brushes_Poly() As System.Drawing.Drawing2D.HatchBrush
 #End Region
 
   Private Sub QuickMapGridEdit_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
@@ -509,77 +468,6 @@ Partial Public Class QuickMapGridEdit
 
 #Region "Windows Form Designer generated code "
   ' Windows Form Designer Required Control
-  Friend WithEvents Map As System.Windows.Forms.PictureBox
-  Friend WithEvents StatusBar As System.Windows.Forms.StatusBar
-  Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
-  Friend WithEvents tabStreet As System.Windows.Forms.TabPage
-  Friend WithEvents ComboSearch_Place As System.Windows.Forms.ComboBox
-  Friend WithEvents txtSearch_County As System.Windows.Forms.TextBox
-  Friend WithEvents txtSearch_State As System.Windows.Forms.TextBox
-  Friend WithEvents CheckBox_HideGrids As System.Windows.Forms.CheckBox
-  Friend WithEvents PanelLeft As System.Windows.Forms.Panel
-  Friend WithEvents PanelBottom As System.Windows.Forms.Panel
-  Friend WithEvents btnModeMeasure As System.Windows.Forms.Button
-  Friend WithEvents btnModeBullseye As System.Windows.Forms.Button
-  Friend WithEvents btnModeIdentifyPlace As System.Windows.Forms.Button
-  Friend WithEvents btnModeIdentify As System.Windows.Forms.Button
-  Friend WithEvents btnModeMove As System.Windows.Forms.Button
-  Friend WithEvents btnZoom1 As System.Windows.Forms.Button
-  Friend WithEvents btnZoom2 As System.Windows.Forms.Button
-  Friend WithEvents btnZoom5 As System.Windows.Forms.Button
-  Friend WithEvents btnZoom4 As System.Windows.Forms.Button
-  Friend WithEvents btnZoom3 As System.Windows.Forms.Button
-  Friend WithEvents btnZoomCounty As System.Windows.Forms.Button
-  Friend WithEvents btnSaveChanges As System.Windows.Forms.Button
-  Friend WithEvents btnSearchPanel As System.Windows.Forms.Button
-  Friend WithEvents CheckBoxGridNames As System.Windows.Forms.CheckBox
-  Friend WithEvents CheckBoxGridDates As System.Windows.Forms.CheckBox
-  Friend WithEvents btnMapLegend As System.Windows.Forms.Button
-  Friend WithEvents btnRevertChanges As System.Windows.Forms.Button
-  Friend WithEvents CheckBoxCountyGrids As System.Windows.Forms.CheckBox
-  Friend WithEvents btnClearElements As System.Windows.Forms.Button
-  Friend WithEvents txtDefaultRemarks As System.Windows.Forms.TextBox
-  Friend WithEvents CheckBox_PolygonRemarks As System.Windows.Forms.CheckBox
-  Friend WithEvents btnReportGridList As System.Windows.Forms.Button
-  Friend WithEvents btnReportGridChanges As System.Windows.Forms.Button
-  Friend WithEvents btnSaveMapImage As System.Windows.Forms.Button
-  Friend WithEvents btnPrintMapImage As System.Windows.Forms.Button
-  Friend WithEvents btnViewGridChanges As System.Windows.Forms.Button
-  Friend WithEvents btnSaveMapImage2 As System.Windows.Forms.Button
-  Friend WithEvents btnPrintMapImage2 As System.Windows.Forms.Button
-  Friend WithEvents btnModeAdd As System.Windows.Forms.Button
-  Friend WithEvents btnModeDelete As System.Windows.Forms.Button
-  Friend WithEvents btnModeModify As System.Windows.Forms.Button
-  Friend WithEvents btnModeCopy As System.Windows.Forms.Button
-  Friend WithEvents btnModeUndo As System.Windows.Forms.Button
-  Friend WithEvents btnModeModifyRemarks As System.Windows.Forms.Button
-  Friend WithEvents ToolTip As System.Windows.Forms.ToolTip
-  Friend WithEvents btnModeDateView As System.Windows.Forms.Button
-  Friend WithEvents CheckBox_HidePolygons As System.Windows.Forms.CheckBox
-  Friend WithEvents btnZoomIN As System.Windows.Forms.Button
-  Friend WithEvents btnZoomOUT As System.Windows.Forms.Button
-  Friend WithEvents lblServer As System.Windows.Forms.Label
-  Friend WithEvents btnGrid_ADD As System.Windows.Forms.Button
-  Friend WithEvents btnGrid_REMOVE As System.Windows.Forms.Button
-  Friend WithEvents CheckBox_HideGridlets As System.Windows.Forms.CheckBox
-  Friend WithEvents ComboBoxGridsGridlets As System.Windows.Forms.ComboBox
-  Friend WithEvents btnViewTRS As System.Windows.Forms.Button
-  Friend WithEvents btnViewTR As System.Windows.Forms.Button
-  Friend WithEvents CheckBox_AlternateRoadLayer As System.Windows.Forms.CheckBox
-  Friend WithEvents btnFade As System.Windows.Forms.Button
-  Friend WithEvents btnManageGrids As System.Windows.Forms.Button
-  Friend WithEvents ComboBoxLorvemexQuad As System.Windows.Forms.ComboBox
-  Friend WithEvents CheckBoxCountyQuads As System.Windows.Forms.CheckBox
-  Friend WithEvents btnAddRemoveGridList As System.Windows.Forms.Button
-  Friend WithEvents TabPageOrtho As System.Windows.Forms.TabPage
-  Friend WithEvents btnImageShow As System.Windows.Forms.Button
-  Friend WithEvents btnImageShowVGIN As System.Windows.Forms.Button
-  Friend WithEvents GroupBox_JumpToQuad As System.Windows.Forms.GroupBox
-  Friend WithEvents lbFlags As System.Windows.Forms.ListBox
-  Friend WithEvents cbFlagAutoName As System.Windows.Forms.CheckBox
-  Friend WithEvents btnFlagsClearAll As System.Windows.Forms.Button
-  Friend WithEvents btnFlagsAdd As System.Windows.Forms.Button
-  Friend WithEvents btnFlagsShowAll As System.Windows.Forms.Button
 
 #End Region
 

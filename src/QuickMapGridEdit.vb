@@ -28,7 +28,6 @@ Partial Public Class QuickMapGridEdit
     ''' These fields are public, so code outside the form can read and set them before or after it
     ''' is shown.
     ''' </summary>
-    Public m_Data As FormLoadDataParams
     Public m_szLockString As String
 
     Private m_OrthoStreetsNewStreetsLayer As System.Drawing.Image
@@ -100,24 +99,6 @@ Partial Public Class QuickMapGridEdit
 #End Region
 
 #Region " Mapping Variables "
-    Private m_Cursor_Move As Cursor
-    Private m_Cursor_ZoomIn As Cursor
-    Private m_Cursor_ZoomOut As Cursor
-    Private m_Cursor_Identify As Cursor
-    Private m_Cursor_IdentifyPlace As Cursor
-    Private m_Cursor_Bullseye As Cursor
-    ''' <summary>
-    ''' All eight names share the one As Cursor clause.
-    ''' </summary>
-    Private m_Cursor_Measure, m_Cursor_GS_Add, m_Cursor_GS_Del, m_Cursor_GS_Modify, m_Cursor_GS_ModRemarks, m_Cursor_GS_Copy, m_Cursor_GS_Undo, m_Cursor_FlagAdd As Cursor
-    Private m_Pen_CountyGrids As Drawing.Pen
-    Private m_Pen_CountyQuads As Drawing.Pen
-    ''' <summary>
-    ''' All six names are Pen. Pens, brushes, fonts, cursors and images hold GDI handles, and one
-    ''' that is replaced keeps its handle until it is disposed or finalized.
-    ''' </summary>
-    Private m_Pen_New_Grid, m_Pen_Existing_Grid, m_Pen_Expired_Grid, m_Pen_New_Poly, m_Pen_Existing_Poly, m_Pen_Expired_Poly As Drawing.Pen
-    Private m_Brush_CountyGrids As HatchBrush
 #End Region
 
     ''' <summary>
