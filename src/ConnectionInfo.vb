@@ -1,5 +1,3 @@
-Option Strict On
-
 ''' <summary>
 ''' The server, port and login of one connection; AppData keeps the current one and the main server's.
 ''' </summary>
