@@ -104,6 +104,21 @@ Public Class CDateData
         End Get
     End Property
 
+    ' NOW_DATE under the names the map editor and the grid list use
+    Default Public ReadOnly Property Item(ByVal bUseFirstAllowedBirth As Boolean) As DateTime
+        Get
+            Return Me.NOW_DATE(bUseFirstAllowedBirth)
+        End Get
+    End Property
+
+    Public Function GetToday(ByVal bUseFirstAllowedBirth As Boolean) As DateTime
+        Return Me.NOW_DATE(bUseFirstAllowedBirth)
+    End Function
+
+    Public Function SelectionExpirationDateFromAction(ByVal bUseFirstAllowedBirth As Boolean) As DateTime
+        Return Me.NOW_DATE(bUseFirstAllowedBirth)
+    End Function
+
     Public Property NEW_BIRTH_IsNow() As Boolean
         Get
             Return Me.m_bGS_New_EffectiveDateIsNow
