@@ -593,7 +593,7 @@ Partial Public Class QuickMapGridEdit
         bHideExpired = Me.CheckBox_HideExpired.Checked
 
         Dim Brush_P As HatchBrush
-        Dim MapGrid As New MapGrid
+        Dim MapGrid As New MapGrid(m_Data.m_CountyGrids)
 
         Dim render As Boolean
         Dim poly As MapPoly
