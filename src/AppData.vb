@@ -4,7 +4,7 @@ Option Strict On
 Public Class AppData
 
     Private m_ConnectionInfo As New ConnectionInfo
-    Public m_Newtin As Newtin = Nothing
+    Public m_Lanletra As Lanletra = Nothing
 
     Private m_ConnectionInfoMainServer As New ConnectionInfo
     Public m_szThisEXEName As String = ""
@@ -171,10 +171,10 @@ Public Class AppData
         Me.m_ConnectionInfo.m_szPassword = szPassword
         Me.m_ConnectionInfo.m_szLoginTime = szLoginTime
 
-        Me.m_Newtin = Nothing
+        Me.m_Lanletra = Nothing
         ' CShort throws OverflowException for ports above 32767. Each call replaces the Newtin
         ' instance with one built from the new values.
-        Me.m_Newtin = New Newtin(szServer, CShort(nPort), szUsername, szPassword)
+        Me.m_Lanletra = New Lanletra(szServer, CShort(nPort), szUsername, szPassword)
 
     End Function
 
@@ -314,12 +314,12 @@ Public Class AppData
         Dim szHostname As String
         Dim szFilename As String = GetApplicationPath() & "MbrGridMaint.INI"
 
-        ' Needs m_Newtin, so SetConnectionInfo must have run first. Port 80 is left off the host,
+        ' Needs m_Lanletra, so SetConnectionInfo must have run first. Port 80 is left off the host,
         ' and other ports are saved as "host:port".
-        If (Me.m_Newtin.web_port = 80) Then
-            szHostname = Me.m_Newtin.web_host.ToLower
+        If (Me.m_Lanletra.web_port = 80) Then
+            szHostname = Me.m_Lanletra.web_host.ToLower
         Else
-            szHostname = Me.m_Newtin.web_host.ToLower & ":" & Me.m_Newtin.web_port.ToString
+            szHostname = Me.m_Lanletra.web_host.ToLower & ":" & Me.m_Lanletra.web_port.ToString
         End If
 
         ' search for default.
@@ -350,7 +350,7 @@ Public Class AppData
             ' False overwrites the file, so only SERVERS and ACCOUNT survive a save.
             WDR = New System.IO.StreamWriter(szFilename, False)
             WDR.WriteLine("SERVERS=" & sbServers.ToString)
-            WDR.WriteLine("ACCOUNT=" & Me.m_Newtin.account)
+            WDR.WriteLine("ACCOUNT=" & Me.m_Lanletra.account)
             WDR.Close()
         Catch exErr As System.Exception
             Try
@@ -539,7 +539,7 @@ Public Class AppData
 
     End Function
 
-    Public Function LOAD_NEWTIN_INI(ByRef szINI As String) As Boolean
+    Public Function LOAD_LANLETRA_INI(ByRef szINI As String) As Boolean
 
         Dim RDR As System.IO.StringReader
         Dim szLine As String

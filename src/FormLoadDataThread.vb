@@ -98,7 +98,7 @@ Public Class FormLoadDataThread
 
         RaiseEvent StatusUpdate("Getting County Parameters")
 lblGetCountyParameters:
-        szResult = m_Param.m_AppData.m_Newtin.GetCommand("QMbulk;searchshapes;" & m_Param.m_szState & ";" & m_Param.m_szCounty & _
+        szResult = m_Param.m_AppData.m_Lanletra.GetCommand("QMbulk;searchshapes;" & m_Param.m_szState & ";" & m_Param.m_szCounty & _
                                 ";County;County;;False", True)
 
         ' Parse reply and fill county
@@ -127,7 +127,7 @@ lblGetCountyParameters:
 
         Try
 
-            szResult = m_Param.m_AppData.m_Newtin.GetCommand("QMbulk;searchshapes;" & m_Param.m_szState & ";" & m_Param.m_szCounty & _
+            szResult = m_Param.m_AppData.m_Lanletra.GetCommand("QMbulk;searchshapes;" & m_Param.m_szState & ";" & m_Param.m_szCounty & _
                         ";Places;name;;False", True)
 
             aryFields = szResult.Split(";"c)
@@ -156,7 +156,7 @@ lblGetCountyParameters:
         '--------------------------------------------------------------------------
         RaiseEvent StatusUpdate("Getting County Grids")
 lblGetGrids:
-        szResult = m_Param.m_AppData.m_Newtin.GetCommand("QMbulk;searchshapes;" & m_Param.m_szState & ";" & m_Param.m_szCounty & _
+        szResult = m_Param.m_AppData.m_Lanletra.GetCommand("QMbulk;searchshapes;" & m_Param.m_szState & ";" & m_Param.m_szCounty & _
                     ";Grids;name;;False", True)
 
         aryFields = szResult.Split(";"c)
@@ -213,7 +213,7 @@ lblGetGrids:
         Dim szSQL As String = m_Param.m_AppData.GET_SQL_MEMBER_GRIDS(m_Param.m_bPolygonRemarks, _
                                 m_Param.m_nMemberID, szCriteria)
 
-        dsMemberGrids = m_Param.m_AppData.m_Newtin.GetSqlDs(szSQL, True)
+        dsMemberGrids = m_Param.m_AppData.m_Lanletra.GetSqlDs(szSQL, True)
         If (dsMemberGrids Is Nothing) Then
             m_szLastError = "Error Loading Member Grid Selections [1]"
             Return False
@@ -314,7 +314,7 @@ lblNextDr:
                 " ORDER BY SH.[polygon_id], V.[sequence]", _
                 m_Param.m_nMemberID, Replace(m_Param.m_szST, "'", "''"), Replace(m_Param.m_szCO, "'", "''"))
 
-        dsMemberPolygons = m_Param.m_AppData.m_Newtin.GetSqlDs(szSQL, True)
+        dsMemberPolygons = m_Param.m_AppData.m_Lanletra.GetSqlDs(szSQL, True)
         If (dsMemberPolygons Is Nothing) Then
             m_szLastError = "Error Loading Member Polygon Selections [1]"
             Return False
@@ -504,7 +504,7 @@ lblQM_LORVEMEX_QUADS:
             Dim szCmd As String = "QMbulk;searchshapes;" & m_Param.m_szState & ";" & m_Param.m_szCounty & _
                         ";lorvemex" & m_Param.m_szST & m_Param.m_szCO & "quad;NUMBER:NAME:QUAD;;False"
 
-            szResult = m_Param.m_AppData.m_Newtin.GetCommand(szCmd, True)
+            szResult = m_Param.m_AppData.m_Lanletra.GetCommand(szCmd, True)
 
             aryFields = szResult.Split(";"c)
             Dim mapQuad As CLorvemexQuad = Nothing

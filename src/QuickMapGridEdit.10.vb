@@ -424,9 +424,9 @@ Partial Public Class QuickMapGridEdit
         If sender Is btnFindIntersection Then
             ' The Find button filters on the full name, and the Search button filters on the base
             ' name. Both come from m_Abbr, which was just filled from the street box.
-            szCmd = m_Data.m_AppData.m_Newtin.GetCommand("QMcmd;searchshapes;" & m_Data.m_szState & ";" & m_Data.m_szCounty & ";roads;fullname:fraddl:toaddl:fraddr:toaddr;fullname='" & QuoteFilterText(m_Abbr.ful) & "';True", True)
+            szCmd = m_Data.m_AppData.m_Lanletra.GetCommand("QMcmd;searchshapes;" & m_Data.m_szState & ";" & m_Data.m_szCounty & ";roads;fullname:fraddl:toaddl:fraddr:toaddr;fullname='" & QuoteFilterText(m_Abbr.ful) & "';True", True)
         Else
-            szCmd = m_Data.m_AppData.m_Newtin.GetCommand("QMcmd;searchshapes;" & m_Data.m_szState & ";" & m_Data.m_szCounty & ";roads;fullname:fraddl:toaddl:fraddr:toaddr;fename='" & QuoteFilterText(m_Abbr.nme) & "';True", True)
+            szCmd = m_Data.m_AppData.m_Lanletra.GetCommand("QMcmd;searchshapes;" & m_Data.m_szState & ";" & m_Data.m_szCounty & ";roads;fullname:fraddl:toaddl:fraddr:toaddr;fename='" & QuoteFilterText(m_Abbr.nme) & "';True", True)
         End If
 
         szRows = szCmd.Split(";")  ' get rows
@@ -441,9 +441,9 @@ Partial Public Class QuickMapGridEdit
         ' get all of the lines for the selected Cross Streets
         m_Abbr.abbr(Me.txtSearch_Cross.Text.Trim)
         If sender Is btnFindIntersection Then
-            szCmd = m_Data.m_AppData.m_Newtin.GetCommand("QMcmd;searchshapes;" & m_Data.m_szState & ";" & m_Data.m_szCounty & ";roads;fullname:fraddl:toaddl:fraddr:toaddr;fullname='" & QuoteFilterText(m_Abbr.ful) & "';True", True)
+            szCmd = m_Data.m_AppData.m_Lanletra.GetCommand("QMcmd;searchshapes;" & m_Data.m_szState & ";" & m_Data.m_szCounty & ";roads;fullname:fraddl:toaddl:fraddr:toaddr;fullname='" & QuoteFilterText(m_Abbr.ful) & "';True", True)
         Else
-            szCmd = m_Data.m_AppData.m_Newtin.GetCommand("QMcmd;searchshapes;" & m_Data.m_szState & ";" & m_Data.m_szCounty & ";roads;fullname:fraddl:toaddl:fraddr:toaddr;fename='" & QuoteFilterText(m_Abbr.nme) & "';True", True)
+            szCmd = m_Data.m_AppData.m_Lanletra.GetCommand("QMcmd;searchshapes;" & m_Data.m_szState & ";" & m_Data.m_szCounty & ";roads;fullname:fraddl:toaddl:fraddr:toaddr;fename='" & QuoteFilterText(m_Abbr.nme) & "';True", True)
         End If
         szRows = szCmd.Split(";")  ' get rows
         For j = 1 To szRows.Length - 1 Step 1 ' start with index 1 because first item is commmand string

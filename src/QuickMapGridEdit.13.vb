@@ -269,7 +269,7 @@ Partial Public Class QuickMapGridEdit
         If m_nAltitude > 25000 Then MsgBox("Must be at map zoom 25000 or lower to display TR", MsgBoxStyle.Exclamation, Nothing) : Exit Sub
 
         'Get the TR
-        Dim sMsg As String = m_Data.m_AppData.m_Newtin.GetCommand("QMBulk;getshapes;" + m_Data.m_szState + ";all;UT_TR.shp;name;;" & m_MapCoords.Top & ";" & m_MapCoords.Bottom & ";" & m_MapCoords.Left & ";" & m_MapCoords.Right & ";False", True)
+        Dim sMsg As String = m_Data.m_AppData.m_Lanletra.GetCommand("QMBulk;getshapes;" + m_Data.m_szState + ";all;UT_TR.shp;name;;" & m_MapCoords.Top & ";" & m_MapCoords.Bottom & ";" & m_MapCoords.Left & ";" & m_MapCoords.Right & ";False", True)
         ' The reply is ";"-separated, with "OK" first and one polygon per remaining field. A blank
         ' second field is treated as no shapes in view.
         Dim szArray() As String = sMsg.Split(";")
@@ -301,7 +301,7 @@ Partial Public Class QuickMapGridEdit
         If m_nAltitude > 10000 Then MsgBox("Must be at map zoom 10000 or lower to display TRS", MsgBoxStyle.Exclamation, Nothing) : Exit Sub
 
         'Get the TRS
-        Dim sMSg As String = m_Data.m_AppData.m_Newtin.GetCommand("QMBulk;getshapes;" + m_Data.m_szState + ";all;UT_TRS.shp;name;;" & m_MapCoords.Top & ";" & m_MapCoords.Bottom & ";" & m_MapCoords.Left & ";" & m_MapCoords.Right & ";False", True)
+        Dim sMSg As String = m_Data.m_AppData.m_Lanletra.GetCommand("QMBulk;getshapes;" + m_Data.m_szState + ";all;UT_TRS.shp;name;;" & m_MapCoords.Top & ";" & m_MapCoords.Bottom & ";" & m_MapCoords.Left & ";" & m_MapCoords.Right & ";False", True)
 
         Dim szArray() As String = sMSg.Split(";")
         If szArray.Length > 1 AndAlso szArray(0) = "OK" AndAlso szArray(1).Trim.Length > 0 Then
@@ -513,7 +513,7 @@ Partial Public Class QuickMapGridEdit
         Try
             ' Any failure here is reported as images being unavailable for the county. m_OrthoZoom
             ' is then left at its previous value, because the Catch exits.
-            m_Data.m_AppData.m_Newtin.QuickMrSidZoom(m_Data.m_szState, m_Data.m_szCounty, m_MapCoords.CenterY, m_MapCoords.CenterX, m_nAltitude.ToString, Map, m_OrthoCoords, m_OrthoImage)
+            m_Data.m_AppData.m_Lanletra.QuickMrSidZoom(m_Data.m_szState, m_Data.m_szCounty, m_MapCoords.CenterY, m_MapCoords.CenterX, m_nAltitude.ToString, Map, m_OrthoCoords, m_OrthoImage)
             m_VginOrtho = False
             If Me.cbOrthoStreets.Checked Then
                 GetOrthoStreets()

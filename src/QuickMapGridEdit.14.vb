@@ -127,7 +127,7 @@ Partial Public Class QuickMapGridEdit
 
         ' Request fields: state, county, roads layer, the three name fields, then top, bottom,
         ' left and right of the current view.
-        Dim retstr As String = m_Data.m_AppData.m_Newtin.GetCommand("QMBulk;getshapes;" & m_Data.m_szState & ";" & m_Data.m_szCounty & ";roads;fullname:cfcc2:isalt;;" & _
+        Dim retstr As String = m_Data.m_AppData.m_Lanletra.GetCommand("QMBulk;getshapes;" & m_Data.m_szState & ";" & m_Data.m_szCounty & ";roads;fullname:cfcc2:isalt;;" & _
         m_MapCoords.Top & ";" & _
         m_MapCoords.Bottom & ";" & _
         m_MapCoords.Left & ";" & _

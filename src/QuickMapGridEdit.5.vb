@@ -41,7 +41,7 @@ Partial Public Class QuickMapGridEdit
         ' The magenta fill is the background colour that is made transparent at the end.
         g.FillRectangle(New SolidBrush(Color.Magenta), 0, 0, Me.Map.Width, Me.Map.Height)
 
-        Dim oNewtin As Newtin = m_Data.m_AppData.m_Newtin
+        Dim oNewtin As Lanletra = m_Data.m_AppData.m_Lanletra
 
         szCmd = "QMBulk;getshapes;" & szState & ";" & szCounty & ";" & szStreetLayer & ";fullname:cfcc2:isalt;;" & _
                     m_MapCoords.Top & ";" & _
@@ -681,7 +681,7 @@ Partial Public Class QuickMapGridEdit
 
             Try
 
-                szMessage = m_Data.m_AppData.m_Newtin.QuickMapZoom(state, county, lat, lon, altitude, mapPicture, mapcoords)
+                szMessage = m_Data.m_AppData.m_Lanletra.QuickMapZoom(state, county, lat, lon, altitude, mapPicture, mapcoords)
 
                 ' Disposed only after QuickMapZoom returns; if that call throws, the old layer is
                 ' kept.

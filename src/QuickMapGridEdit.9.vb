@@ -260,13 +260,13 @@ NoString:
         Dim szSQL As String
         ' The point is widened by 0.000001 in each direction to make a tiny search box. The reply
         ' is "OK" followed by one entry per ";"-separated field.
-        Dim parts() As String = m_Data.m_AppData.m_Newtin.GetCommand("QMBulk;getattribs;" + m_Data.m_szState + ";" + m_Data.m_szCounty + ";places;name;name<>'';" + (point.Y + 0.000001).ToString + ";" + (point.Y - 0.000001).ToString + ";" + (point.X - 0.000001).ToString + ";" + (point.X + 0.000001).ToString + ";False", True).Split(";")
+        Dim parts() As String = m_Data.m_AppData.m_Lanletra.GetCommand("QMBulk;getattribs;" + m_Data.m_szState + ";" + m_Data.m_szCounty + ";places;name;name<>'';" + (point.Y + 0.000001).ToString + ";" + (point.Y - 0.000001).ToString + ";" + (point.X - 0.000001).ToString + ";" + (point.X + 0.000001).ToString + ";False", True).Split(";")
 
         ' Always true, so a point with no named place falls back to the mcds layer. PLACEMCD
         ' records which layer matched so the shape search uses the same one.
         If GetPlaceMCD Then
             If parts.Length <= 1 OrElse parts(0) <> "OK" OrElse parts(1).Trim.Length <= 0 Then
-                parts = m_Data.m_AppData.m_Newtin.GetCommand("QMBulk;getattribs;" + m_Data.m_szState + ";" + m_Data.m_szCounty + ";mcds;name;name<>'';" + (point.Y + 0.000001).ToString + ";" + (point.Y - 0.000001).ToString + ";" + (point.X - 0.000001).ToString + ";" + (point.X + 0.000001).ToString + ";False", False).Split(";")
+                parts = m_Data.m_AppData.m_Lanletra.GetCommand("QMBulk;getattribs;" + m_Data.m_szState + ";" + m_Data.m_szCounty + ";mcds;name;name<>'';" + (point.Y + 0.000001).ToString + ";" + (point.Y - 0.000001).ToString + ";" + (point.X - 0.000001).ToString + ";" + (point.X + 0.000001).ToString + ";False", False).Split(";")
                 PLACEMCD = False
             End If
         End If
@@ -284,7 +284,7 @@ NoString:
                     szSQL = "QMBulk;searchshapes;" + m_Data.m_szState + ";" + m_Data.m_szCounty + ";mcds;name;name='" + parts(1).Replace("'", "''") + "';False"
                 End If
 
-                parts = m_Data.m_AppData.m_Newtin.GetCommand(szSQL, True).Split(";")
+                parts = m_Data.m_AppData.m_Lanletra.GetCommand(szSQL, True).Split(";")
                 If parts.Length > 1 Then
 
                     If parts(0) <> "OK" Then
@@ -393,7 +393,7 @@ NoString:
 
         Gra.DrawPolygon(New Pen(System.Drawing.Color.Yellow), buf.Parts.Part(0).ToPixPointF(m_MapCoords))
 
-        Dim parts() As String = m_Data.m_AppData.m_Newtin.GetCommand("QMBulk;intersectshapes;" + m_Data.m_szState + ";" + m_Data.m_szCounty + ";roads;fullname:fraddl:toaddl:fraddr:toaddr;;" + buf.ToString + ";0;True").Split(";")
+        Dim parts() As String = m_Data.m_AppData.m_Lanletra.GetCommand("QMBulk;intersectshapes;" + m_Data.m_szState + ";" + m_Data.m_szCounty + ";roads;fullname:fraddl:toaddl:fraddr:toaddr;;" + buf.ToString + ";0;True").Split(";")
         If parts.Length <= 1 OrElse parts(0) <> "OK" Then MsgBox("No nearby street(s) found!") : Exit Sub
         If parts(1).Trim.Length <= 0 Then MsgBox("No nearby street(s) found!") : Exit Sub
 
@@ -425,7 +425,7 @@ NoString:
         Dim Street As String = linNEAR.Name.Split(":")(1).Trim.ToLower
         If Street.Length = 0 Or (Street = "noname") Or (Street = "no name") Then Exit Sub
 
-        Dim szSQL As String = m_Data.m_AppData.m_Newtin.GetCommand("QMBulk;searchshapes;" + m_Data.m_szState + ";" + m_Data.m_szCounty + ";roads;fraddl:toaddl:fraddr:toaddr;fullname='" + linNEAR.Name.Split(":")(1).Replace("'", "''") + "';False", True)
+        Dim szSQL As String = m_Data.m_AppData.m_Lanletra.GetCommand("QMBulk;searchshapes;" + m_Data.m_szState + ";" + m_Data.m_szCounty + ";roads;fraddl:toaddl:fraddr:toaddr;fullname='" + linNEAR.Name.Split(":")(1).Replace("'", "''") + "';False", True)
         parts = szSQL.Split(";")
         If parts.Length > 1 Then
             If parts(0) <> "OK" Then
@@ -530,7 +530,7 @@ NoString:
         ' Read-only sessions skip the lock release, and szResults is not examined.
         If Not m_bReadOnly Then
             Dim szResults As String
-            m_Data.m_AppData.m_Newtin.Lock_Delete(m_szLockString, szResults)
+            m_Data.m_AppData.m_Lanletra.Lock_Delete(m_szLockString, szResults)
         End If
     End Sub
 

@@ -77,7 +77,7 @@ Public Class QuickMapImportExport
         sqlb.Append(" GROUP BY P.[st], P.[co] ORDER BY P.[st], P.[co]")
         Try
             Me.Cursor = Cursors.WaitCursor
-            ds = m_AppData.m_Newtin.GetSqlDs(sqlb.ToString, False)
+            ds = m_AppData.m_Lanletra.GetSqlDs(sqlb.ToString, False)
             If ds Is Nothing Then
                 Throw New Exception("Communications Error")
             End If
@@ -222,7 +222,7 @@ Public Class QuickMapImportExport
         Dim ds As DataSet = Nothing
         Try
             Me.Cursor = Cursors.WaitCursor
-            ds = m_AppData.m_Newtin.GetSqlDs(sqlb.ToString, False)
+            ds = m_AppData.m_Lanletra.GetSqlDs(sqlb.ToString, False)
             If ds Is Nothing Then
                 MsgBox("WARNING: No Response From Server", MsgBoxStyle.Exclamation)
                 Exit Try
@@ -340,7 +340,7 @@ Public Class QuickMapImportExport
         sql.AppendFormat(" AND PM.[member_id] = {0}", m_nMemberID)
         Try
             Me.Cursor = Cursors.WaitCursor
-            ds = m_AppData.m_Newtin.GetSqlDs(sql.ToString, False)
+            ds = m_AppData.m_Lanletra.GetSqlDs(sql.ToString, False)
             If ds Is Nothing Then
                 Throw New Exception("Communications Error")
             End If

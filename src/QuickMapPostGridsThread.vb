@@ -151,7 +151,7 @@ Public Class QuickMapPostGridsThread
           ' Reset so a failure without its own message still reports something.
           m_szLastError = "(Unknown)"
           Try
-            dsResult = m_Data.m_AppData.m_Newtin.GetSqlDs(szSQLStatement, False)
+            dsResult = m_Data.m_AppData.m_Lanletra.GetSqlDs(szSQLStatement, False)
           Catch ex As Exception
             bError = True
             m_szLastError = ex.Message
