@@ -76,4 +76,57 @@ Public Class FormInitTests
         Assert.False(A.LOAD_LANLETRA_INI("ERR;no settings"))
     End Sub
 
+    ' Runs FormLoadDataThread for ACME in ST JOHNS.
+    Private Function LoadCounty(ByVal A As AppData) As FormLoadDataParams
+        Dim P As New FormLoadDataParams
+        P.m_AppData = A
+        P.m_szState = "FL"
+        P.m_szCounty = AppData.FixCountyName("ST JOHNS")
+        P.m_szST = "12"
+        P.m_szCO = "109"
+        P.m_szMemberCode = "ACME"
+        P.m_nMemberID = 1
+        Dim T As New FormLoadDataThread
+        Dim Done As New Threading.ManualResetEvent(False)
+        AddHandler T.Stopped, Sub(b As Boolean) Done.Set()
+        T.Start(P)
+        Assert.True(Done.WaitOne(60000))
+        Assert.True(P.m_bSuccess, P.m_szError)
+        Return P
+    End Function
+
+    <Fact>
+    Public Sub PostedGrids_LoadBackWithTheirDatesAndRemarks()
+        Dim A As New AppData
+        Assert.True(RunInit(A), A.m_szLastError)
+        Dim P As FormLoadDataParams = LoadCounty(A)
+        Assert.Equal(4, P.m_CountyGrids.Count)
+        Assert.Equal(New String() {"SJ1A", "SJ1B", "SJ2A"}, P.m_MemberGrids.Keys.Cast(Of String).OrderBy(Function(k) k).ToArray())
+        Assert.Equal("Main gas line", CType(P.m_MemberGrids("SJ1A"), GridSelection).m_szRemarks)
+        Assert.Equal(1, P.m_MemberPoly.Count)
+
+        Dim dtBirth As New Date(2030, 5, 1, 12, 0, 0)
+        Dim dtDeath As New Date(2031, 5, 1, 12, 0, 0)
+        CType(P.m_MemberGrids("SJ1A"), GridSelection).Update(dtBirth, dtDeath, dtDeath, "Line moved")
+        P.m_MemberGrids.Add("SJ2B", New GridSelection("SJ2B", 255, True, dtBirth, dtDeath, ""))
+        P.m_MemberGrids.Add("NO GRID", New GridSelection("NO GRID", 255, True, dtBirth, dtDeath, ""))
+        Dim T As New QuickMapPostGridsThread
+        Dim Done As New Threading.ManualResetEvent(False)
+        Dim szRefused As String = ""
+        AddHandler T.PostingError, Sub(szGrid As String, szReason As String) szRefused = szGrid & ": " & szReason
+        AddHandler T.Stopped, Sub(b As Boolean) Done.Set()
+        T.Start(P)
+        Assert.True(Done.WaitOne(60000))
+        Assert.True(P.m_bSuccess, P.m_szError)
+        Assert.Equal("NO GRID: Grid NO GRID not found", szRefused)
+
+        P = LoadCounty(A)
+        Dim G As GridSelection = CType(P.m_MemberGrids("SJ1A"), GridSelection)
+        Assert.Equal(dtBirth, G.m_dtBirth)
+        Assert.Equal(dtDeath, G.m_dtDeath)
+        Assert.Equal("Line moved", G.m_szRemarks)
+        Assert.Equal("", CType(P.m_MemberGrids("SJ2B"), GridSelection).m_szRemarks)
+        Assert.Equal(4, P.m_MemberGrids.Count)
+    End Sub
+
 End Class
