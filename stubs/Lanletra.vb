@@ -33,7 +33,7 @@ Public Class Lanletra
     ''' <summary>
     ''' The environment variable LANLETRA_KEY first, else the key's line in Lanletra.settings.
     ''' </summary>
-    Public Shared Function Setting(ByVal szKey As String) As String
+    Private Shared Function Setting(ByVal szKey As String) As String
         Dim szValue As String = Environment.GetEnvironmentVariable("LANLETRA_" & szKey.ToUpper)
         If szValue IsNot Nothing Then Return szValue
         For Each szLine As String In System.IO.File.ReadAllLines(StubPath("Lanletra.settings"))
