@@ -18,7 +18,7 @@ CREATE TABLE [Shapes] ([polygon_id] INTEGER PRIMARY KEY, [member_id] INTEGER, [s
 CREATE TABLE [Shape_Vertices] ([polygon_id] INTEGER, [sequence] INTEGER, [lat1] FLOAT, [long1] FLOAT, [lat2] FLOAT, [long2] FLOAT, [lat3] FLOAT, [long3] FLOAT,
     [lat4] FLOAT, [long4] FLOAT, [lat5] FLOAT, [long5] FLOAT, [lat6] FLOAT, [long6] FLOAT, [lat7] FLOAT, [long7] FLOAT, [lat8] FLOAT, [long8] FLOAT, [lat9] FLOAT, [long9] FLOAT);
 CREATE TABLE [Locks] ([lock] TEXT PRIMARY KEY COLLATE NOCASE, [owner] TEXT COLLATE NOCASE, [expires] INTEGER);
-CREATE TABLE [Layers] ([layer] TEXT COLLATE NOCASE, [state] TEXT COLLATE NOCASE, [county] TEXT COLLATE NOCASE, [name] TEXT, [fullname] TEXT, [fename] TEXT,
+CREATE TABLE [Layers] ([layer] TEXT COLLATE NOCASE, [state] TEXT COLLATE NOCASE, [county] TEXT COLLATE NOCASE, [name] TEXT COLLATE NOCASE, [fullname] TEXT COLLATE NOCASE, [fename] TEXT COLLATE NOCASE,
     [cfcc2] TEXT, [isalt] TEXT, [fraddl] INTEGER, [toaddl] INTEGER, [fraddr] INTEGER, [toaddr] INTEGER, [number] TEXT, [quad] TEXT, [shape] TEXT);
 
 -- JSMITH may run the program (group ADMIN); GUEST's group is not authorised.
