@@ -51,7 +51,8 @@ Public Class GridSelection
         Me.m_bModified = bNewSelection
         Me.m_dtBirth = dtBirth
         Me.m_dtDeath = dtDeath
-        Me.m_szRemarks = szRemarks
+        ' Default remarks switched off (Nothing) give a selection without remarks.
+        Me.m_szRemarks = If(szRemarks, "")
     End Sub
 
     ''' <summary>
@@ -100,7 +101,8 @@ Public Class GridSelection
 
     Public Sub Update(ByVal dtBirth As Date, ByVal dtDeathNew As Date, ByVal dtDeathExisting As Date, ByVal szRemarks As String)
         Me.Update(dtBirth, dtDeathNew, dtDeathExisting)
-        Me.Update(szRemarks)
+        ' With default remarks switched off (Nothing) the remarks stay as they are.
+        If szRemarks IsNot Nothing Then Me.Update(szRemarks)
     End Sub
 
     Public Sub Update(ByVal szRemarks As String)

@@ -5,7 +5,7 @@
 Partial Public Class Lanletra
 
     ''' <summary>
-    ''' Altitude "-1" with lat = lon = 0 views the whole county; otherwise the altitude is the
+    ''' Altitude "-1" views the whole county (whatever the centre); otherwise the altitude is the
     ''' visible width in metres around lat, lon.
     ''' </summary>
     Public Function QuickMapZoom(ByVal szState As String, ByVal szCounty As String, ByVal dLat As Double, ByVal dLon As Double, ByVal szAltitude As String, ByRef pic As PictureBox, ByRef coords As PolyMap.MapCoordinates) As String
@@ -29,7 +29,7 @@ Partial Public Class Lanletra
     ' the further north.
     Private Sub Zoom(ByVal szState As String, ByVal szCounty As String, ByVal dLat As Double, ByVal dLon As Double, ByVal szAltitude As String, ByVal nWidth As Integer, ByVal nHeight As Integer, ByRef coords As PolyMap.MapCoordinates)
         Dim dYtoLat As Double
-        If szAltitude = "-1" And dLat = 0 And dLon = 0 Then
+        If szAltitude = "-1" Then
             Dim szReply As String = Me.GetCommand(String.Format("QMbulk;searchshapes;{0};{1};County;County;;False", szState, szCounty))
             If Not szReply.StartsWith("OK;") Then Throw New Exception("County not found")
             Dim E() As Double = Extent(ParseParts(szReply.Substring(szReply.IndexOf(",") + 1)))
