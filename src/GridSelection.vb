@@ -90,17 +90,17 @@ Public Class GridSelection
     End Function
 
     ''' <summary>
-    ''' The two expiry dates are the CDateData values for a new and for an existing selection
-    ''' (m_DATES(True) and m_DATES(False)); the one matching this selection is kept.
+    ''' Takes the new birth and death, for a new or an existing selection alike (Modify passes the
+    ''' UPDATE dates, a removal m_DATES(True)); the action date (m_DATES(False)) changes neither.
     ''' </summary>
-    Public Sub Update(ByVal dtBirth As Date, ByVal dtDeathNew As Date, ByVal dtDeathExisting As Date)
+    Public Sub Update(ByVal dtBirth As Date, ByVal dtDeath As Date, ByVal dtAction As Date)
         Me.m_dtBirth = dtBirth
-        Me.m_dtDeath = If(Me.m_bNewSelection, dtDeathNew, dtDeathExisting)
+        Me.m_dtDeath = dtDeath
         Me.m_bModified = True
     End Sub
 
-    Public Sub Update(ByVal dtBirth As Date, ByVal dtDeathNew As Date, ByVal dtDeathExisting As Date, ByVal szRemarks As String)
-        Me.Update(dtBirth, dtDeathNew, dtDeathExisting)
+    Public Sub Update(ByVal dtBirth As Date, ByVal dtDeath As Date, ByVal dtAction As Date, ByVal szRemarks As String)
+        Me.Update(dtBirth, dtDeath, dtAction)
         ' With default remarks switched off (Nothing) the remarks stay as they are.
         If szRemarks IsNot Nothing Then Me.Update(szRemarks)
     End Sub

@@ -40,13 +40,13 @@ Public Class GridSelectionTests
     End Sub
 
     <Fact>
-    Public Sub Update_TakesTheExpiryForNewOrExisting()
+    Public Sub Update_TakesTheDeathForNewOrExisting()
         Dim GS_New As New GridSelection("A", 255, True, REF, REF.AddDays(30), Nothing)
         Dim GS_Old As New GridSelection("B", 255, False, REF, REF.AddDays(30), Nothing)
         GS_New.Update(GS_New.m_dtBirth, REF.AddDays(2), REF.AddDays(1))
         GS_Old.Update(GS_Old.m_dtBirth, REF.AddDays(2), REF.AddDays(1))
         Assert.Equal(REF.AddDays(2), GS_New.m_dtDeath)
-        Assert.Equal(REF.AddDays(1), GS_Old.m_dtDeath)
+        Assert.Equal(REF.AddDays(2), GS_Old.m_dtDeath)
         Assert.True(GS_Old.m_bModified)
     End Sub
 
