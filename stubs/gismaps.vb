@@ -3,6 +3,7 @@
 
 Namespace gov.virginia.gismaps
 
+    <System.Web.Services.WebServiceBinding(Name:="MapServerBinding", [Namespace]:="http://www.esri.com/schemas/ArcGIS/9.2")>
     Public Class VBMP2006_2007_MapServer
         Inherits System.Web.Services.Protocols.SoapHttpClientProtocol
 
