@@ -114,7 +114,7 @@ Partial Public Class QuickMapGridEdit
     End Sub
 
     Private Sub GetOrthoStreets()
-        Dim bm As New System.Drawing.Bitmap(Map.Width, Map.Height, Imaging.PixelFormat.Format16bppRgb565)
+        Dim bm As New System.Drawing.Bitmap(Map.Width, Map.Height, Imaging.PixelFormat.Format32bppRgb)
         Dim g As System.Drawing.Graphics = Drawing.Graphics.FromImage(bm)
         Dim r As New Rectangle(0, 0, Map.Width, Map.Height)
         g.SetClip(r, Drawing2D.CombineMode.Replace)
