@@ -1,6 +1,7 @@
 ' Stands in for the map image renderers of the Lanletra client library (QuickMapZoom for the base
 ' map, QuickMrSidZoom for orthophotos): they fill the view's coordinates and hand back a blank or
-' flat image of the picture's size; the program draws everything else on top.
+' flat image of the picture's size, the base map with the county outline and roads drawn on it;
+' the program draws everything else on top.
 
 Partial Public Class Lanletra
 
@@ -15,6 +16,17 @@ Partial Public Class Lanletra
             Return "ERR;" & ex.Message
         End Try
         pic.Image = New Bitmap(pic.Width, pic.Height, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
+        ' The base map shows the county outline and the roads in view.
+        Using G As Graphics = Graphics.FromImage(pic.Image)
+            For Each szLayer As String In New String() {"County;County", "roads;fullname"}
+                Dim Shapes() As String = Me.GetCommand(String.Format("QMBulk;getshapes;{0};{1};{2};;{3};{4};{5};{6};False", szState, szCounty, szLayer, coords.Top, coords.Bottom, coords.Left, coords.Right)).Split(";"c)
+                For I As Integer = 1 To Shapes.Length - 1
+                    For Each P As PolyMap.MapPoints In New PolyMap.MapLine(Shapes(I)).Parts
+                        G.DrawLines(If(szLayer.StartsWith("County"), Pens.Blue, Pens.Gray), P.ToPixPointF(coords))
+                    Next
+                Next
+            Next
+        End Using
         Return "OK"
     End Function
 
