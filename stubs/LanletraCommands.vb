@@ -36,11 +36,11 @@ Partial Public Class Lanletra
     Private Function SearchLayer(ByVal F() As String) As String
         Dim szOp As String = F(1).ToLower
         Dim Box() As Double = Nothing
-        Dim Poly As ArrayList = Nothing
+        Dim Poly As PolyMap.MapPoly = Nothing
         If szOp = "getshapes" Or szOp = "getattribs" Then
             Box = New Double() {CDbl(F(7)), CDbl(F(8)), CDbl(F(9)), CDbl(F(10))}
         ElseIf szOp = "intersectshapes" Then
-            Poly = ParseParts(F(7).Substring(F(7).IndexOf(",") + 1))
+            Poly = New PolyMap.MapPoly(F(7))
         ElseIf szOp <> "searchshapes" Then
             Throw New Exception("Unknown command " & F(1))
         End If
@@ -55,9 +55,10 @@ Partial Public Class Lanletra
                 Using DR As Mono.Data.Sqlite.SqliteDataReader = CMD.ExecuteReader()
                     While DR.Read()
                         Dim szShape As String = CStr(DR("shape"))
-                        Dim Parts As ArrayList = ParseParts(szShape)
-                        If Box IsNot Nothing AndAlso Not BoxesOverlap(Extent(Parts), Box) Then Continue While
-                        If Poly IsNot Nothing AndAlso Not Intersects(Parts, Poly) Then Continue While
+                        Dim Shape As New PolyMap.MapLine("," & szShape)
+                        Dim E As PolyMap.MapRect = Shape.Extent()
+                        If Box IsNot Nothing AndAlso Not (E.Left <= Box(3) And E.Right >= Box(2) And E.Bottom <= Box(0) And E.Top >= Box(1)) Then Continue While
+                        If Poly IsNot Nothing AndAlso Not Shape.Intersects(Poly) Then Continue While
                         Dim Names As New ArrayList
                         If F(F.Length - 1) = "True" Then Names.Add(DR(0).ToString)
                         For I As Integer = 1 To DR.FieldCount - 2
@@ -70,65 +71,6 @@ Partial Public Class Lanletra
             End Using
         End Using
         Return SB.ToString
-    End Function
-
-    ' Each part as a Double array x0, y0, x1, y1 ...
-    Private Shared Function ParseParts(ByVal szShape As String) As ArrayList
-        Dim Parts As New ArrayList
-        For Each szPart As String In szShape.Split(":"c)
-            Dim P() As Double = Array.ConvertAll(szPart.Split(","c), Function(s) Double.Parse(s, Globalization.CultureInfo.InvariantCulture))
-            Parts.Add(P)
-        Next
-        Return Parts
-    End Function
-
-    ' Left, bottom, right, top of all parts.
-    Private Shared Function Extent(ByVal Parts As ArrayList) As Double()
-        Dim E() As Double = {Double.MaxValue, Double.MaxValue, Double.MinValue, Double.MinValue}
-        For Each P As Double() In Parts
-            For I As Integer = 0 To P.Length - 2 Step 2
-                E(0) = Math.Min(E(0), P(I)) : E(2) = Math.Max(E(2), P(I))
-                E(1) = Math.Min(E(1), P(I + 1)) : E(3) = Math.Max(E(3), P(I + 1))
-            Next
-        Next
-        Return E
-    End Function
-
-    ' E from Extent; Box as the commands give it: top, bottom, left, right.
-    Private Shared Function BoxesOverlap(ByVal E() As Double, ByVal Box() As Double) As Boolean
-        Return E(0) <= Box(3) And E(2) >= Box(2) And E(1) <= Box(0) And E(3) >= Box(1)
-    End Function
-
-    ' True when a line or ring of Parts crosses an edge of Poly or has a point inside it.
-    Private Shared Function Intersects(ByVal Parts As ArrayList, ByVal Poly As ArrayList) As Boolean
-        For Each P As Double() In Parts
-            If PointIn(P(0), P(1), Poly) Then Return True
-            For I As Integer = 0 To P.Length - 4 Step 2
-                For Each R As Double() In Poly
-                    For J As Integer = 0 To R.Length - 4 Step 2
-                        If Side(P(I), P(I + 1), P(I + 2), P(I + 3), R(J), R(J + 1)) * Side(P(I), P(I + 1), P(I + 2), P(I + 3), R(J + 2), R(J + 3)) <= 0 And _
-                           Side(R(J), R(J + 1), R(J + 2), R(J + 3), P(I), P(I + 1)) * Side(R(J), R(J + 1), R(J + 2), R(J + 3), P(I + 2), P(I + 3)) <= 0 Then Return True
-                    Next
-                Next
-            Next
-        Next
-        Return False
-    End Function
-
-    ' Which side of the line a-b the point c lies on.
-    Private Shared Function Side(ByVal ax As Double, ByVal ay As Double, ByVal bx As Double, ByVal by As Double, ByVal cx As Double, ByVal cy As Double) As Integer
-        Return Math.Sign((bx - ax) * (cy - ay) - (by - ay) * (cx - ax))
-    End Function
-
-    ' Even-odd rule over every ring, so holes count as outside.
-    Private Shared Function PointIn(ByVal x As Double, ByVal y As Double, ByVal Poly As ArrayList) As Boolean
-        Dim bIn As Boolean = False
-        For Each R As Double() In Poly
-            For J As Integer = 0 To R.Length - 4 Step 2
-                If (R(J + 1) > y) <> (R(J + 3) > y) AndAlso x < R(J) + (y - R(J + 1)) * (R(J + 2) - R(J)) / (R(J + 3) - R(J + 1)) Then bIn = Not bIn
-            Next
-        Next
-        Return bIn
     End Function
 
 End Class

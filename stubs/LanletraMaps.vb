@@ -44,10 +44,10 @@ Partial Public Class Lanletra
         If szAltitude = "-1" Then
             Dim szReply As String = Me.GetCommand(String.Format("QMbulk;searchshapes;{0};{1};County;County;;False", szState, szCounty))
             If Not szReply.StartsWith("OK;") Then Throw New Exception("County not found")
-            Dim E() As Double = Extent(ParseParts(szReply.Substring(szReply.IndexOf(",") + 1)))
-            dLon = (E(0) + E(2)) / 2
-            dLat = (E(1) + E(3)) / 2
-            dYtoLat = Math.Max((E(3) - E(1)) / nHeight, (E(2) - E(0)) * Math.Cos(dLat * Math.PI / 180) / nWidth)
+            Dim E As PolyMap.MapRect = New PolyMap.MapPoly(szReply.Substring(3)).Extent()
+            dLon = (E.Left + E.Right) / 2
+            dLat = (E.Bottom + E.Top) / 2
+            dYtoLat = Math.Max((E.Top - E.Bottom) / nHeight, (E.Right - E.Left) * Math.Cos(dLat * Math.PI / 180) / nWidth)
         Else
             dYtoLat = CDbl(szAltitude) / 111320.0 / nWidth
         End If
