@@ -18,6 +18,7 @@ Public Class Form1
     Private m_CountyMigrationListviewItemColor As Color = Color.Aqua
 
     Private m_bFirstActivation As Boolean = True
+    Private m_bExiting As Boolean = False
 
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -41,6 +42,7 @@ Public Class Form1
         m_AppData.m_Lanletra = dm
         If (InitialLoad(False) = False) Then
             MsgBox(String.Format("Startup Error:{0}{0}{1}", vbNewLine, m_AppData.m_szLastError), vbOKOnly + vbExclamation + vbDefaultButton1, "Startup Error")
+            Me.m_bExiting = True
             Application.Exit()
             End
         End If
@@ -805,6 +807,10 @@ Public Class Form1
 
     Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' End stops the process immediately after Application.Exit, so no further form code runs.
+        ' Mono's Application.Exit raises Closing while it holds its form list, so a close already
+        ' under way returns here and End runs once that list is free.
+        If (Me.m_bExiting) Then Return
+        Me.m_bExiting = True
         Application.Exit()
         End
     End Sub
@@ -1029,6 +1035,7 @@ Public Class Form1
                 F.Dispose()
                 F = Nothing
                 If (n = System.Windows.Forms.DialogResult.Cancel) Then
+                    Me.m_bExiting = True
                     Application.Exit()
                     End
                 End If
