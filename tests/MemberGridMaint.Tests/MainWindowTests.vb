@@ -1,0 +1,227 @@
+''' <summary>
+''' Answers the modal boxes a test's action opens, so that none blocks: a timer hands each new
+''' modal form once to Handler; message boxes get Answer and their texts are kept in Boxes. An
+''' exception in Handler closes its form and is thrown again when the action returns.
+''' </summary>
+Friend Class Modal
+    Public Boxes As New List(Of String)
+    Public Answer As DialogResult = DialogResult.OK
+
+    Public Sub Run(ByVal Handler As Action(Of Form), ByVal Action As Action)
+        Dim Seen As New List(Of Form)
+        Dim Failure As Exception = Nothing
+        Dim T As New Timer
+        T.Interval = 100
+        AddHandler T.Tick, Sub()
+                               For Each F As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                   If F.Visible AndAlso F.Modal AndAlso Not Seen.Contains(F) Then
+                                       Seen.Add(F)
+                                       If F.GetType().Name = "MessageBoxForm" Then
+                                           Boxes.Add(CStr(F.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(F)))
+                                           F.DialogResult = Answer
+                                       ElseIf Handler IsNot Nothing Then
+                                           F.BeginInvoke(New MethodInvoker(Sub()
+                                                                               Try
+                                                                                   Handler(F)
+                                                                               Catch ex As Exception
+                                                                                   If Failure Is Nothing Then Failure = ex
+                                                                                   F.Close()
+                                                                               End Try
+                                                                           End Sub))
+                                       End If
+                                       Exit For
+                                   End If
+                               Next
+                           End Sub
+        T.Start()
+        Try
+            Action()
+        Finally
+            T.Stop()
+        End Try
+        If Failure IsNot Nothing Then Throw New Exception("In a modal form: " & Failure.Message, Failure)
+    End Sub
+
+    ' A control of a form by its name (designer controls are Friend properties).
+    Public Shared Function Ctl(Of T)(ByVal F As Object, ByVal szName As String) As T
+        Return CType(F.GetType().GetProperty(szName, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(F), T)
+    End Function
+
+    ' Runs a handler of the form (e.g. "btnView_Click") as a click does.
+    Public Shared Sub Click(ByVal F As Object, ByVal szHandler As String)
+        F.GetType().GetMethod(szHandler, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(F, New Object() {Nothing, EventArgs.Empty})
+        Application.DoEvents()
+    End Sub
+
+    ' Form1 started as the program starts it (login, FormInit), with the member and county given
+    ' selected (Nothing for none).
+    Public Function Start(ByVal szMember As String, ByVal szCounty As String) As Form1
+        Dim F As New Form1
+        Run(Nothing, AddressOf F.Show)
+        Application.DoEvents()
+        For Each item As ListViewItem In Ctl(Of ListView)(F, "ListViewMembers").Items
+            item.Selected = (item.Text = szMember)
+        Next
+        For Each item As ListViewItem In Ctl(Of ListView)(F, "ListViewCounty").Items
+            item.Selected = (item.Text = szCounty & ", FL")
+        Next
+        Application.DoEvents()
+        Return F
+    End Function
+
+    ' Disposes Form1 as after the exit flag is set, so that its closing does not end the runner.
+    Public Shared Sub Finish(ByVal F As Form1)
+        If F Is Nothing Then Return
+        GetType(Form1).GetField("m_bExiting", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(F, True)
+        F.Dispose()
+    End Sub
+End Class
+
+''' <summary>
+''' The main window as the user runs it: Form1 started against a fresh sample database, its
+''' handlers run and the boxes they open answered.
+''' </summary>
+Public Class MainWindowTests
+    Implements IDisposable
+
+    Private m_szDatabase As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".db")
+    Private m_M As New Modal
+    Private m_F As Form1
+
+    Public Sub New()
+        Environment.SetEnvironmentVariable("LANLETRA_DATABASE", m_szDatabase)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Modal.Finish(m_F)
+        Environment.SetEnvironmentVariable("LANLETRA_DATABASE", Nothing)
+        Environment.SetEnvironmentVariable("LANLETRA_INI", Nothing)
+        IO.File.Delete(m_szDatabase)
+    End Sub
+
+    Private Function County(ByVal szCounty As String) As ListViewItem
+        Return Modal.Ctl(Of ListView)(m_F, "ListViewCounty").Items.Cast(Of ListViewItem).First(Function(i) i.Text = szCounty & ", FL")
+    End Function
+
+    ' A second account's client on the same server.
+    Private Function OtherAccount() As Lanletra
+        Dim L As New Lanletra
+        L.LoginFromWeb("MemberGridMaint")
+        L.account = "JDOE"
+        Return L
+    End Function
+
+    <Fact>
+    Public Sub Disclaimer_ShownOnTheFirstActivationOnly()
+        m_F = m_M.Start(Nothing, Nothing)
+        Dim Shown As New List(Of String)
+        For n As Integer = 1 To 2
+            m_M.Run(Sub(D)
+                        Shown.Add(Modal.Ctl(Of TextBox)(D, "txtDisclaimer").Text)
+                        Modal.Ctl(Of Button)(D, "btnAgree").PerformClick()
+                    End Sub, Sub() Modal.Click(m_F, "Form1_Activated"))
+        Next
+        Assert.Equal(New String() {m_F.m_AppData.m_szDisclaimer}, Shown.ToArray())
+        Assert.True(m_F.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub TypingACode_SelectsTheMemberAndShowsItsCountyCounts()
+        m_F = m_M.Start(Nothing, Nothing)
+        Dim T As TextBox = Modal.Ctl(Of TextBox)(m_F, "txtMemberCode")
+        m_F.ActiveControl = T
+        T.Text = "BE"
+        Application.DoEvents()
+        Assert.Equal("BELL", Modal.Ctl(Of ListView)(m_F, "ListViewMembers").SelectedItems(0).Text)
+        Assert.Equal(New String() {"ST. JOHNS, FL", "12109", "0", "2"}, County("ST. JOHNS").SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text).ToArray())
+        Assert.Equal(Color.Yellow, County("ST. JOHNS").BackColor)
+        Assert.Equal(Color.White, County("CLAY").BackColor)
+        Assert.Equal("1 County with Grid Selections", Modal.Ctl(Of Label)(m_F, "LabelCountiesWithSelections").Text)
+        T.Text = "A"
+        Application.DoEvents()
+        Assert.Equal("3", County("ST. JOHNS").SubItems(3).Text)
+        Assert.Equal("2 Counties with Grid Selections", Modal.Ctl(Of Label)(m_F, "LabelCountiesWithSelections").Text)
+    End Sub
+
+    <Fact>
+    Public Sub GetGridCounts_FetchesTheCountsUNCCDefers()
+        Environment.SetEnvironmentVariable("LANLETRA_INI", "server-uncc.ini")
+        m_F = m_M.Start("ACME", Nothing)
+        Assert.Equal("<Unknown>", County("ST. JOHNS").SubItems(3).Text)
+        Assert.Equal("", m_F.m_AppData.m_szDisclaimer)
+        Assert.True(Modal.Ctl(Of Button)(m_F, "btnGetGridCounts").Visible)
+        m_M.Run(Nothing, Sub() Modal.Click(m_F, "btnGetGridCounts_Click"))
+        Assert.StartsWith("Grid Count statistics were not fetched", m_M.Boxes(0))
+        Assert.Equal("3", County("ST. JOHNS").SubItems(3).Text)
+        Assert.False(Modal.Ctl(Of Button)(m_F, "btnGetGridCounts").Visible)
+        Assert.Equal("2 Counties with Grid Selections", Modal.Ctl(Of Label)(m_F, "LabelCountiesWithSelections").Text)
+    End Sub
+
+    <Fact>
+    Public Sub FormGetData_StopsAtAFailingCommand()
+        Dim P As New FormGetDataThreadParam
+        P.m_AppData = New AppData
+        P.m_AppData.m_Lanletra = New Lanletra
+        P.m_AppData.m_Lanletra.LoginFromWeb("MemberGridMaint")
+        P.m_SQLDS_COMMANDS.AddRange(New String() {"SELECT [code] FROM [Members]", "SELECT [x] FROM [NoTable]", "SELECT [st] FROM [States]"})
+        Dim F As New FormGetData
+        F.m_PARAM = P
+        F.ShowDialog()
+        Assert.False(F.m_bSuccess)
+        Assert.Equal(3, CType(P.m_SQLDS_COMMANDS_RESULTS(0), DataSet).Tables(0).Rows.Count)
+        Assert.Equal(1, P.m_SQLDS_COMMANDS_RESULTS.Count)
+        F.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub View_OpensTheEditorReadOnlyWithTheMainWindowHidden()
+        m_F = m_M.Start("BELL", "ST. JOHNS")
+        Dim szTitle As String = Nothing
+        Dim bMainVisible As Boolean = True
+        m_M.Run(Sub(Q)
+                    szTitle = Q.Text
+                    bMainVisible = m_F.Visible
+                    Q.Close()
+                End Sub, Sub() Modal.Click(m_F, "btnView_Click"))
+        Assert.Equal("BELL in ST. JOHNS [12109] - READ-ONLY - Grid Selection Editor", szTitle)
+        Assert.False(bMainVisible)
+        Assert.True(m_F.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub Edit_MigrationCountyWarnsOfDuplicatesAndHoldsTheLockWhileEditing()
+        Environment.SetEnvironmentVariable("LANLETRA_INI", "server-migration.ini")
+        m_F = m_M.Start("ACME", "CLAY")
+        Dim Dups As New List(Of String)
+        Dim Data As FormLoadDataParams = Nothing
+        Dim bOtherLocked As Boolean = True
+        Dim szLock As String = "GRID-EDIT-ACME-12019-FL-CLAY"
+        m_M.Run(Sub(F)
+                    If TypeOf F Is FormWarningDuplicateGrids Then
+                        Dups.AddRange(Modal.Ctl(Of ListBox)(F, "ListBoxGrids").Items.Cast(Of Object).Select(Function(o) o.ToString))
+                        F.DialogResult = DialogResult.Yes
+                    ElseIf TypeOf F Is QuickMapGridEdit Then
+                        Data = CType(F, QuickMapGridEdit).m_Data
+                        bOtherLocked = OtherAccount().Lock_Add(szLock, "")
+                        F.Close()
+                    End If
+                End Sub, Sub() Modal.Click(m_F, "btnEdit_Click"))
+        Assert.StartsWith("CLAY county moves to the new server on ", m_M.Boxes(0))
+        Assert.Equal(New String() {"CL2A"}, Dups.ToArray())
+        Assert.Equal(New String() {"CL1A", "CL1B", "CL2A", "CL2A+"}, Data.m_CountyGrids.Keys.Cast(Of String).OrderBy(Function(k) k).ToArray())
+        Assert.Equal(New String() {"CL1A"}, Data.m_MemberGrids.Keys.Cast(Of String).ToArray())
+        Assert.False(bOtherLocked)
+        Assert.True(OtherAccount().Lock_Add(szLock, ""))
+    End Sub
+
+    <Fact>
+    Public Sub Edit_RefusedWhileAnotherAccountHoldsTheCounty()
+        m_F = m_M.Start("ACME", "ST. JOHNS")
+        Assert.True(OtherAccount().Lock_Add("GRID-EDIT-ACME-12109-FL-ST. JOHNS", ""))
+        Dim bEditor As Boolean = False
+        m_M.Run(Sub(F) bEditor = True, Sub() Modal.Click(m_F, "btnEdit_Click"))
+        Assert.Equal(String.Format("Error Locking County:{0}{0}Locked by JDOE", vbNewLine), m_M.Boxes.Single())
+        Assert.False(bEditor)
+    End Sub
+
+End Class
