@@ -1,5 +1,3 @@
-Imports MemberGridMaint.PolyMap
-
 ''' <summary>
 ''' Cuts a county grid into gridlets: an n by n block of square cells laid from the grid's top-left
 ''' corner, each 1/n of the grid's width on a side, as GetGridletFromPoint picks them.

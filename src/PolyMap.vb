@@ -1,6 +1,3 @@
-Imports System.Drawing.Drawing2D
-Imports System.Globalization
-
 ' Map geometry in decimal degrees (X = longitude, Y = latitude) and its conversion to picture pixels.
 ' Shape text as the server sends it: name "," part { ":" part }, part := x "," y { "," x "," y }
 Namespace PolyMap
@@ -118,7 +115,7 @@ Namespace PolyMap
             Dim szPoints(Me.Points.Count - 1) As String
             For I As Integer = 0 To Me.Points.Count - 1
                 Dim pt As MapPoint = Me.Points(I)
-                szPoints(I) = pt.X.ToString("R", CultureInfo.InvariantCulture) & "," & pt.Y.ToString("R", CultureInfo.InvariantCulture)
+                szPoints(I) = pt.X.ToString("R", Globalization.CultureInfo.InvariantCulture) & "," & pt.Y.ToString("R", Globalization.CultureInfo.InvariantCulture)
             Next
             Return String.Join(":", szPoints)
         End Function
@@ -225,7 +222,7 @@ Namespace PolyMap
                 Dim szXY() As String = szPart.Split(","c)
                 Dim pts As New MapPoints()
                 For I As Integer = 0 To szXY.Length - 2 Step 2
-                    pts.Add(New MapPoint(Double.Parse(szXY(I), CultureInfo.InvariantCulture), Double.Parse(szXY(I + 1), CultureInfo.InvariantCulture), Nothing))
+                    pts.Add(New MapPoint(Double.Parse(szXY(I), Globalization.CultureInfo.InvariantCulture), Double.Parse(szXY(I + 1), Globalization.CultureInfo.InvariantCulture), Nothing))
                 Next
                 parts.Add(pts)
             Next
