@@ -4,68 +4,7 @@
 ''' data, each test on a fresh database file.
 ''' </summary>
 Public Class EditorToolsTests
-    Implements IDisposable
-
-    Private m_szDatabase As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".db")
-    Private m_Editor As QuickMapGridEdit
-
-    Public Sub New()
-        Environment.SetEnvironmentVariable("LANLETRA_DATABASE", m_szDatabase)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        ' The map's flash runs on its own thread for a second or two; the map must outlive it.
-        If m_Editor IsNot Nothing AndAlso Field("m_Flasher") IsNot Nothing Then CType(Field("m_Flasher"), Threading.Thread).Join()
-        If m_Editor IsNot Nothing Then m_Editor.Dispose()
-        Environment.SetEnvironmentVariable("LANLETRA_DATABASE", Nothing)
-        Environment.SetEnvironmentVariable("LANLETRA_INI", Nothing)
-        IO.File.Delete(m_szDatabase)
-    End Sub
-
-    ' Logs in, reads the server settings and loads ACME's county as Form1 does, takes the county
-    ' lock for an edit session and shows the editor without blocking.
-    Private Function OpenEditor(ByVal szIni As String, Optional ByVal szCounty As String = "ST JOHNS", Optional ByVal szCO As String = "109", Optional ByVal bReadOnly As Boolean = False) As QuickMapGridEdit
-        Environment.SetEnvironmentVariable("LANLETRA_INI", szIni)
-        Dim A As New AppData
-        A.m_Lanletra = New Lanletra
-        Assert.Equal("OK", A.m_Lanletra.LoginFromWeb("MemberGridMaint"))
-        Assert.True(A.LOAD_LANLETRA_INI(A.m_Lanletra.GetCommand("GetIni;", True)))
-        Dim P As New FormLoadDataParams
-        P.m_AppData = A
-        P.m_szState = "FL"
-        P.m_szCounty = AppData.FixCountyName(szCounty)
-        P.m_szST = "12"
-        P.m_szCO = szCO
-        P.m_szMemberCode = "ACME"
-        P.m_nMemberID = 1
-        Dim T As New FormLoadDataThread
-        Dim Done As New Threading.ManualResetEvent(False)
-        AddHandler T.Stopped, Sub(b As Boolean) Done.Set()
-        T.Start(P)
-        Assert.True(Done.WaitOne(60000))
-        Assert.True(P.m_bSuccess, P.m_szError)
-        m_Editor = New QuickMapGridEdit
-        m_Editor.m_Data = P
-        m_Editor.m_bReadOnly = bReadOnly
-        m_Editor.m_szLockString = "GRID-EDIT-ACME-12" & szCO & "-FL-" & P.m_szCounty
-        If Not bReadOnly Then Assert.True(A.m_Lanletra.Lock_Add(m_Editor.m_szLockString, ""))
-        m_Editor.Show()
-        Return m_Editor
-    End Function
-
-    ' Runs one of the editor's Private handlers.
-    Private Sub Click(ByVal szHandler As String, Optional ByVal oSender As Object = Nothing)
-        GetType(QuickMapGridEdit).GetMethod(szHandler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(m_Editor, New Object() {oSender, EventArgs.Empty})
-    End Sub
-
-    ' One of the editor's Friend controls.
-    Private Function Ctl(ByVal szName As String) As Object
-        Return GetType(QuickMapGridEdit).GetProperty(szName, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(m_Editor)
-    End Function
-
-    Private Function Field(ByVal szName As String) As Object
-        Return GetType(QuickMapGridEdit).GetField(szName, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(m_Editor)
-    End Function
+    Inherits SampleTest
 
     Private Sub SetField(ByVal szName As String, ByVal oValue As Object)
         GetType(QuickMapGridEdit).GetField(szName, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).SetValue(m_Editor, oValue)
@@ -73,17 +12,17 @@ Public Class EditorToolsTests
 
     <Fact>
     Public Sub StreetSearch_ListsEverySpellingAndZoomsToTheAddressRange()
-        OpenEditor("server.ini")
-        Ctl("txtSearch_Address").Text = "250"
-        Ctl("txtSearch_Street").Text = "King"
+        OpenEditor(Login())
+        Fld("txtSearch_Address").Text = "250"
+        Fld("txtSearch_Street").Text = "King"
         Click("btnSearchStreet_Click")
-        Dim L As ListBox = Ctl("ListBoxStreetSearch")
+        Dim L As ListBox = Fld("ListBoxStreetSearch")
         Assert.Equal(2, L.Items.Count)
         Assert.EndsWith(":KING STREET EXT:300:398:301:399", CStr(L.Items(1)))
         ' 250 lies in KING ST's 200-298 / 201-299: the map centres on it at altitude 3000.
         Assert.Equal(0, L.SelectedIndex)
-        Assert.Equal(3000, CInt(Field("m_nAltitude")))
-        Assert.Equal(-81.35, CType(Field("m_MapCoords"), MapCoordinates).CenterX, 6)
+        Assert.Equal(3000, CInt(Fld("m_nAltitude")))
+        Assert.Equal(-81.35, CType(Fld("m_MapCoords"), MapCoordinates).CenterX, 6)
     End Sub
 
     <Fact>
@@ -109,72 +48,72 @@ Public Class EditorToolsTests
 
     <Fact>
     Public Sub IntersectionSearch_FindsTheCrossingAndCopiesItsNames()
-        OpenEditor("server.ini")
-        Ctl("txtSearch_Street").Text = "King"
-        Ctl("txtSearch_Cross").Text = "Main"
-        Click("btnSearchIntersection_Click", Ctl("btnSearchIntersection"))
-        Dim L As ListBox = Ctl("ListBoxIntersections")
+        OpenEditor(Login())
+        Fld("txtSearch_Street").Text = "King"
+        Fld("txtSearch_Cross").Text = "Main"
+        Click("btnSearchIntersection_Click", Fld("btnSearchIntersection"))
+        Dim L As ListBox = Fld("ListBoxIntersections")
         Assert.Equal(1, L.Items.Count)
         Assert.EndsWith(":KING ST & MAIN ST", CStr(L.Items(0)))
         Click("btnIntersectionCopy_Click")
-        Assert.Equal("MAIN ST", Ctl("txtSearch_Cross").Text)
+        Assert.Equal("MAIN ST", Fld("txtSearch_Cross").Text)
         ' Find compares the full names just copied.
-        Click("btnSearchIntersection_Click", Ctl("btnFindIntersection"))
+        Click("btnSearchIntersection_Click", Fld("btnFindIntersection"))
         Assert.Equal(1, L.Items.Count)
-        Assert.Equal(29.895, CType(Field("m_MapCoords"), MapCoordinates).CenterY, 6)
+        Assert.Equal(29.895, CType(Fld("m_MapCoords"), MapCoordinates).CenterY, 6)
     End Sub
 
     <Fact>
     Public Sub Jumps_CentreOnLatLongGridAndQuad()
-        OpenEditor("server-lorvemex.ini")
-        Ctl("txtJumpToLat").Text = "30.0"
-        Ctl("txtJumpToLong").Text = "-81.5"
+        OpenEditor(Login("server-lorvemex.ini"))
+        Fld("txtJumpToLat").Text = "30.0"
+        Fld("txtJumpToLong").Text = "-81.5"
         Click("btnJumpToLatLong_Click")
-        Assert.Equal(3000, CInt(Field("m_nAltitude")))
-        Assert.Equal(-81.5, CType(Field("m_MapCoords"), MapCoordinates).CenterX, 6)
+        Assert.Equal(3000, CInt(Fld("m_nAltitude")))
+        Assert.Equal(-81.5, CType(Fld("m_MapCoords"), MapCoordinates).CenterX, 6)
         ' Text that is not a number leaves the view where it is.
-        Ctl("txtJumpToLat").Text = "north"
+        Fld("txtJumpToLat").Text = "north"
         Click("btnJumpToLatLong_Click")
-        Assert.Equal(-81.5, CType(Field("m_MapCoords"), MapCoordinates).CenterX, 6)
-        Ctl("txtJumpToGrid").Text = "sj2b"
+        Assert.Equal(-81.5, CType(Fld("m_MapCoords"), MapCoordinates).CenterX, 6)
+        Fld("txtJumpToGrid").Text = "sj2b"
         Click("btnJumpToGrid_Click")
-        Assert.Equal("SJ2B", Ctl("txtJumpToGrid").Text)
-        Assert.Equal(29.8, CType(Field("m_MapCoords"), MapCoordinates).CenterY, 6)
+        Assert.Equal("SJ2B", Fld("txtJumpToGrid").Text)
+        Assert.Equal(29.8, CType(Fld("m_MapCoords"), MapCoordinates).CenterY, 6)
         ' Both ST AUGUSTINE quads carry number 101; the quad letters pick one.
-        Ctl("ComboBoxLorvemexQuad").Text = "se"
+        Fld("ComboBoxLorvemexQuad").Text = "se"
         Click("btnJumpToLorvemexQuad_Click")
-        Assert.Equal("SE", CType(Ctl("ComboBoxLorvemexQuad").SelectedItem, CLorvemexQuad).m_szQuad)
-        Assert.Equal(29.8, CType(Field("m_MapCoords"), MapCoordinates).CenterY, 6)
-        Assert.Equal(-81.3, CType(Field("m_MapCoords"), MapCoordinates).CenterX, 6)
+        Assert.Equal("SE", CType(Fld("ComboBoxLorvemexQuad").SelectedItem, CLorvemexQuad).m_szQuad)
+        Assert.Equal(29.8, CType(Fld("m_MapCoords"), MapCoordinates).CenterY, 6)
+        Assert.Equal(-81.3, CType(Fld("m_MapCoords"), MapCoordinates).CenterX, 6)
     End Sub
 
     <Fact>
     Public Sub NearStreet_NamesTheNearestRoadAndLabelsItsRanges()
-        OpenEditor("server.ini")
+        OpenEditor(Login())
         Click("btnZoom3_Click")
-        GetType(QuickMapGridEdit).GetMethod("NearStreet", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(m_Editor, New Object() {New MapPoint(-81.3505, 29.92, "")})
-        Assert.EndsWith(":KING ST:200:298:201:299", CType(Field("m_StatusBarPanel_Info"), StatusBarPanel).Text)
-        Dim B As Collection = Field("m_Blocks")
+        Modal.Invoke(m_Editor, "NearStreet", New MapPoint(-81.3505, 29.92, ""))
+        Assert.EndsWith(":KING ST:200:298:201:299", CType(Fld("m_StatusBarPanel_Info"), StatusBarPanel).Text)
+        Dim B As Collection = Fld("m_Blocks")
         Assert.Equal(1, B.Count)
         Assert.Equal("200-299", CType(B(1), QuickMapGridEdit.BlockLabels).text)
     End Sub
 
     <Fact>
     Public Sub Flags_AddByLatLongShowAllAndClear()
-        OpenEditor("server.ini")
+        OpenEditor(Login())
         For Each szPoint As String In New String() {"29.75,-81.25", "29.85,-81.3"}
-            Ctl("txtFlagLatitude").Text = szPoint.Split(","c)(0)
-            Ctl("txtFlagLongitude").Text = szPoint.Split(","c)(1)
+            Fld("txtFlagLatitude").Text = szPoint.Split(","c)(0)
+            Fld("txtFlagLongitude").Text = szPoint.Split(","c)(1)
             Click("btnFlagsAddLatLong_Click")
         Next
-        Dim L As ListBox = Ctl("lbFlags")
+        Dim L As ListBox = Fld("lbFlags")
         Assert.Equal("Flag 2" & vbTab & "(29.85, -81.3)", CStr(L.Items(1)))
         Click("btnFlagsShowAll_Click")
-        Assert.Equal(29.8, CType(Field("m_MapCoords"), MapCoordinates).CenterY, 6)
-        Assert.Equal(14472, CInt(Field("m_nAltitude")))
+        Assert.Equal(29.8, CType(Fld("m_MapCoords"), MapCoordinates).CenterY, 6)
+        Assert.Equal(14472, CInt(Fld("m_nAltitude")))
         Click("btnFlagsClearAll_Click")
         Assert.Equal(0, L.Items.Count)
-        Assert.Equal(0, CType(Field("m_Flags"), ArrayList).Count)
+        Assert.Equal(0, CType(Fld("m_Flags"), ArrayList).Count)
     End Sub
 
     ' Sets the grid list report's choices as QuickMapGridReportStyle hands them back.
@@ -186,13 +125,13 @@ Public Class EditorToolsTests
 
     ' The grids the report lists, in its order, as its BeginPrint gathers them.
     Private Function ReportGrids() As String
-        GetType(QuickMapGridEdit).GetMethod("PrintDocument_GridListReport_BeginPrint", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(m_Editor, New Object() {Nothing, Nothing})
-        Return String.Join(" ", CType(Field("m_PrintData"), ArrayList).Cast(Of GridSelection).Select(Function(G) G.HashKey))
+        Modal.Invoke(m_Editor, "PrintDocument_GridListReport_BeginPrint", Nothing, Nothing)
+        Return String.Join(" ", CType(Fld("m_PrintData"), ArrayList).Cast(Of GridSelection).Select(Function(G) G.HashKey))
     End Function
 
     <Fact>
     Public Sub GridListReport_SortsAndLeavesOutExpiredGrids()
-        OpenEditor("server.ini")
+        OpenEditor(Login())
         ReportStyle(GridSelection.GridSortOrder.ByName, True)
         Assert.Equal("SJ1A SJ1B SJ2A", ReportGrids())
         ReportStyle(GridSelection.GridSortOrder.ByEffectiveDate, True)
@@ -203,12 +142,12 @@ Public Class EditorToolsTests
 
     <Fact>
     Public Sub GridListReport_PrintsToThePdfPrinter()
-        OpenEditor("server.ini")
+        OpenEditor(Login())
         ReportStyle(GridSelection.GridSortOrder.ByEffectiveDate, True)
         ' CUPS-PDF writes each job as a new file in ~/PDF.
         Dim szFolder As String = IO.Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
         Dim Before() As String = IO.Directory.GetFiles(szFolder)
-        CType(Ctl("PrintDocument_GridListReport"), Drawing.Printing.PrintDocument).Print()
+        CType(Fld("PrintDocument_GridListReport"), Drawing.Printing.PrintDocument).Print()
         Dim szPdf As String = Nothing
         For I As Integer = 1 To 60
             szPdf = IO.Directory.GetFiles(szFolder, "*.pdf").Except(Before).FirstOrDefault()
@@ -228,7 +167,7 @@ Public Class EditorToolsTests
 
     ' Runs a print document into a preview and gives its page count.
     Private Function PreviewPages(ByVal szDocument As String) As Integer
-        Dim D As Drawing.Printing.PrintDocument = Ctl(szDocument)
+        Dim D As Drawing.Printing.PrintDocument = Fld(szDocument)
         Dim C As New Drawing.Printing.PreviewPrintController
         D.PrintController = C
         D.Print()
@@ -237,7 +176,7 @@ Public Class EditorToolsTests
 
     <Fact>
     Public Sub GridChangesReportAndMapImage_Preview()
-        OpenEditor("server.ini")
+        OpenEditor(Login())
         Dim G As GridSelection = m_Editor.m_Data.m_MemberGrids("SJ1A")
         G.Update(New Date(2030, 5, 1), New Date(2031, 5, 1), New Date(2031, 5, 1), "Line moved")
         Assert.Equal(1, PreviewPages("PrintDocument_GridChangesReport"))
@@ -246,48 +185,48 @@ Public Class EditorToolsTests
 
     <Fact>
     Public Sub NewRoadsAndFade_InTheMigrationCounty()
-        OpenEditor("server-migration.ini", "CLAY", "019")
-        Dim C As CheckBox = Ctl("CheckBox_AlternateRoadLayer")
+        OpenEditor(Login("server-migration.ini"), "CLAY", "019")
+        Dim C As CheckBox = Fld("CheckBox_AlternateRoadLayer")
         Assert.True(C.Visible)
         Click("btnZoom3_Click")
         C.Checked = True
-        Assert.NotNull(Field("m_OrthoStreetsNewStreetsLayer"))
+        Assert.NotNull(Fld("m_OrthoStreetsNewStreetsLayer"))
         Click("btnFade_Click")
-        Assert.Equal(127, CType(CType(Ctl("Map"), PictureBox).Image, Bitmap).GetPixel(0, 0).A)
+        Assert.Equal(127, CType(CType(Fld("Map"), PictureBox).Image, Bitmap).GetPixel(0, 0).A)
     End Sub
 
     <Fact>
     Public Sub TownshipRange_ToggleInUtah()
-        OpenEditor("server-ut.ini")
+        OpenEditor(Login("server-ut.ini"))
         Click("btnViewTR_Click")
-        Assert.Equal(New String() {"T7S R29E", "T7S R30E"}, CType(Field("m_TR"), ArrayList).Cast(Of MapPoly).Select(Function(P) P.Name).ToArray())
+        Assert.Equal(New String() {"T7S R29E", "T7S R30E"}, CType(Fld("m_TR"), ArrayList).Cast(Of MapPoly).Select(Function(P) P.Name).ToArray())
         Click("btnViewTRS_Click")
-        Assert.Equal(2, CType(Field("m_TRS"), ArrayList).Count)
+        Assert.Equal(2, CType(Fld("m_TRS"), ArrayList).Count)
         Click("btnViewTR_Click")
-        Assert.Equal(0, CType(Field("m_TR"), ArrayList).Count)
+        Assert.Equal(0, CType(Fld("m_TR"), ArrayList).Count)
     End Sub
 
     <Fact>
     Public Sub Orthos_ShowAndHide()
-        OpenEditor("server-orthos.ini")
+        OpenEditor(Login("server-orthos.ini"))
         ' The disclaimer was accepted earlier in the session.
         m_Editor.m_Data.m_AppData.m_szOrthoWarning = ""
         Click("btnZoom3_Click")
         Click("btnImageShow_Click")
         Assert.Equal(3000, m_Editor.m_OrthoZoom)
-        Assert.Equal(CType(Ctl("Map"), PictureBox).Size, m_Editor.m_OrthoImage.Size)
+        Assert.Equal(CType(Fld("Map"), PictureBox).Size, m_Editor.m_OrthoImage.Size)
         Click("btnImageHide_Click")
         Assert.Null(m_Editor.m_OrthoImage)
     End Sub
 
     <Fact>
     Public Sub VginOrtho_CoversTheView()
-        OpenEditor("server-va.ini")
+        OpenEditor(Login("server-va.ini"))
         Click("btnZoom2_Click")
-        CType(Ctl("cbOrthoStreets"), CheckBox).Checked = True
+        CType(Fld("cbOrthoStreets"), CheckBox).Checked = True
         Click("btnImageShowVGIN_Click")
-        Assert.True(CBool(Field("m_VginOrtho")))
-        Assert.Equal(CType(Field("m_MapCoords"), MapCoordinates).Top, CType(Field("m_OrthoCoords"), MapCoordinates).Top, 9)
+        Assert.True(CBool(Fld("m_VginOrtho")))
+        Assert.Equal(CType(Fld("m_MapCoords"), MapCoordinates).Top, CType(Fld("m_OrthoCoords"), MapCoordinates).Top, 9)
         Assert.NotNull(m_Editor.m_OrthoStreets)
     End Sub
 
@@ -299,9 +238,9 @@ Public Class EditorToolsTests
 
     <Fact>
     Public Sub Lock_RefreshedWhileEditingAndReleasedOnClose()
-        OpenEditor("server.ini")
-        Assert.True(CType(Ctl("Timer_LockRefresh"), Timer).Enabled)
-        Assert.Equal(60000, CType(Ctl("Timer_LockRefresh"), Timer).Interval)
+        OpenEditor(Login())
+        Assert.True(CType(Fld("Timer_LockRefresh"), Timer).Enabled)
+        Assert.Equal(60000, CType(Fld("Timer_LockRefresh"), Timer).Interval)
         Dim nTaken As Long = CLng(LockExpires())
         Threading.Thread.Sleep(20)
         Click("Timer_LockRefresh_Tick")
@@ -320,7 +259,7 @@ Public Class EditorToolsTests
 
     <Fact>
     Public Sub Lock_ReadOnlySessionTakesNone()
-        OpenEditor("server.ini", bReadOnly:=True)
+        OpenEditor(Login(), bReadOnly:=True)
         Click("Timer_LockRefresh_Tick")
         m_Editor.Close()
         Assert.Null(LockExpires())

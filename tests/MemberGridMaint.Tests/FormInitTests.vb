@@ -3,25 +3,10 @@
 ''' database file.
 ''' </summary>
 Public Class FormInitTests
-    Implements IDisposable
+    Inherits SampleTest
 
-    Private m_szDatabase As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".db")
-
-    Public Sub New()
-        Environment.SetEnvironmentVariable("LANLETRA_DATABASE", m_szDatabase)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Environment.SetEnvironmentVariable("LANLETRA_DATABASE", Nothing)
-        Environment.SetEnvironmentVariable("LANLETRA_ACCOUNT", Nothing)
-        Environment.SetEnvironmentVariable("LANLETRA_INI", Nothing)
-        IO.File.Delete(m_szDatabase)
-    End Sub
-
-    ' Logs in as Form1 does and runs FormInitThread to its end.
+    ' Runs FormInitThread to its end, as Form1 does after the login.
     Private Function RunInit(ByVal A As AppData) As Boolean
-        A.m_Lanletra = New Lanletra
-        Assert.Equal("OK", A.m_Lanletra.LoginFromWeb("MemberGridMaint"))
         Dim P As New MbrGridMain_INIT_PARAMS
         P.m_AppData = A
         P.m_bDoParsley = False
@@ -39,7 +24,7 @@ Public Class FormInitTests
 
     <Fact>
     Public Sub PerformInit_LoadsMembersCountiesAndCounts()
-        Dim A As New AppData
+        Dim A As AppData = Login()
         Assert.True(RunInit(A), A.m_szLastError)
         Assert.Equal("JSMITH", A.ServerUsername)
         Assert.Equal("ADMIN", A.m_szInGroup)
@@ -55,16 +40,14 @@ Public Class FormInitTests
     <Fact>
     Public Sub PerformInit_StopsForUserWithoutAuthorization()
         Environment.SetEnvironmentVariable("LANLETRA_ACCOUNT", "GUEST")
-        Dim A As New AppData
+        Dim A As AppData = Login()
         Assert.False(RunInit(A))
         Assert.Equal("No authorization to run this program.", A.m_szLastError)
     End Sub
 
     <Fact>
     Public Sub ServerSettings_SetGridletsAndMigrationCounty()
-        Dim A As New AppData
-        A.m_Lanletra = New Lanletra
-        A.m_Lanletra.LoginFromWeb("MemberGridMaint")
+        Dim A As AppData = Login()
         Assert.False(A.Gridlets)
         Environment.SetEnvironmentVariable("LANLETRA_INI", "server-gridlets.ini")
         Assert.True(A.LOAD_LANLETRA_INI(A.m_Lanletra.GetCommand("GetIni;", True)))
@@ -76,28 +59,9 @@ Public Class FormInitTests
         Assert.False(A.LOAD_LANLETRA_INI("ERR;no settings"))
     End Sub
 
-    ' Runs FormLoadDataThread for ACME in ST JOHNS.
-    Private Function LoadCounty(ByVal A As AppData) As FormLoadDataParams
-        Dim P As New FormLoadDataParams
-        P.m_AppData = A
-        P.m_szState = "FL"
-        P.m_szCounty = AppData.FixCountyName("ST JOHNS")
-        P.m_szST = "12"
-        P.m_szCO = "109"
-        P.m_szMemberCode = "ACME"
-        P.m_nMemberID = 1
-        Dim T As New FormLoadDataThread
-        Dim Done As New Threading.ManualResetEvent(False)
-        AddHandler T.Stopped, Sub(b As Boolean) Done.Set()
-        T.Start(P)
-        Assert.True(Done.WaitOne(60000))
-        Assert.True(P.m_bSuccess, P.m_szError)
-        Return P
-    End Function
-
     <Fact>
     Public Sub PostedGrids_LoadBackWithTheirDatesAndRemarks()
-        Dim A As New AppData
+        Dim A As AppData = Login()
         Assert.True(RunInit(A), A.m_szLastError)
         Dim P As FormLoadDataParams = LoadCounty(A)
         Assert.Equal(4, P.m_CountyGrids.Count)

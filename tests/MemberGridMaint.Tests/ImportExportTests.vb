@@ -3,23 +3,17 @@
 ''' fresh sample database; its buttons run and the boxes they open answered.
 ''' </summary>
 Public Class ImportExportTests
-    Implements IDisposable
+    Inherits SampleTest
 
-    Private m_szDatabase As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".db")
     Private m_szFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString())
-    Private m_M As New Modal
-    Private m_F As Form1
 
     Public Sub New()
-        Environment.SetEnvironmentVariable("LANLETRA_DATABASE", m_szDatabase)
         IO.Directory.CreateDirectory(m_szFolder)
         m_F = m_M.Start("ACME", Nothing)
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Modal.Finish(m_F)
-        Environment.SetEnvironmentVariable("LANLETRA_DATABASE", Nothing)
-        IO.File.Delete(m_szDatabase)
+    Public Overrides Sub Dispose()
+        MyBase.Dispose()
         IO.Directory.Delete(m_szFolder, True)
     End Sub
 
@@ -128,11 +122,7 @@ Public Class ImportExportTests
                        LoadAndPost(F, "grid,birth,death" & vbLf & "CL1B,01/01/2030,01/01/2025" & vbLf, True)
                        LoadAndPost(F, "grid,birth,death" & vbLf & "CL1B,01/01/2030,01/01/2045" & vbLf & "ZZ9,01/01/2030,01/01/2045" & vbLf, True)
                    ElseIf TypeOf F Is QuickMapPostGrids Then
-                       Dim B As Button = Modal.Ctl(Of Button)(F, "btnAbort")
-                       While B.Text <> "Close"
-                           Application.DoEvents()
-                       End While
-                       B.PerformClick()
+                       Modal.ClosePosting(F)
                    End If
                End Sub)
         Assert.Equal(String.Format("Invalid Data on line 2:{0}{0}Found 2 fields, expected 3", vbCrLf), m_M.Boxes(0))

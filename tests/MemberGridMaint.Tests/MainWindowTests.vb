@@ -1,103 +1,9 @@
 ''' <summary>
-''' Answers the modal boxes a test's action opens, so that none blocks: a timer hands each new
-''' modal form once to Handler; message boxes get Answer and their texts are kept in Boxes. An
-''' exception in Handler closes its form and is thrown again when the action returns.
-''' </summary>
-Friend Class Modal
-    Public Boxes As New List(Of String)
-    Public Answer As DialogResult = DialogResult.OK
-
-    Public Sub Run(ByVal Handler As Action(Of Form), ByVal Action As Action)
-        Dim Seen As New List(Of Form)
-        Dim Failure As Exception = Nothing
-        Dim T As New Timer
-        T.Interval = 100
-        AddHandler T.Tick, Sub()
-                               For Each F As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                   If F.Visible AndAlso F.Modal AndAlso Not Seen.Contains(F) Then
-                                       Seen.Add(F)
-                                       If F.GetType().Name = "MessageBoxForm" Then
-                                           Boxes.Add(CStr(F.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(F)))
-                                           F.DialogResult = Answer
-                                       ElseIf Handler IsNot Nothing Then
-                                           F.BeginInvoke(New MethodInvoker(Sub()
-                                                                               Try
-                                                                                   Handler(F)
-                                                                               Catch ex As Exception
-                                                                                   If Failure Is Nothing Then Failure = ex
-                                                                                   F.Close()
-                                                                               End Try
-                                                                           End Sub))
-                                       End If
-                                       Exit For
-                                   End If
-                               Next
-                           End Sub
-        T.Start()
-        Try
-            Action()
-        Finally
-            T.Stop()
-        End Try
-        If Failure IsNot Nothing Then Throw New Exception("In a modal form: " & Failure.Message, Failure)
-    End Sub
-
-    ' A control of a form by its name (designer controls are Friend properties).
-    Public Shared Function Ctl(Of T)(ByVal F As Object, ByVal szName As String) As T
-        Return CType(F.GetType().GetProperty(szName, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(F), T)
-    End Function
-
-    ' Runs a handler of the form (e.g. "btnView_Click") as a click does.
-    Public Shared Sub Click(ByVal F As Object, ByVal szHandler As String)
-        F.GetType().GetMethod(szHandler, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(F, New Object() {Nothing, EventArgs.Empty})
-        Application.DoEvents()
-    End Sub
-
-    ' Form1 started as the program starts it (login, FormInit), with the member and county given
-    ' selected (Nothing for none).
-    Public Function Start(ByVal szMember As String, ByVal szCounty As String) As Form1
-        Dim F As New Form1
-        Run(Nothing, AddressOf F.Show)
-        Application.DoEvents()
-        For Each item As ListViewItem In Ctl(Of ListView)(F, "ListViewMembers").Items
-            item.Selected = (item.Text = szMember)
-        Next
-        For Each item As ListViewItem In Ctl(Of ListView)(F, "ListViewCounty").Items
-            item.Selected = (item.Text = szCounty & ", FL")
-        Next
-        Application.DoEvents()
-        Return F
-    End Function
-
-    ' Disposes Form1 as after the exit flag is set, so that its closing does not end the runner.
-    Public Shared Sub Finish(ByVal F As Form1)
-        If F Is Nothing Then Return
-        GetType(Form1).GetField("m_bExiting", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(F, True)
-        F.Dispose()
-    End Sub
-End Class
-
-''' <summary>
 ''' The main window as the user runs it: Form1 started against a fresh sample database, its
 ''' handlers run and the boxes they open answered.
 ''' </summary>
 Public Class MainWindowTests
-    Implements IDisposable
-
-    Private m_szDatabase As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".db")
-    Private m_M As New Modal
-    Private m_F As Form1
-
-    Public Sub New()
-        Environment.SetEnvironmentVariable("LANLETRA_DATABASE", m_szDatabase)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Modal.Finish(m_F)
-        Environment.SetEnvironmentVariable("LANLETRA_DATABASE", Nothing)
-        Environment.SetEnvironmentVariable("LANLETRA_INI", Nothing)
-        IO.File.Delete(m_szDatabase)
-    End Sub
+    Inherits SampleTest
 
     Private Function County(ByVal szCounty As String) As ListViewItem
         Return Modal.Ctl(Of ListView)(m_F, "ListViewCounty").Items.Cast(Of ListViewItem).First(Function(i) i.Text = szCounty & ", FL")
@@ -160,9 +66,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub FormGetData_StopsAtAFailingCommand()
         Dim P As New FormGetDataThreadParam
-        P.m_AppData = New AppData
-        P.m_AppData.m_Lanletra = New Lanletra
-        P.m_AppData.m_Lanletra.LoginFromWeb("MemberGridMaint")
+        P.m_AppData = Login()
         P.m_SQLDS_COMMANDS.AddRange(New String() {"SELECT [code] FROM [Members]", "SELECT [x] FROM [NoTable]", "SELECT [st] FROM [States]"})
         Dim F As New FormGetData
         F.m_PARAM = P
