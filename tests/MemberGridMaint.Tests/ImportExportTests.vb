@@ -41,8 +41,8 @@ Public Class ImportExportTests
 
     ' ACME's grid names in a county, from the server's tables.
     Private Function ServerGrids(ByVal szCO As String) As String()
-        Dim DS As DataSet = m_F.m_AppData.m_Lanletra.GetSqlDs("SELECT P.[name] FROM [Polygon_Members] PM JOIN [Polygons] P ON P.[polygon] = PM.[polygon] WHERE PM.[member_id] = 1 AND P.[co] = '" & szCO & "' ORDER BY P.[name]", False)
-        Return DS.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray()
+        Dim DS As DataSet = m_F.m_AppData.m_Lanletra.GetSqlDs("SELECT P.[co], P.[name] FROM [Polygon_Members] PM JOIN [Polygons] P ON P.[polygon] = PM.[polygon] WHERE PM.[member_id] = 1 ORDER BY P.[name]", False)
+        Return DS.Tables(0).Rows.Cast(Of DataRow).Where(Function(r) CStr(r(0)) = szCO).Select(Function(r) CStr(r(1))).ToArray()
     End Function
 
     <Fact>
