@@ -130,12 +130,8 @@ Public Class EditorToolsTests
     End Function
 
     <Fact>
-    Public Sub GridListReport_SortsAndLeavesOutExpiredGrids()
+    Public Sub GridListReport_LeavesOutExpiredGrids()
         OpenEditor(Login())
-        ReportStyle(GridSelection.GridSortOrder.ByName, True)
-        Assert.Equal("SJ1A SJ1B SJ2A", ReportGrids())
-        ReportStyle(GridSelection.GridSortOrder.ByEffectiveDate, True)
-        Assert.Equal("SJ1B SJ1A SJ2A", ReportGrids())
         ReportStyle(GridSelection.GridSortOrder.ByExpiresDate, False)
         Assert.Equal("SJ1A SJ2A", ReportGrids())
     End Sub

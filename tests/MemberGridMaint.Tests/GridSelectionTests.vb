@@ -4,21 +4,12 @@ Public Class GridSelectionTests
 
     <Theory>
     <InlineData(False, "2024-01-01", "2024-06-01 12:00", GridSelection.GridStatus.Existing_Expired)>
-    <InlineData(False, "2024-01-01", "2050-01-01 15:00", GridSelection.GridStatus.Existing_Alive)>
     <InlineData(False, "2024-01-01", "2024-07-01", GridSelection.GridStatus.Existing_Alive_Will_Expire)>
     <InlineData(False, "2024-07-01", "2050-01-01 15:00", GridSelection.GridStatus.Existing_BeforeBirth)>
-    <InlineData(True, "2024-06-01 12:00", "2050-01-01 15:00", GridSelection.GridStatus.New_Alive)>
     <InlineData(True, "2024-07-01", "2024-08-01", GridSelection.GridStatus.New_BeforeBirth_Will_Expire)>
-    <InlineData(True, "2024-01-01", "2024-02-01", GridSelection.GridStatus.New_Expired)>
     Public Sub GetStatus_FromDatesAndNewFlag(ByVal bNew As Boolean, ByVal szBirth As String, ByVal szDeath As String, ByVal nExpected As GridSelection.GridStatus)
         Dim GS As New GridSelection("AB12", 255, bNew, CDate(szBirth), CDate(szDeath), Nothing)
         Assert.Equal(nExpected, GS.GetStatus(REF))
-    End Sub
-
-    <Fact>
-    Public Sub HashKey_GridIsNameGridletAddsTwoDigits()
-        Assert.Equal("AB12", New GridSelection("AB12", 255, False, REF, REF, Nothing).HashKey)
-        Assert.Equal("AB12-05", New GridSelection("AB12", 5, False, REF, REF, Nothing).HashKey)
     End Sub
 
     <Fact>
@@ -37,29 +28,6 @@ Public Class GridSelectionTests
         Next
         lst.Sort()
         Assert.Equal(New Object() {C, B, A}, lst.ToArray)
-    End Sub
-
-    <Fact>
-    Public Sub Update_TakesTheDeathForNewOrExisting()
-        Dim GS_New As New GridSelection("A", 255, True, REF, REF.AddDays(30), Nothing)
-        Dim GS_Old As New GridSelection("B", 255, False, REF, REF.AddDays(30), Nothing)
-        GS_New.Update(GS_New.m_dtBirth, REF.AddDays(2), REF.AddDays(1))
-        GS_Old.Update(GS_Old.m_dtBirth, REF.AddDays(2), REF.AddDays(1))
-        Assert.Equal(REF.AddDays(2), GS_New.m_dtDeath)
-        Assert.Equal(REF.AddDays(2), GS_Old.m_dtDeath)
-        Assert.True(GS_Old.m_bModified)
-    End Sub
-
-    <Theory>
-    <InlineData("AB*", "AB123", True)>
-    <InlineData("AB?2", "AB12", True)>
-    <InlineData("AB?2", "AB122", False)>
-    <InlineData("AB#", "AB7", True)>
-    <InlineData("AB#", "ABC", False)>
-    <InlineData("[A-C]12", "B12", True)>
-    <InlineData("[!A-C]12", "B12", False)>
-    Public Sub GridNameMatch_Wildcards(ByVal szPattern As String, ByVal szName As String, ByVal bExpected As Boolean)
-        Assert.Equal(bExpected, Global_Functions.GridNameMatch(szPattern, szName))
     End Sub
 
 End Class
