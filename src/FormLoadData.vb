@@ -9,7 +9,7 @@ Public Class FormLoadData
     ''' </summary>
     Public m_Data As FormLoadDataParams
 
-    Public WithEvents m_LoadDataThread As FormLoadDataThread = Nothing
+    Private WithEvents m_LoadDataThread As FormLoadDataThread = Nothing
 
     Private Sub FormLoadData_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         ' Started once the dialog is on screen, so the status shows from the first step.

@@ -10,7 +10,7 @@ Public Class QuickMapPostGrids
     ''' </summary>
     Public m_Data As FormLoadDataParams
 
-    Public WithEvents m_PostGridsThread As QuickMapPostGridsThread = Nothing
+    Private WithEvents m_PostGridsThread As QuickMapPostGridsThread = Nothing
     Private m_bStopped As Boolean = False
 
     Private Sub QuickMapPostGrids_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
