@@ -50,8 +50,8 @@ Public Module Global_Functions
     End Function
 
     ''' <summary>
-    ''' Draws the image into a new width x height bitmap, moved by the offsets, then turned by angle
-    ''' degrees and zoomed about its top-left corner.
+    ''' Draws the image into a new width x height bitmap, zoomed and turned by angle degrees about its
+    ''' top-left corner, then moved by the offsets.
     ''' </summary>
     Public Function RotateImage(ByVal img As Image, ByVal fAngle As Single, ByVal fXZoom As Single, ByVal fYZoom As Single, _
                                 ByVal fXOffset As Single, ByVal fYOffset As Single, ByVal nWidth As Integer, ByVal nHeight As Integer) As Image
