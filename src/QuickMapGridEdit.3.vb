@@ -1,0 +1,4 @@
+Partial Public Class QuickMapGridEdit
+    Inherits System.Windows.Forms.Form
+
+End Class
