@@ -241,13 +241,9 @@ Public Class EditorToolsTests
         Threading.Thread.Sleep(20)
         Click("Timer_LockRefresh_Tick")
         Assert.True(CLng(LockExpires()) > nTaken)
-        ' Another account can neither take nor refresh the county while it is held.
-        Environment.SetEnvironmentVariable("LANLETRA_ACCOUNT", "GUEST")
-        Dim Other As New Lanletra
-        Other.LoginFromWeb("MemberGridMaint")
-        Environment.SetEnvironmentVariable("LANLETRA_ACCOUNT", Nothing)
+        ' Another account's refresh is refused while the county is held.
         Dim szWho As String = ""
-        Assert.False(Other.Lock_Refresh(m_Editor.m_szLockString, szWho))
+        Assert.False(OtherAccount().Lock_Refresh(m_Editor.m_szLockString, szWho))
         Assert.Equal("Locked by JSMITH", szWho)
         m_Editor.Close()
         Assert.Null(LockExpires())

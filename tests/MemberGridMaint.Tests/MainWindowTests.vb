@@ -9,14 +9,6 @@ Public Class MainWindowTests
         Return Modal.Ctl(Of ListView)(m_F, "ListViewCounty").Items.Cast(Of ListViewItem).First(Function(i) i.Text = szCounty & ", FL")
     End Function
 
-    ' A second account's client on the same server.
-    Private Function OtherAccount() As Lanletra
-        Dim L As New Lanletra
-        L.LoginFromWeb("MemberGridMaint")
-        L.account = "JDOE"
-        Return L
-    End Function
-
     <Fact>
     Public Sub Disclaimer_ShownOnTheFirstActivationOnly()
         m_F = m_M.Start(Nothing, Nothing)

@@ -37,6 +37,14 @@ Public MustInherit Class SampleTest
         Return A
     End Function
 
+    ' A second account's client on the same server.
+    Protected Shared Function OtherAccount() As Lanletra
+        Dim L As New Lanletra
+        L.LoginFromWeb("MemberGridMaint")
+        L.account = "JDOE"
+        Return L
+    End Function
+
     ' FormLoadDataThread for ACME in the county, as FormLoadData runs it for Form1.
     Protected Shared Function LoadCounty(ByVal A As AppData, Optional ByVal szCounty As String = "ST JOHNS", Optional ByVal szCO As String = "109") As FormLoadDataParams
         Dim P As New FormLoadDataParams
