@@ -30,4 +30,19 @@ Public Class GridSelectionTests
         Assert.Equal(New Object() {C, B, A}, lst.ToArray)
     End Sub
 
+    <Fact>
+    Public Sub HashKey_GridIsNameGridletAddsTwoDigits()
+        Assert.Equal("AB12", New GridSelection("AB12", 255, False, REF, REF, Nothing).HashKey)
+        Assert.Equal("AB12-05", New GridSelection("AB12", 5, False, REF, REF, Nothing).HashKey)
+    End Sub
+
+    <Fact>
+    Public Sub GridNameMatch_Wildcards()
+        Assert.True(Global_Functions.GridNameMatch("AB*", "AB123"))
+        Assert.False(Global_Functions.GridNameMatch("AB?2", "AB122"))
+        Assert.False(Global_Functions.GridNameMatch("AB#", "ABC"))
+        Assert.True(Global_Functions.GridNameMatch("[A-C]12", "B12"))
+        Assert.False(Global_Functions.GridNameMatch("[!A-C]12", "B12"))
+    End Sub
+
 End Class
