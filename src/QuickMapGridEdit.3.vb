@@ -1,4 +1,0 @@
-Partial Public Class QuickMapGridEdit
-    Inherits System.Windows.Forms.Form
-
-End Class
