@@ -18,11 +18,15 @@ Partial Public Class Lanletra
         pic.Image = New Bitmap(pic.Width, pic.Height, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
         ' The base map shows the county outline and the roads in view.
         Using G As Graphics = Graphics.FromImage(pic.Image)
+            ' A renderer's base map is opaque (the editor's Fade halves and restores its alpha).
+            G.Clear(Color.White)
             For Each szLayer As String In New String() {"County;County", "roads;fullname"}
+                Dim LinePen As Pen = Pens.Gray
+                If szLayer.StartsWith("County") Then LinePen = Pens.Blue
                 Dim Shapes() As String = Me.GetCommand(String.Format("QMBulk;getshapes;{0};{1};{2};;{3};{4};{5};{6};False", szState, szCounty, szLayer, coords.Top, coords.Bottom, coords.Left, coords.Right)).Split(";"c)
                 For I As Integer = 1 To Shapes.Length - 1
                     For Each P As PolyMap.MapPoints In New PolyMap.MapLine(Shapes(I)).Parts
-                        G.DrawLines(If(szLayer.StartsWith("County"), Pens.Blue, Pens.Gray), P.ToPixPointF(coords))
+                        G.DrawLines(LinePen, P.ToPixPointF(coords))
                     Next
                 Next
             Next
