@@ -58,7 +58,7 @@ Partial Public Class QuickMapGridEdit
         ' Shift release is only acted on while the form is in Move mode. In any other mode this
         ' handler does nothing.
         If m_FormMode = QuickMapMode.Move Then
-            If e.KeyCode = Keys.ShiftKey AndAlso e.KeyValue = Keys.ShiftKey Then
+            If e.KeyCode = Keys.ShiftKey Then
                 ' Restores the mode saved in m_FormModeLast only when shift mode is active and
                 ' neither Ctrl nor Alt is held. A Shift release with a modifier keeps Move mode.
                 If Not e.Control AndAlso Not e.Alt AndAlso m_bShiftMode Then

@@ -537,7 +537,7 @@ NoString:
     Private Sub QuickMapGridEdit_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         ' Holding Shift alone in gridding mode switches to Move for panning. The previous mode is
         ' saved in m_FormModeLast so it can be restored.
-        If Me.IsFormInGriddingMode AndAlso e.KeyCode = Keys.ShiftKey AndAlso e.KeyValue = Keys.ShiftKey AndAlso Not e.Control AndAlso Not e.Alt Then
+        If Me.IsFormInGriddingMode AndAlso e.KeyCode = Keys.ShiftKey AndAlso Not e.Control AndAlso Not e.Alt Then
             m_bShiftMode = True
             m_FormModeLast = m_FormMode
             m_FormMode = QuickMapMode.Move

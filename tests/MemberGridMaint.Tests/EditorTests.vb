@@ -101,6 +101,24 @@ Public Class EditorTests
     End Sub
 
     <Fact>
+    Public Sub ShiftHeld_MovesTheMapInsteadOfGriddingUntilReleased()
+        OpenEditor(m_AppData)
+        Click("btnZoom3_Click")
+        Click("btnModeAdd_Click")
+        Dim C As PolyMap.MapCoordinates = CType(Fld("m_MapCoords"), PolyMap.MapCoordinates)
+        Dim dLon As Double = C.CenterX + 0.01
+        Dim nGrids As Integer = m_Editor.m_Data.m_MemberGrids.Count
+        ' Mono's KeyValue carries the modifier bits of the Shift key going down.
+        Modal.Invoke(m_Editor, "QuickMapGridEdit_KeyDown", m_Editor, New KeyEventArgs(Keys.ShiftKey Or Keys.Shift))
+        Assert.Equal(QuickMapGridEdit.QuickMapMode.Move, CType(Fld("m_FormMode"), QuickMapGridEdit.QuickMapMode))
+        MapClick(dLon, C.CenterY)
+        Assert.Equal(nGrids, m_Editor.m_Data.m_MemberGrids.Count)
+        Assert.Equal(dLon, CType(Fld("m_MapCoords"), PolyMap.MapCoordinates).CenterX, 3)
+        Modal.Invoke(m_Editor, "QuickMapGridEdit_KeyUp", m_Editor, New KeyEventArgs(Keys.ShiftKey))
+        Assert.Equal(QuickMapGridEdit.QuickMapMode.GS_Add, CType(Fld("m_FormMode"), QuickMapGridEdit.QuickMapMode))
+    End Sub
+
+    <Fact>
     Public Sub RemarkAndCopy_UseTheDefaultRemarks()
         OpenEditor(m_AppData)
         CType(Fld("CheckBox_PolygonRemarks"), CheckBox).Checked = True
