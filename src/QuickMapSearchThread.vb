@@ -33,14 +33,26 @@ Public Class QuickMapSearchThread
     ''' <summary>
     ''' Every spelling of the street's base name is found (e.g. "N Main St" finds Main St and Main
     ''' Ave). Each record's name is id:fullname:fraddl:toaddl:fraddr:toaddr, the address ranges
-    ''' the caller matches the typed address against.
+    ''' the caller matches the typed address against. With a place given, only the road lines that
+    ''' cross the place's polygon are found.
     ''' </summary>
     Private Function PerformSearch() As Boolean
         Dim szResult As String
         Dim aryFields() As String
         Dim theAbbr As New Abbr(m_Param.m_szStreet)
         RaiseEvent StatusUpdate(String.Format("Searching For '{0}'", m_Param.m_szStreet))
-        szResult = m_Param.m_AppData.m_Lanletra.GetCommand("QMcmd;searchshapes;" & m_Param.m_szState & ";" & m_Param.m_szCounty & ";roads;fullname:fraddl:toaddl:fraddr:toaddr;fename='" & theAbbr.nme.Replace("'", "''") & "';True", True)
+        If m_Param.m_szPlace.Length = 0 Then
+            szResult = m_Param.m_AppData.m_Lanletra.GetCommand("QMcmd;searchshapes;" & m_Param.m_szState & ";" & m_Param.m_szCounty & ";roads;fullname:fraddl:toaddl:fraddr:toaddr;fename='" & theAbbr.nme.Replace("'", "''") & "';True", True)
+        Else
+            ' The place's record is its name and polygon, as intersectshapes takes it.
+            szResult = m_Param.m_AppData.m_Lanletra.GetCommand("QMBulk;searchshapes;" & m_Param.m_szState & ";" & m_Param.m_szCounty & ";Places;name;name='" & m_Param.m_szPlace.Replace("'", "''") & "';False", True)
+            aryFields = szResult.Split(";"c)
+            If aryFields(0) = "OK" AndAlso aryFields.Length > 1 Then
+                szResult = m_Param.m_AppData.m_Lanletra.GetCommand("QMBulk;intersectshapes;" & m_Param.m_szState & ";" & m_Param.m_szCounty & ";roads;fullname:fraddl:toaddl:fraddr:toaddr;fename='" & theAbbr.nme.Replace("'", "''") & "';" & aryFields(1) & ";0;True", True)
+            ElseIf aryFields(0) = "OK" Then
+                szResult = String.Format("Place '{0}' Not Found", m_Param.m_szPlace)
+            End If
+        End If
         aryFields = szResult.Split(";"c)
         If aryFields(0) <> "OK" Then
             m_Param.m_szLastError = szResult

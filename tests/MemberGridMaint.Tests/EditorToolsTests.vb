@@ -26,24 +26,22 @@ Public Class EditorToolsTests
     End Sub
 
     <Fact>
-    Public Sub StreetSearchThread_GivesTheServerErrorReply()
-        Dim P As New StreetSearchParam
-        P.m_AppData = New AppData
-        P.m_AppData.m_Lanletra = New Lanletra
-        P.m_szState = "FL"
-        P.m_szCounty = "ST. JOHNS"
-        P.m_szStreet = "Main"
+    Public Sub StreetSearch_InAPlaceListsOnlyItsRoadsAndReportsFailures()
+        OpenEditor(Login())
+        Fld("ComboSearch_Place").Text = "ST AUGUSTINE"
+        Fld("txtSearch_Street").Text = "SR 16"
+        Click("btnSearchStreet_Click")
+        Assert.Equal(1, CType(Fld("ListBoxStreetSearch"), ListBox).Items.Count)
+        ' I 95 runs west of the place.
+        Fld("txtSearch_Street").Text = "I 95"
+        m_M.Run(Nothing, Sub() Click("btnSearchStreet_Click"))
+        Fld("ComboSearch_Place").Text = "NOWHERE"
+        m_M.Run(Nothing, Sub() Click("btnSearchStreet_Click"))
+        Fld("ComboSearch_Place").Text = ""
         Environment.SetEnvironmentVariable("LANLETRA_DATABASE", IO.Path.Combine(m_szDatabase, "missing.db"))
-        Dim T As New QuickMapSearchThread
-        Dim Done As New Threading.ManualResetEvent(False)
-        AddHandler T.Stopped, Sub(b As Boolean)
-                                  P.m_bSuccess = b
-                                  Done.Set()
-                              End Sub
-        T.Start(P)
-        Assert.True(Done.WaitOne(30000))
-        Assert.False(P.m_bSuccess)
-        Assert.StartsWith("ERR;", P.m_szLastError)
+        m_M.Run(Nothing, Sub() Click("btnSearchStreet_Click"))
+        Assert.Equal(New String() {"Street Not Found", "Place 'NOWHERE' Not Found"}, m_M.Boxes.Take(2).ToArray())
+        Assert.StartsWith("ERR;", m_M.Boxes(2))
     End Sub
 
     <Fact>
