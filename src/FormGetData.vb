@@ -20,20 +20,19 @@ Public Class FormGetData
         m_Thread.Start()
     End Sub
 
-    ' Runs on the worker thread, so the form is reached through Invoke.
     Private Sub Run()
         Dim ds As DataSet
         Dim nIndex As Integer = 0
         For Each szSQL As String In m_PARAM.m_SQLDS_COMMANDS
             nIndex += 1
-            Me.Invoke(New MethodInvoker(Sub() labelStatus.Text = String.Format("Step {0} of {1}", nIndex, m_PARAM.m_SQLDS_COMMANDS.Count)))
+            Me.labelStatus.Text = String.Format("Step {0} of {1}", nIndex, m_PARAM.m_SQLDS_COMMANDS.Count)
             ds = m_PARAM.m_AppData.m_Lanletra.GetSqlDs(szSQL, False)
             If ds Is Nothing Then Exit For
             m_PARAM.m_SQLDS_COMMANDS_RESULTS.Add(ds)
         Next
         ' Every command gave a DataSet only if the loop ran to the end.
         m_bSuccess = (m_PARAM.m_SQLDS_COMMANDS_RESULTS.Count = m_PARAM.m_SQLDS_COMMANDS.Count)
-        Me.Invoke(New MethodInvoker(AddressOf Me.Close))
+        Me.Close()
     End Sub
 
 End Class

@@ -17,13 +17,12 @@ Public Class FormLoadData
         m_LoadDataThread.Start(m_Data)
     End Sub
 
-    ' The thread raises its events on its own thread, so they reach the form through Invoke.
     Private Sub OnLoad_StatusUpdate(ByVal szStatus As String) Handles m_LoadDataThread.StatusUpdate
-        Me.Invoke(New MethodInvoker(Sub() labelStatus.Text = szStatus))
+        Me.labelStatus.Text = szStatus
     End Sub
 
     Private Sub OnLoad_Stopped(ByVal bSuccess As Boolean) Handles m_LoadDataThread.Stopped
-        Me.Invoke(New MethodInvoker(AddressOf Me.Close))
+        Me.Close()
     End Sub
 
 End Class

@@ -18,26 +18,25 @@ Public Class QuickMapPostGrids
         m_PostGridsThread.Start(m_Data)
     End Sub
 
-    ' The thread raises its events on its own thread, so they reach the form through Invoke.
     Private Sub OnPost_GridsToPost(ByVal nCount As Integer) Handles m_PostGridsThread.GridsToPost
-        Me.Invoke(New MethodInvoker(Sub() labelCount.Text = String.Format("Grids To Post: {0}", nCount)))
+        Me.labelCount.Text = String.Format("Grids To Post: {0}", nCount)
     End Sub
 
     Private Sub OnPost_StatusUpdate(ByVal szStatus As String) Handles m_PostGridsThread.StatusUpdate
-        Me.Invoke(New MethodInvoker(Sub() labelStatus.Text = szStatus))
+        Me.labelStatus.Text = szStatus
     End Sub
 
     Private Sub OnPost_Posted(ByVal szPolyName As String) Handles m_PostGridsThread.Posted
-        Me.Invoke(New MethodInvoker(Sub() ListBoxResults.Items.Add(String.Format("Posted '{0}'", szPolyName))))
+        Me.ListBoxResults.Items.Add(String.Format("Posted '{0}'", szPolyName))
     End Sub
 
     Private Sub OnPost_PostingError(ByVal szPolyName As String, ByVal szReason As String) Handles m_PostGridsThread.PostingError
-        Me.Invoke(New MethodInvoker(Sub() ListBoxResults.Items.Add(String.Format("Error '{0}': {1}", szPolyName, szReason))))
+        Me.ListBoxResults.Items.Add(String.Format("Error '{0}': {1}", szPolyName, szReason))
     End Sub
 
     Private Sub OnPost_Stopped(ByVal bSuccess As Boolean) Handles m_PostGridsThread.Stopped
         m_bStopped = True
-        Me.Invoke(New MethodInvoker(Sub() btnAbort.Text = "Close"))
+        Me.btnAbort.Text = "Close"
     End Sub
 
     Private Sub btnAbort_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAbort.Click
