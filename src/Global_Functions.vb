@@ -38,8 +38,8 @@ Public Module Global_Functions
         Return DS IsNot Nothing AndAlso DS.Tables.Count > 0
     End Function
 
-    Public Function Proper(ByVal s As String) As String
-        Return CStr(m_Abbr.Proper(s))
+    Public Function Proper(ByVal szText As String) As String
+        Return CStr(m_Abbr.Proper(szText))
     End Function
 
     ''' <summary>

@@ -52,7 +52,11 @@ Public Class GridSelection
         Me.m_dtBirth = dtBirth
         Me.m_dtDeath = dtDeath
         ' Default remarks switched off (Nothing) give a selection without remarks.
-        Me.m_szRemarks = If(szRemarks, "")
+        If szRemarks Is Nothing Then
+            Me.m_szRemarks = ""
+        Else
+            Me.m_szRemarks = szRemarks
+        End If
     End Sub
 
     ''' <summary>
@@ -82,7 +86,11 @@ Public Class GridSelection
     Public Shared Function StatusAt(ByVal bNew As Boolean, ByVal dtBirth As Date, ByVal dtDeath As Date, ByVal dtRef As Date) As GridStatus
         Dim nStatus As Integer = 0
         If dtDeath > dtRef Then
-            nStatus = If(dtBirth > dtRef, GridStatus.Existing_BeforeBirth, GridStatus.Existing_Alive)
+            If dtBirth > dtRef Then
+                nStatus = GridStatus.Existing_BeforeBirth
+            Else
+                nStatus = GridStatus.Existing_Alive
+            End If
             If dtDeath.Year < 2050 Then nStatus += 1
         End If
         If bNew Then nStatus += GridStatus.New_Expired

@@ -6,8 +6,8 @@ Public Class MapGrid
     ' Grid name to MapPoly, as in FormLoadDataParams.m_CountyGrids
     Private m_CountyGrids As Hashtable
 
-    Public Sub New(ByVal CountyGrids As Hashtable)
-        Me.m_CountyGrids = CountyGrids
+    Public Sub New(ByVal htCountyGrids As Hashtable)
+        Me.m_CountyGrids = htCountyGrids
     End Sub
 
     ''' <summary>
