@@ -26,13 +26,6 @@ Public Class EditorTests
         Return CType(m_Editor.m_Data.m_MemberGrids(szName), GridSelection)
     End Function
 
-    Private Sub Render()
-        Dim Map As PictureBox = CType(Fld("Map"), PictureBox)
-        Using B As New Bitmap(Map.Width, Map.Height), G As Graphics = Graphics.FromImage(B)
-            Modal.Invoke(m_Editor, "Map_Render", G)
-        End Using
-    End Sub
-
     ' Posts through the editor's Post button: the changes list, then the posting box until it stops.
     Private Function Post() As Integer
         Dim nChanges As Integer
@@ -234,7 +227,6 @@ Public Class EditorTests
         Next
         CType(Fld("CheckBox_HidePolygons"), CheckBox).Checked = False
         Click("btnZoom3_Click")
-        Render()
         Dim bLegend As Boolean
         m_M.Run(Sub(F)
                     bLegend = TypeOf F Is QuickMapColorLegend
@@ -243,6 +235,7 @@ Public Class EditorTests
         Assert.True(bLegend)
         Click("btnModeBullseye_Click")
         MapClick(-81.45, 29.95)
+        Assert.Equal(1, CType(Fld("m_Bullseye"), Hashtable).Count)
         Click("btnClearElements_Click")
         Assert.Equal(0, CType(Fld("m_Bullseye"), Hashtable).Count)
     End Sub

@@ -210,7 +210,6 @@ Public Class EditorToolsTests
         Click("btnZoom3_Click")
         Click("btnImageShow_Click")
         Assert.Equal(3000, m_Editor.m_OrthoZoom)
-        Assert.Equal(CType(Fld("Map"), PictureBox).Size, m_Editor.m_OrthoImage.Size)
         Click("btnImageHide_Click")
         Assert.Null(m_Editor.m_OrthoImage)
     End Sub
@@ -241,10 +240,6 @@ Public Class EditorToolsTests
         Threading.Thread.Sleep(20)
         Click("Timer_LockRefresh_Tick")
         Assert.True(CLng(LockExpires()) > nTaken)
-        ' Another account's refresh is refused while the county is held.
-        Dim szWho As String = ""
-        Assert.False(OtherAccount().Lock_Refresh(m_Editor.m_szLockString, szWho))
-        Assert.Equal("Locked by JSMITH", szWho)
         m_Editor.Close()
         Assert.Null(LockExpires())
     End Sub

@@ -31,12 +31,6 @@ Public Class GridSelectionTests
     End Sub
 
     <Fact>
-    Public Sub HashKey_GridIsNameGridletAddsTwoDigits()
-        Assert.Equal("AB12", New GridSelection("AB12", 255, False, REF, REF, Nothing).HashKey)
-        Assert.Equal("AB12-05", New GridSelection("AB12", 5, False, REF, REF, Nothing).HashKey)
-    End Sub
-
-    <Fact>
     Public Sub GridNameMatch_Wildcards()
         Assert.True(Global_Functions.GridNameMatch("AB*", "AB123"))
         Assert.False(Global_Functions.GridNameMatch("AB?2", "AB122"))

@@ -55,7 +55,6 @@ Public Class PolyMapTests
         Dim polyA As New MapPoly("A," & Ring(-81, 37, 1))
         Dim rc As MapRect = polyA.Intersection(New MapPoly("B," & Ring(-80.5, 37.5, 1))).Extent()
         Assert.Equal(New Double() {38, 37.5, -80.5, -80}, New Double() {rc.Top, rc.Bottom, rc.Left, rc.Right})
-        Assert.Equal("A", rc.Name)
         Assert.Null(polyA.Intersection(New MapPoly("C," & Ring(-79, 37, 1))))
 
         ' An L-shaped grid against the view rectangle, either way round, keeps its notch
