@@ -7,6 +7,7 @@ Public Class EditorTests
     Inherits SampleTest
 
     Private m_AppData As AppData = Login()
+    Private m_szPosted() As String
 
     ' A left click on the map at the given longitude/latitude in the current mode.
     Private Sub MapClick(ByVal dLon As Double, ByVal dLat As Double)
@@ -27,6 +28,7 @@ Public Class EditorTests
     End Function
 
     ' Posts through the editor's Post button: the changes list, then the posting box until it stops.
+    ' Gives the number of changes listed and leaves the posting box's lines in m_szPosted.
     Private Function Post() As Integer
         Dim nChanges As Integer
         m_M.Run(Sub(F)
@@ -35,6 +37,7 @@ Public Class EditorTests
                         Modal.Ctl(Of Button)(F, "btnOK").PerformClick()
                     Else
                         Modal.ClosePosting(F)
+                        m_szPosted = Modal.Ctl(Of ListBox)(F, "ListBoxResults").Items.Cast(Of String).ToArray()
                     End If
                 End Sub, Sub() Click("btnSaveChanges_Click"))
         Return nChanges
@@ -201,14 +204,22 @@ Public Class EditorTests
         MapClick(-81.3, 29.8)
         Click("btnModeDelete_Click")
         MapClick(-81.5, 29.8)
-        Assert.Equal(2, Post())
+        ' A new remark, and a grid the server does not have, which it refuses.
+        Dim dtDeath As New Date(2031, 5, 1, 12, 0, 0)
+        Grid("SJ1A").Update(Grid("SJ1A").m_dtBirth, dtDeath, dtDeath, "Line moved")
+        m_Editor.m_Data.m_MemberGrids.Add("NO GRID", New GridSelection("NO GRID", 255, True, Now, dtDeath, ""))
+        Assert.Equal(4, Post())
+        Assert.Contains("Error 'NO GRID': Grid NO GRID not found", m_szPosted)
         Dim P As FormLoadDataParams = LoadCounty(m_AppData)
         Assert.True(CType(P.m_MemberGrids("SJ2A"), GridSelection).m_dtDeath <= Now)
-        Assert.NotNull(P.m_MemberGrids("SJ2B"))
-        Assert.False(CType(Fld("btnRevertChanges"), Button).Enabled)
-        ' Revert goes back to the posted state.
+        Assert.Equal("", CType(P.m_MemberGrids("SJ2B"), GridSelection).m_szRemarks)
+        Assert.Equal("Line moved", CType(P.m_MemberGrids("SJ1A"), GridSelection).m_szRemarks)
+        Assert.Equal(dtDeath, CType(P.m_MemberGrids("SJ1A"), GridSelection).m_dtDeath)
+        ' The refused grid is still to be posted; Revert drops it and goes back to the posted state.
+        Assert.True(CType(Fld("btnRevertChanges"), Button).Enabled)
         MapClick(-81.3, 29.8)
         m_M.Run(Nothing, Sub() Click("btnRevertChanges_Click"))
+        Assert.Null(Grid("NO GRID"))
         Assert.False(Grid("SJ2B").m_bModified)
         Assert.True(Grid("SJ2B").m_dtDeath > Now)
     End Sub

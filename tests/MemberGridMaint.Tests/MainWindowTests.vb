@@ -37,6 +37,7 @@ Public Class MainWindowTests
         Assert.Equal("1 County with Grid Selections", Modal.Ctl(Of Label)(m_F, "LabelCountiesWithSelections").Text)
         T.Text = "A"
         Application.DoEvents()
+        Assert.Equal("1", County("ST. JOHNS").SubItems(2).Text)
         Assert.Equal("3", County("ST. JOHNS").SubItems(3).Text)
         Assert.Equal("2 Counties with Grid Selections", Modal.Ctl(Of Label)(m_F, "LabelCountiesWithSelections").Text)
     End Sub

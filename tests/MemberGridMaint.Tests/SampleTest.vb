@@ -55,13 +55,24 @@ Public MustInherit Class SampleTest
         P.m_szCO = szCO
         P.m_szMemberCode = "ACME"
         P.m_nMemberID = 1
-        Dim T As New FormLoadDataThread
+        Assert.True(RunWorker(New FormLoadDataThread, P), P.m_szError)
+        Return P
+    End Function
+
+    ' Starts a worker (FormLoadDataThread, FormInitThread) on its parameters as its form does and
+    ' waits for its Stopped event; gives the success it reports.
+    Protected Shared Function RunWorker(ByVal T As Object, ByVal P As Object) As Boolean
         Dim Done As New Threading.ManualResetEvent(False)
-        AddHandler T.Stopped, Sub(b As Boolean) Done.Set()
+        Dim bSuccess As Boolean
+        Dim OnStopped As Action(Of Boolean) = Sub(b As Boolean)
+                                                  bSuccess = b
+                                                  Done.Set()
+                                              End Sub
+        Dim E As EventInfo = T.GetType().GetEvent("Stopped")
+        E.AddEventHandler(T, [Delegate].CreateDelegate(E.EventHandlerType, OnStopped.Target, OnStopped.Method))
         T.Start(P)
         Assert.True(Done.WaitOne(60000))
-        Assert.True(P.m_bSuccess, P.m_szError)
-        Return P
+        Return bSuccess
     End Function
 
     ' The editor on ACME's county as Form1 opens it (an edit session takes the county lock first),
