@@ -57,17 +57,15 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub FormGetData_StopsAtAFailingCommand()
-        Dim P As New FormGetDataThreadParam
-        P.m_AppData = Login()
-        P.m_SQLDS_COMMANDS.AddRange(New String() {"SELECT [code] FROM [Members]", "SELECT [x] FROM [NoTable]", "SELECT [st] FROM [States]"})
-        Dim F As New FormGetData
-        F.m_PARAM = P
-        F.ShowDialog()
-        Assert.False(F.m_bSuccess)
-        Assert.Equal(3, CType(P.m_SQLDS_COMMANDS_RESULTS(0), DataSet).Tables(0).Rows.Count)
-        Assert.Equal(1, P.m_SQLDS_COMMANDS_RESULTS.Count)
-        F.Dispose()
+    Public Sub GetGridCounts_LeavesTheCountsUnknownWhenTheServerFails()
+        Environment.SetEnvironmentVariable("LANLETRA_INI", "server-uncc.ini")
+        m_F = m_M.Start("ACME", Nothing)
+        ' The counts' query joins Polygons, which the server has lost since the start.
+        m_F.m_AppData.m_Lanletra.GetSqlDs("DROP TABLE [Polygons]", False)
+        m_M.Run(Nothing, Sub() Modal.Click(m_F, "btnGetGridCounts_Click"))
+        Assert.Equal("Failed to get grid statistics.", m_M.Boxes(1))
+        Assert.Equal("<Unknown>", County("ST. JOHNS").SubItems(3).Text)
+        Assert.True(Modal.Ctl(Of Button)(m_F, "btnGetGridCounts").Visible)
     End Sub
 
     <Fact>
