@@ -136,14 +136,12 @@ Public Class EditorToolsTests
         Assert.Equal("SJ1A SJ2A", ReportGrids())
     End Sub
 
-    <Fact>
-    Public Sub GridListReport_PrintsToThePdfPrinter()
-        OpenEditor(Login())
-        ReportStyle(GridSelection.GridSortOrder.ByEffectiveDate, True)
+    ' Prints a print document to the default printer and gives the text of the PDF it makes.
+    Private Function PrintedText(ByVal szDocument As String) As String
         ' CUPS-PDF writes each job as a new file in ~/PDF.
         Dim szFolder As String = IO.Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
         Dim Before() As String = IO.Directory.GetFiles(szFolder)
-        CType(Fld("PrintDocument_GridListReport"), Drawing.Printing.PrintDocument).Print()
+        CType(Fld(szDocument), Drawing.Printing.PrintDocument).Print()
         Dim szPdf As String = Nothing
         For I As Integer = 1 To 60
             szPdf = IO.Directory.GetFiles(szFolder, "*.pdf").Except(Before).FirstOrDefault()
@@ -156,6 +154,14 @@ Public Class EditorToolsTests
         Dim szText As String = P.StandardOutput.ReadToEnd()
         P.WaitForExit()
         IO.File.Delete(szPdf)
+        Return szText
+    End Function
+
+    <Fact>
+    Public Sub GridListReport_PrintsToThePdfPrinter()
+        OpenEditor(Login())
+        ReportStyle(GridSelection.GridSortOrder.ByEffectiveDate, True)
+        Dim szText As String = PrintedText("PrintDocument_GridListReport")
         Assert.Contains("Grid Maintenance Report", szText)
         Assert.Contains("Member: ACME", szText)
         Assert.True(szText.IndexOf("SJ1B") < szText.IndexOf("SJ1A") And szText.IndexOf("SJ1A") < szText.IndexOf("SJ2A"), szText)
@@ -171,11 +177,13 @@ Public Class EditorToolsTests
     End Function
 
     <Fact>
-    Public Sub GridChangesReportAndMapImage_Preview()
+    Public Sub GridChangesReportAndMapImage_PrintTheChangeAndAPreviewPage()
         OpenEditor(Login())
         Dim G As GridSelection = m_Editor.m_Data.m_MemberGrids("SJ1A")
         G.Update(New Date(2030, 5, 1), New Date(2031, 5, 1), New Date(2031, 5, 1), "Line moved")
-        Assert.Equal(1, PreviewPages("PrintDocument_GridChangesReport"))
+        Dim szText As String = PrintedText("PrintDocument_GridChangesReport")
+        ' The changed grid with its new remark, and the old remark struck out below it.
+        Assert.True(szText.IndexOf("SJ1A") < szText.IndexOf("Line moved") And szText.IndexOf("Line moved") < szText.IndexOf("Main gas line"), szText)
         Assert.Equal(1, PreviewPages("PrintDocument_PrintImage"))
     End Sub
 
