@@ -7,6 +7,7 @@ Public Class EditorTests
     Inherits SampleTest
 
     Private m_AppData As AppData = Login()
+    Private m_szPosted() As String
 
     ' A left click on the map at the given longitude/latitude in the current mode.
     Private Sub MapClick(ByVal dLon As Double, ByVal dLat As Double)
@@ -26,14 +27,8 @@ Public Class EditorTests
         Return CType(m_Editor.m_Data.m_MemberGrids(szName), GridSelection)
     End Function
 
-    Private Sub Render()
-        Dim Map As PictureBox = CType(Fld("Map"), PictureBox)
-        Using B As New Bitmap(Map.Width, Map.Height), G As Graphics = Graphics.FromImage(B)
-            Modal.Invoke(m_Editor, "Map_Render", G)
-        End Using
-    End Sub
-
     ' Posts through the editor's Post button: the changes list, then the posting box until it stops.
+    ' Gives the number of changes listed and leaves the posting box's lines in m_szPosted.
     Private Function Post() As Integer
         Dim nChanges As Integer
         m_M.Run(Sub(F)
@@ -42,6 +37,7 @@ Public Class EditorTests
                         Modal.Ctl(Of Button)(F, "btnOK").PerformClick()
                     Else
                         Modal.ClosePosting(F)
+                        m_szPosted = Modal.Ctl(Of ListBox)(F, "ListBoxResults").Items.Cast(Of String).ToArray()
                     End If
                 End Sub, Sub() Click("btnSaveChanges_Click"))
         Return nChanges
@@ -226,14 +222,22 @@ Public Class EditorTests
         MapClick(-81.3, 29.8)
         Click("btnModeDelete_Click")
         MapClick(-81.5, 29.8)
-        Assert.Equal(2, Post())
+        ' A new remark, and a grid the server does not have, which it refuses.
+        Dim dtDeath As New Date(2031, 5, 1, 12, 0, 0)
+        Grid("SJ1A").Update(Grid("SJ1A").m_dtBirth, dtDeath, dtDeath, "Line moved")
+        m_Editor.m_Data.m_MemberGrids.Add("NO GRID", New GridSelection("NO GRID", 255, True, Now, dtDeath, ""))
+        Assert.Equal(4, Post())
+        Assert.Contains("Error 'NO GRID': Grid NO GRID not found", m_szPosted)
         Dim P As FormLoadDataParams = LoadCounty(m_AppData)
         Assert.True(CType(P.m_MemberGrids("SJ2A"), GridSelection).m_dtDeath <= Now)
-        Assert.NotNull(P.m_MemberGrids("SJ2B"))
-        Assert.False(CType(Fld("btnRevertChanges"), Button).Enabled)
-        ' Revert goes back to the posted state.
+        Assert.Equal("", CType(P.m_MemberGrids("SJ2B"), GridSelection).m_szRemarks)
+        Assert.Equal("Line moved", CType(P.m_MemberGrids("SJ1A"), GridSelection).m_szRemarks)
+        Assert.Equal(dtDeath, CType(P.m_MemberGrids("SJ1A"), GridSelection).m_dtDeath)
+        ' The refused grid is still to be posted; Revert drops it and goes back to the posted state.
+        Assert.True(CType(Fld("btnRevertChanges"), Button).Enabled)
         MapClick(-81.3, 29.8)
         m_M.Run(Nothing, Sub() Click("btnRevertChanges_Click"))
+        Assert.Null(Grid("NO GRID"))
         Assert.False(Grid("SJ2B").m_bModified)
         Assert.True(Grid("SJ2B").m_dtDeath > Now)
     End Sub
@@ -252,7 +256,6 @@ Public Class EditorTests
         Next
         CType(Fld("CheckBox_HidePolygons"), CheckBox).Checked = False
         Click("btnZoom3_Click")
-        Render()
         Dim bLegend As Boolean
         m_M.Run(Sub(F)
                     bLegend = TypeOf F Is QuickMapColorLegend
@@ -261,6 +264,7 @@ Public Class EditorTests
         Assert.True(bLegend)
         Click("btnModeBullseye_Click")
         MapClick(-81.45, 29.95)
+        Assert.Equal(1, CType(Fld("m_Bullseye"), Hashtable).Count)
         Click("btnClearElements_Click")
         Assert.Equal(0, CType(Fld("m_Bullseye"), Hashtable).Count)
     End Sub
