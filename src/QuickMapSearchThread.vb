@@ -40,15 +40,17 @@ Public Class QuickMapSearchThread
         Dim szResult As String
         Dim aryFields() As String
         Dim theAbbr As New Abbr(m_Param.m_szStreet)
+        ' The roads layer, the attributes and the base name filter, the same with or without a place.
+        Dim szRoads As String = ";roads;fullname:fraddl:toaddl:fraddr:toaddr;fename='" & theAbbr.nme.Replace("'", "''") & "';"
         RaiseEvent StatusUpdate(String.Format("Searching For '{0}'", m_Param.m_szStreet))
         If m_Param.m_szPlace.Length = 0 Then
-            szResult = m_Param.m_AppData.m_Lanletra.GetCommand("QMcmd;searchshapes;" & m_Param.m_szState & ";" & m_Param.m_szCounty & ";roads;fullname:fraddl:toaddl:fraddr:toaddr;fename='" & theAbbr.nme.Replace("'", "''") & "';True", True)
+            szResult = m_Param.m_AppData.m_Lanletra.GetCommand("QMcmd;searchshapes;" & m_Param.m_szState & ";" & m_Param.m_szCounty & szRoads & "True", True)
         Else
             ' The place's record is its name and polygon, as intersectshapes takes it.
             szResult = m_Param.m_AppData.m_Lanletra.GetCommand("QMBulk;searchshapes;" & m_Param.m_szState & ";" & m_Param.m_szCounty & ";Places;name;name='" & m_Param.m_szPlace.Replace("'", "''") & "';False", True)
             aryFields = szResult.Split(";"c)
             If aryFields(0) = "OK" AndAlso aryFields.Length > 1 Then
-                szResult = m_Param.m_AppData.m_Lanletra.GetCommand("QMBulk;intersectshapes;" & m_Param.m_szState & ";" & m_Param.m_szCounty & ";roads;fullname:fraddl:toaddl:fraddr:toaddr;fename='" & theAbbr.nme.Replace("'", "''") & "';" & aryFields(1) & ";0;True", True)
+                szResult = m_Param.m_AppData.m_Lanletra.GetCommand("QMBulk;intersectshapes;" & m_Param.m_szState & ";" & m_Param.m_szCounty & szRoads & aryFields(1) & ";0;True", True)
             ElseIf aryFields(0) = "OK" Then
                 szResult = String.Format("Place '{0}' Not Found", m_Param.m_szPlace)
             End If
