@@ -193,13 +193,14 @@ Public Class EditorToolsTests
         Click("btnZoom3_Click")
         C.Checked = True
         Assert.NotNull(Fld("m_OrthoStreetsNewStreetsLayer"))
-        Dim Base As Color = CType(CType(Fld("Map"), PictureBox).Image, Bitmap).GetPixel(0, 0)
+        Dim Map As PictureBox = Fld("Map")
+        Dim Base As Color = CType(Map.Image, Bitmap).GetPixel(0, 0)
         Assert.Equal(255, Base.A)
         Click("btnFade_Click")
-        Assert.Equal(127, CType(CType(Fld("Map"), PictureBox).Image, Bitmap).GetPixel(0, 0).A)
+        Assert.Equal(127, CType(Map.Image, Bitmap).GetPixel(0, 0).A)
         Click("btnFade_Click")
         ' Mono keeps the pixels premultiplied, so the half-alpha round trip may lose one level.
-        Dim Restored As Color = CType(CType(Fld("Map"), PictureBox).Image, Bitmap).GetPixel(0, 0)
+        Dim Restored As Color = CType(Map.Image, Bitmap).GetPixel(0, 0)
         Assert.Equal(255, Restored.A)
         Assert.InRange(Math.Abs(CInt(Restored.R) - Base.R) + Math.Abs(CInt(Restored.G) - Base.G) + Math.Abs(CInt(Restored.B) - Base.B), 0, 3)
     End Sub
