@@ -599,6 +599,7 @@ Public Class Form1
                 End If
                 Exit Sub
             End If
+            If (Me.m_AppData.IsMigrationCounty(szSTCO)) Then Me.m_AppData.SwitchToMainServer()
             F.Dispose()
             Exit Sub
         End If
@@ -623,6 +624,7 @@ Public Class Form1
                     '== Disassociate and delete lock.
                     Me.m_AppData.m_Lanletra.Lock_Delete(szLock, szLockReturn)
                     M = Nothing
+                    If (Me.m_AppData.IsMigrationCounty(szSTCO)) Then Me.m_AppData.SwitchToMainServer()
                     Me.Cursor = Cursors.Default
                     Me.BringToFront()
                     Me.Focus()
@@ -1016,9 +1018,10 @@ Public Class Form1
         Catch ex As Exception
             MsgBox(String.Format("Failed to get grid statistics:{0}{0}{1}", vbNewLine, ex.Message), vbOKOnly + vbInformation)
             Exit Sub
+        Finally
+            Me.Cursor = Cursors.Default
         End Try
 
-        Me.Cursor = Cursors.Default
         Me.UpdateUI()
     End Sub
 

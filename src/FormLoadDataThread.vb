@@ -109,8 +109,7 @@ lblGetCountyParameters:
             ' The MsgBox blocks this worker thread until the user answers; Retry re-sends the same
             ' command with no limit on attempts.
             If MsgBox(szResult, MsgBoxStyle.RetryCancel) = MsgBoxResult.Cancel Then
-                ' Cancel on the county outline is the only server failure that makes the load
-                ' return False.
+                ' Cancel on the county outline or the county grids makes the load return False.
                 Return False
             Else
                 GoTo lblGetCountyParameters
@@ -162,9 +161,8 @@ lblGetGrids:
         aryFields = szResult.Split(";"c)
         If aryFields(0) <> "OK" Then
             If MsgBox(szResult, MsgBoxStyle.RetryCancel) = MsgBoxResult.Cancel Then
-                ' Cancel here returns True, so Stopped reports success although the county grids
-                ' were not built from this reply.
-                Return True
+                ' Cancel here returns False too: without the county grids no member grid would load.
+                Return False
             Else
                 GoTo lblGetGrids
             End If
@@ -354,9 +352,10 @@ lblNextDr:
                 polySel.m_nLongMin = CDbl(dr("long_min"))
                 polySel.m_nLatMax = CDbl(dr("lat_max"))
                 polySel.m_nLongMax = CDbl(dr("long_max"))
-                ' CStr and CDate throw on a null remark, birth or death, and that fails the whole
-                ' load.
-                polySel.m_szRemark = CStr(dr("remark"))
+                ' A null remark becomes an empty one, as in the grid loop. CDate throws on a null
+                ' birth or death, and that fails the whole load.
+                polySel.m_szRemark = ""
+                If Not IsDBNull(dr("remark")) Then polySel.m_szRemark = CStr(dr("remark"))
                 polySel.m_dtBirth = CDate(dr("birth"))
                 polySel.m_dtDeath = CDate(dr("death"))
 

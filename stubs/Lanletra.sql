@@ -13,7 +13,7 @@ CREATE TABLE [Polygons] ([polygon] INTEGER PRIMARY KEY, [name] TEXT COLLATE NOCA
 CREATE TABLE [Polygon_Members] ([polygon] INTEGER, [member_id] INTEGER, [gridlet] INTEGER DEFAULT 255, [birth] DATETIME, [death] DATETIME,
     PRIMARY KEY ([polygon], [member_id], [gridlet]));
 CREATE TABLE [Member_Polygon_Remarks] ([polygon] INTEGER, [member_id] INTEGER, [remark] TEXT, PRIMARY KEY ([polygon], [member_id]));
-CREATE TABLE [Shapes] ([polygon_id] INTEGER PRIMARY KEY, [member_id] INTEGER, [st] TEXT, [co] TEXT, [name] TEXT, [remark] TEXT NOT NULL DEFAULT '',
+CREATE TABLE [Shapes] ([polygon_id] INTEGER PRIMARY KEY, [member_id] INTEGER, [st] TEXT, [co] TEXT, [name] TEXT, [remark] TEXT DEFAULT '',
     [birth] DATETIME, [death] DATETIME NOT NULL, [lat_min] FLOAT, [long_min] FLOAT, [lat_max] FLOAT, [long_max] FLOAT, [sequence_count] INTEGER);
 CREATE TABLE [Shape_Vertices] ([polygon_id] INTEGER, [sequence] INTEGER, [lat1] FLOAT, [long1] FLOAT, [lat2] FLOAT, [long2] FLOAT, [lat3] FLOAT, [long3] FLOAT,
     [lat4] FLOAT, [long4] FLOAT, [lat5] FLOAT, [long5] FLOAT, [lat6] FLOAT, [long6] FLOAT, [lat7] FLOAT, [long7] FLOAT, [lat8] FLOAT, [long8] FLOAT, [lat9] FLOAT, [long9] FLOAT);

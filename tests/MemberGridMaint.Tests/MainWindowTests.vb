@@ -64,6 +64,7 @@ Public Class MainWindowTests
         m_F.m_AppData.m_Lanletra.GetSqlDs("DROP TABLE [Polygons]", False)
         m_M.Run(Nothing, Sub() Modal.Click(m_F, "btnGetGridCounts_Click"))
         Assert.Equal("Failed to get grid statistics.", m_M.Boxes(1))
+        Assert.Equal(Cursors.Default, m_F.Cursor)
         Assert.Equal("<Unknown>", County("ST. JOHNS").SubItems(3).Text)
         Assert.True(Modal.Ctl(Of Button)(m_F, "btnGetGridCounts").Visible)
     End Sub
@@ -71,6 +72,8 @@ Public Class MainWindowTests
     <Fact>
     Public Sub View_OpensTheEditorReadOnlyWithTheMainWindowHidden()
         m_F = m_M.Start("BELL", "ST. JOHNS")
+        ' BELL's polygon has no remark.
+        m_F.m_AppData.m_Lanletra.GetSqlDs("UPDATE [Shapes] SET [member_id] = 2, [remark] = NULL WHERE [polygon_id] = 101", False)
         Dim szTitle As String = Nothing
         Dim bMainVisible As Boolean = True
         m_M.Run(Sub(Q)
@@ -81,12 +84,26 @@ Public Class MainWindowTests
         Assert.Equal("BELL in ST. JOHNS [12109] - READ-ONLY - Grid Selection Editor", szTitle)
         Assert.False(bMainVisible)
         Assert.True(m_F.Visible)
+        ' The county's grids the server cannot give, and the user cancels: no editor opens.
+        m_F.m_AppData.m_Lanletra.GetSqlDs("UPDATE [Layers] SET [shape] = NULL WHERE [layer] = 'Grids'", False)
+        m_M.Answer = DialogResult.Cancel
+        szTitle = Nothing
+        m_M.Run(Sub(Q)
+                    If TypeOf Q Is QuickMapGridEdit Then szTitle = Q.Text : Q.Close()
+                End Sub, Sub() Modal.Click(m_F, "btnView_Click"))
+        Assert.Null(szTitle)
+        Assert.StartsWith("ERR;", m_M.Boxes(0))
     End Sub
 
     <Fact>
     Public Sub Edit_MigrationCountyWarnsOfDuplicatesAndHoldsTheLockWhileEditing()
         Environment.SetEnvironmentVariable("LANLETRA_INI", "server-migration.ini")
         m_F = m_M.Start("ACME", "CLAY")
+        ' Declining the warning ends the edit on the main server, as does a load that fails below.
+        m_M.Run(Sub(F)
+                    If TypeOf F Is FormWarningDuplicateGrids Then F.DialogResult = DialogResult.No
+                End Sub, Sub() Modal.Click(m_F, "btnEdit_Click"))
+        Assert.Equal("localhost", m_F.m_AppData.ServerHostname)
         Dim Dups As New List(Of String)
         Dim Data As FormLoadDataParams = Nothing
         Dim bOtherLocked As Boolean = True
@@ -107,6 +124,10 @@ Public Class MainWindowTests
         Assert.Equal(New String() {"CL1A"}, Data.m_MemberGrids.Keys.Cast(Of String).ToArray())
         Assert.False(bOtherLocked)
         Assert.True(OtherAccount().Lock_Add(szLock, ""))
+        m_F.m_AppData.m_Lanletra.GetSqlDs("DROP TABLE [Polygon_Members]", False)
+        m_M.Run(Nothing, Sub() Modal.Click(m_F, "btnView_Click"))
+        Assert.Equal("Error Loading Member Grid Selections [1]", m_M.Boxes.Last())
+        Assert.Equal("localhost", m_F.m_AppData.ServerHostname)
     End Sub
 
     <Fact>

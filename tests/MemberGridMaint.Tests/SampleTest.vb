@@ -102,11 +102,12 @@ End Class
 
 ''' <summary>
 ''' Answers the modal boxes a test's action opens, so that none blocks: a timer hands each new
-''' modal form once to Handler; message boxes get OK and their texts are kept in Boxes. An
+''' modal form once to Handler; message boxes get Answer and their texts are kept in Boxes. An
 ''' exception in Handler closes its form and is thrown again when the action returns.
 ''' </summary>
 Public Class Modal
     Public Boxes As New List(Of String)
+    Public Answer As DialogResult = DialogResult.OK
 
     Public Sub Run(ByVal Handler As Action(Of Form), ByVal Action As Action)
         Dim Seen As New List(Of Form)
@@ -119,7 +120,7 @@ Public Class Modal
                                        Seen.Add(F)
                                        If F.GetType().Name = "MessageBoxForm" Then
                                            Boxes.Add(CStr(F.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(F)))
-                                           F.DialogResult = DialogResult.OK
+                                           F.DialogResult = Answer
                                        ElseIf Handler IsNot Nothing Then
                                            F.BeginInvoke(New MethodInvoker(Sub()
                                                                                Try
