@@ -325,9 +325,7 @@ Public Class AppData
         ' search for default.
         For nServerIdx = 0 To Me.m_DefaultServers.Count - 1
             If (CStr(Me.m_DefaultServers(nServerIdx)) = szHostname) Then
-                If (nServerIdx > 0) Then
-                    Me.m_DefaultServers.RemoveAt(nServerIdx)
-                End If
+                Me.m_DefaultServers.RemoveAt(nServerIdx)
 
                 Exit For
             End If
