@@ -17,8 +17,9 @@ Public Class Crypto
 
       While res.Length < sz
          rng.GetBytes(buf)
-         res = res & szSet.Substring(CInt(BitConverter.ToUInt32(buf, 0) Mod CUInt(szSet.Length - 1)), 1)
+         res = res & szSet.Substring(CInt(BitConverter.ToUInt32(buf, 0) Mod CUInt(szSet.Length)), 1)
       End While
+      rng.Dispose()
 
       Password = res
 
