@@ -29,8 +29,8 @@ Public Class clsGetProxy
 	Private Structure WINHTTP_PROXY_INFO
 		<MarshalAs(UnmanagedType.U4)> _
 		Private dwAccessType As Integer
-		Public lpszProxy As String
-		Private lpszProxyBypass As String
+		Public lpszProxy As IntPtr
+		Public lpszProxyBypass As IntPtr
 	End Structure
 
 	<DllImport("winhttp.dll", EntryPoint:="WinHttpGetProxyForUrl", CharSet:=CharSet.Unicode, SetLastError:=True)> _
@@ -43,6 +43,11 @@ Public Class clsGetProxy
 
 	<DllImport("winhttp.dll", EntryPoint:="WinHttpCloseHandle", CharSet:=CharSet.Unicode, SetLastError:=True)> _
 	Private Shared Function WinHttpCloseHandle(ByVal hInternet As IntPtr) As Boolean
+	End Function
+
+	' WinHttpGetProxyForUrl allocates the proxy strings with GlobalAlloc; the caller frees them.
+	<DllImport("kernel32.dll", EntryPoint:="GlobalFree", SetLastError:=True)> _
+	Private Shared Function GlobalFree(ByVal hMem As IntPtr) As IntPtr
 	End Function
 
 	Public Function GetDynamicProxy(ByVal url As String, Optional ByVal SetGlobalProxy As Boolean = False) As String
@@ -104,7 +109,7 @@ Public Class clsGetProxy
 			End With
 			Try
 				Dim res As String = DoGetDefaultProxy(url, options)
-				Proxy = Proxy & IIf(Proxy.Length > 0, ";", "") & res
+				If res.Length > 0 Then Proxy = Proxy & IIf(Proxy.Length > 0, ";", "") & res
 				ResultConfigurationScript = res
 			Catch ex As Exception
 				LastError = "Error while retrieving User Configuration Script settings: " & ex.Message
@@ -140,12 +145,19 @@ Public Class clsGetProxy
 			0)
 		Dim proxyInfo As New WINHTTP_PROXY_INFO
 		Dim proxy As String = ""
+		Dim nError As Integer = 0
 		If WinHttpGetProxyForUrl(hSession, url, autoProxyOptions, proxyInfo) Then
-			If Not IsNothing(proxyInfo.lpszProxy) Then
-				proxy = proxyInfo.lpszProxy
+			If proxyInfo.lpszProxy <> IntPtr.Zero Then
+				proxy = Marshal.PtrToStringUni(proxyInfo.lpszProxy)
+				GlobalFree(proxyInfo.lpszProxy)
 			End If
+			If proxyInfo.lpszProxyBypass <> IntPtr.Zero Then GlobalFree(proxyInfo.lpszProxyBypass)
+		Else
+			nError = Marshal.GetLastWin32Error()
 		End If
 		WinHttpCloseHandle(hSession)
+		' A failed lookup reaches the caller's Catch, which sets LastError.
+		If nError <> 0 Then Throw New System.ComponentModel.Win32Exception(nError)
 		Return proxy
 	End Function
 
