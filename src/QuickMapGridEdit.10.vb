@@ -199,6 +199,7 @@ Partial Public Class QuickMapGridEdit
         Dim searching As New QuickMapSearchStreets
         searching.m_Param = m_StreetSearchParam
         searching.ShowDialog(Me)
+        searching.Dispose()
 
         ListBoxStreetSearch.Items.Clear()
 
@@ -297,6 +298,7 @@ Partial Public Class QuickMapGridEdit
         Dim searching As New QuickMapSearchStreets
         searching.m_Param = m_StreetSearchParam
         searching.ShowDialog(Me)
+        searching.Dispose()
 
         ListBoxStreetSearch.Items.Clear()
 
@@ -469,9 +471,9 @@ Partial Public Class QuickMapGridEdit
                 ' the product of the two result counts.
                 Dim pts As PolyMap.MapPoints = mlStreets.IntersectsAt(mlCross)
                 If Not pts.Points Is Nothing Then
-                    mlStreets.Pen = New Pen(Color.MediumSeaGreen, 3)
+                    If mlStreets.Pen Is Nothing Then mlStreets.Pen = New Pen(Color.MediumSeaGreen, 3)
                     m_AllOfStreet.Add(mlStreets)
-                    mlCross.Pen = New Pen(Color.Green, 3)
+                    If mlCross.Pen Is Nothing Then mlCross.Pen = New Pen(Color.Green, 3)
                     m_AllOfCross.Add(mlCross)
                     ' you can have TWO intersections on the same two streets
                     For Each pt As PolyMap.MapPoint In pts.Points

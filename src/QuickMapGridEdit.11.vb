@@ -178,6 +178,7 @@ Partial Public Class QuickMapGridEdit
         PG.m_Data = m_Data
 
         PG.ShowDialog(Me)
+        PG.Dispose()
 
         Dim GS, TEMP As GridSelection
         ' The posted state becomes the new undo baseline. Each grid whose m_bModified is False is
@@ -249,6 +250,7 @@ Partial Public Class QuickMapGridEdit
         Loop
 
         Dim result As Windows.Forms.DialogResult = V.ShowDialog(Me)
+        V.Dispose()
 
     End Sub
 
@@ -398,6 +400,7 @@ Partial Public Class QuickMapGridEdit
         V.m_Color_Expired_Grid = Me.m_Pen_Expired_Grid.Color
 
         Dim result As Windows.Forms.DialogResult = V.ShowDialog(Me)
+        V.Dispose()
 
     End Sub
 
@@ -446,6 +449,7 @@ Partial Public Class QuickMapGridEdit
         PPD.Document = PrintDocument_PrintImage
         PPD.WindowState = FormWindowState.Maximized
         PPD.ShowDialog(Me)
+        PPD.Dispose()
 
     End Sub
 
@@ -569,6 +573,7 @@ Partial Public Class QuickMapGridEdit
         PPD.Height = workingRectangle.Height - (Y0 * 2)
         PPD.StartPosition = FormStartPosition.CenterParent
         PPD.ShowDialog(Me)
+        PPD.Dispose()
 
     End Sub
 

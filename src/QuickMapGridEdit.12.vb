@@ -280,6 +280,7 @@ Partial Public Class QuickMapGridEdit
         End If
         ' A new brush is made on every page, so it is disposed before returning.
         print_brush.Dispose()
+        string_format.Dispose()
 
         ' Determine whether we're done 
         If m_nGridListReport_IDX >= m_PrintData.Count Then
@@ -401,6 +402,7 @@ Partial Public Class QuickMapGridEdit
         preview.Height = rectScreen.Height - (nBorderHeight * 2)
         preview.StartPosition = FormStartPosition.CenterParent
         preview.ShowDialog(Me)
+        preview.Dispose()
 
     End Sub
 
@@ -447,7 +449,7 @@ Partial Public Class QuickMapGridEdit
 
 
     Private Sub PrintDocument_GridChangesReport_PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument_GridChangesReport.PrintPage
-        Dim line_height As String
+        Dim line_height As Single
         Dim column2_width As Single = 0
 
         Dim nDataWidth_Date As Single
@@ -677,6 +679,7 @@ Partial Public Class QuickMapGridEdit
                 e.MarginBounds.Y + e.MarginBounds.Height + line_height / 2, string_format)
         End If
         print_brush.Dispose()
+        string_format.Dispose()
 
 
         ' Determine whether we're done 

@@ -120,7 +120,7 @@ Partial Public Class QuickMapGridEdit
         g.SetClip(r, Drawing2D.CombineMode.Replace)
         ' Magenta is the key colour that is made transparent at the end; anything not drawn over
         ' stays see-through.
-        g.FillRectangle(New System.Drawing.SolidBrush(System.Drawing.Color.Magenta), 0, 0, Map.Width, Map.Height)
+        g.FillRectangle(System.Drawing.Brushes.Magenta, 0, 0, Map.Width, Map.Height)
 
         ' First get the streets
         Dim f As Font
@@ -182,8 +182,8 @@ Partial Public Class QuickMapGridEdit
         Dim p As System.Drawing.Pen = New System.Drawing.Pen(System.Drawing.Color.Red)
         Dim sb As System.Drawing.SolidBrush = New System.Drawing.SolidBrush(System.Drawing.Color.Red)
 
-        p = New System.Drawing.Pen(System.Drawing.Color.Black, 1)
-        sb = New System.Drawing.SolidBrush(System.Drawing.Color.Black)
+        p.Color = System.Drawing.Color.Black
+        sb.Color = System.Drawing.Color.Black
         p.EndCap = Drawing2D.LineCap.Round
         ' Altitude below 1000 uses wider pens throughout.
         Dim alt As Integer = m_nAltitude
@@ -294,7 +294,7 @@ Partial Public Class QuickMapGridEdit
         Dim prnm As Boolean
         Dim prbd As Boolean
 
-        sb = New System.Drawing.SolidBrush(System.Drawing.Color.Black)
+        sb.Color = System.Drawing.Color.Black
 
         For Each ln In sortedlines.Values
             Dim linefull As String = (ln.Name.Split(":")(0)).Trim
@@ -565,22 +565,22 @@ Partial Public Class QuickMapGridEdit
                                 c.rect = ovr
                                 collist.Add(c)
                                 g.DrawIcon(im, roadp.X, roadp.Y)
+                                Dim ffs As New FontFamily("Arial"), fs As New Font("Arial", fsz, FontStyle.Bold), bs As New SolidBrush(sc)
                                 path = New System.Drawing.Drawing2D.GraphicsPath()
                                 path.AddString(linefull, _
-                                               New FontFamily("Arial"), _
+                                               ffs, _
                                                1, _
                                                fsz - 2, _
                                                roadp, _
                                                StringFormat.GenericTypographic)
                                 g.DrawString(linefull, _
-                                             New Font("Arial", _
-                                                      fsz, _
-                                                      FontStyle.Bold), _
-                                             New SolidBrush(sc), _
+                                             fs, _
+                                             bs, _
                                              roadp.X + im.Width / 2 - _
                                                         path.GetBounds.Width, _
                                              roadp.Y + im.Height / 4)
                                 path.Dispose()
+                                ffs.Dispose() : fs.Dispose() : bs.Dispose()
                                 Exit For
                             End If
                             ws += 1
@@ -593,9 +593,13 @@ Partial Public Class QuickMapGridEdit
                             End If
                         Loop
                     Next
+                    im.Dispose()
                 End If
             End If
         Next
+        g.Dispose()
+        p.Dispose()
+        sb.Dispose()
 
         ' Copying into a new Bitmap gives a 32 bpp ARGB image; the 16 bpp 565 format has no alpha
         ' channel to clear.

@@ -39,7 +39,7 @@ Partial Public Class QuickMapGridEdit
         g.SetClip(rect)
 
         ' The magenta fill is the background colour that is made transparent at the end.
-        g.FillRectangle(New SolidBrush(Color.Magenta), 0, 0, Me.Map.Width, Me.Map.Height)
+        g.FillRectangle(Brushes.Magenta, 0, 0, Me.Map.Width, Me.Map.Height)
 
         Dim oNewtin As Lanletra = m_Data.m_AppData.m_Lanletra
 
@@ -100,9 +100,9 @@ Partial Public Class QuickMapGridEdit
 
         ' Black HW Outlines
 
-        penStreetOutlineBase = New Pen(Color.Red, 1)
+        penStreetOutlineBase.Width = 1
 
-        brushStreetCenterTextColor = New SolidBrush(Color.Black)
+        brushStreetCenterTextColor.Color = Color.Black
 
         penStreetOutlineBase.EndCap = Drawing2D.LineCap.Round
 
@@ -203,7 +203,7 @@ Partial Public Class QuickMapGridEdit
         Dim ptText As PointF
         Dim arrColliders As New ArrayList
 
-        brushStreetCenterTextColor = New SolidBrush(Color.Black)
+        brushStreetCenterTextColor.Color = Color.Black
 
         For Each mapLine As PolyMap.MapLine In uniquemapLines.Values
 
@@ -575,12 +575,14 @@ Partial Public Class QuickMapGridEdit
                                 g.DrawIcon(icnMap, pt.X, pt.Y)
 
                                 Dim gpPath As New System.Drawing.Drawing2D.GraphicsPath
+                                Dim famShield As New FontFamily("Arial"), fntShield As New Font("Arial", nHWFontSize, FontStyle.Bold), brushShield As New SolidBrush(clrHWFG)
 
-                                gpPath.AddString(szRouteNo, New FontFamily("Arial"), 1, nHWFontSize - 2, pt, StringFormat.GenericTypographic)
+                                gpPath.AddString(szRouteNo, famShield, 1, nHWFontSize - 2, pt, StringFormat.GenericTypographic)
 
-                                g.DrawString(szRouteNo, New Font("Arial", nHWFontSize, FontStyle.Bold), New SolidBrush(clrHWFG), pt.X + (icnMap.Width / 2) - gpPath.GetBounds.Width, pt.Y + (icnMap.Height / 4))
+                                g.DrawString(szRouteNo, fntShield, brushShield, pt.X + (icnMap.Width / 2) - gpPath.GetBounds.Width, pt.Y + (icnMap.Height / 4))
 
                                 gpPath.Dispose()
+                                famShield.Dispose() : fntShield.Dispose() : brushShield.Dispose()
 
                                 ' At most one shield is drawn per line.
                                 Exit For
@@ -601,11 +603,15 @@ Partial Public Class QuickMapGridEdit
                         End While
 
                     Next
+                    icnMap.Dispose()
                 End If
 
             End If
 
         Next
+        g.Dispose()
+        penStreetOutlineBase.Dispose()
+        brushStreetCenterTextColor.Dispose()
 
         m_OrthoStreetsNewStreetsLayer = b1
         ' The pixel edit is made on a copy, which then replaces the layer.

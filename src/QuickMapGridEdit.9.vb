@@ -363,9 +363,12 @@ NoString:
                         ' both outlines are still drawn in red.
                         Rgn.Xor(iPath)
 
-                        Gra.DrawPath(New Pen(Color.Red, 3), Path)
-                        Gra.DrawPath(New Pen(Color.Red, 3), iPath)
-                        Gra.FillRegion(New Drawing2D.HatchBrush(Drawing2D.HatchStyle.Percent10, Color.Red, Color.Transparent), Rgn)
+                        Using PenPlace As New Pen(Color.Red, 3), BrushPlace As New Drawing2D.HatchBrush(Drawing2D.HatchStyle.Percent10, Color.Red, Color.Transparent)
+                            Gra.DrawPath(PenPlace, Path)
+                            Gra.DrawPath(PenPlace, iPath)
+                            Gra.FillRegion(BrushPlace, Rgn)
+                        End Using
+                        Path.Dispose() : iPath.Dispose() : Rgn.Dispose()
 
                     Next
 
@@ -391,11 +394,11 @@ NoString:
 
         Dim Gra As Graphics = Map.CreateGraphics
 
-        Gra.DrawPolygon(New Pen(System.Drawing.Color.Yellow), buf.Parts.Part(0).ToPixPointF(m_MapCoords))
+        Gra.DrawPolygon(Pens.Yellow, buf.Parts.Part(0).ToPixPointF(m_MapCoords))
 
         Dim parts() As String = m_Data.m_AppData.m_Lanletra.GetCommand("QMBulk;intersectshapes;" + m_Data.m_szState + ";" + m_Data.m_szCounty + ";roads;fullname:fraddl:toaddl:fraddr:toaddr;;" + buf.ToString + ";0;True").Split(";")
-        If parts.Length <= 1 OrElse parts(0) <> "OK" Then MsgBox("No nearby street(s) found!") : Exit Sub
-        If parts(1).Trim.Length <= 0 Then MsgBox("No nearby street(s) found!") : Exit Sub
+        If parts.Length <= 1 OrElse parts(0) <> "OK" Then MsgBox("No nearby street(s) found!") : Gra.Dispose() : Exit Sub
+        If parts(1).Trim.Length <= 0 Then MsgBox("No nearby street(s) found!") : Gra.Dispose() : Exit Sub
 
         ' 999 miles is the starting distance, so any returned road within that range replaces it.
         Dim MinDist As Double = 999
@@ -423,15 +426,17 @@ NoString:
 
         ' Field 0 of the name comes before fullname, so index 1 is the street name.
         Dim Street As String = linNEAR.Name.Split(":")(1).Trim.ToLower
-        If Street.Length = 0 Or (Street = "noname") Or (Street = "no name") Then Exit Sub
+        If Street.Length = 0 Or (Street = "noname") Or (Street = "no name") Then Gra.Dispose() : Exit Sub
 
         Dim szSQL As String = m_Data.m_AppData.m_Lanletra.GetCommand("QMBulk;searchshapes;" + m_Data.m_szState + ";" + m_Data.m_szCounty + ";roads;fraddl:toaddl:fraddr:toaddr;fullname='" + linNEAR.Name.Split(":")(1).Replace("'", "''") + "';False", True)
         parts = szSQL.Split(";")
         If parts.Length > 1 Then
             If parts(0) <> "OK" Then
+                Gra.Dispose()
                 Exit Sub
             End If
             If parts(1).Trim.Length <= 0 Then
+                Gra.Dispose()
                 Exit Sub
             End If
 
@@ -476,7 +481,9 @@ NoString:
             ' the UI thread for about 1.5 s for a line and 0.6 s for a point.
             For I = 1 To 3
                 Gra = Map.CreateGraphics
-                Gra.DrawPath(New Pen(Color.Cyan, 4), m_FlashLn)
+                Using PenFlash As New Pen(Color.Cyan, 4)
+                    Gra.DrawPath(PenFlash, m_FlashLn)
+                End Using
                 Gra.Dispose()
                 System.Threading.Thread.Sleep(250)
                 Map.Refresh()
@@ -489,7 +496,9 @@ NoString:
             Dim I As Integer
             For I = 1 To 3
                 Gra = Map.CreateGraphics
-                Gra.DrawPath(New Pen(Color.Cyan, 3), m_FlashPt)
+                Using PenFlash As New Pen(Color.Cyan, 3)
+                    Gra.DrawPath(PenFlash, m_FlashPt)
+                End Using
                 Gra.Dispose()
                 System.Threading.Thread.Sleep(100)
                 Map.Refresh()

@@ -28,10 +28,13 @@ Public Class EditorTests
     End Function
 
     ' Posts through the editor's Post button: the changes list, then the posting box until it stops.
-    ' Gives the number of changes listed and leaves the posting box's lines in m_szPosted.
+    ' Gives the number of changes listed and leaves the posting box's lines in m_szPosted; both boxes
+    ' are disposed once the Post button's work is done.
     Private Function Post() As Integer
         Dim nChanges As Integer
+        Dim Shown As New List(Of Form)
         m_M.Run(Sub(F)
+                    Shown.Add(F)
                     If TypeOf F Is QuickMapViewGridChanges Then
                         nChanges = Modal.Ctl(Of ListView)(F, "ListViewChanges").Items.Count
                         Modal.Ctl(Of Button)(F, "btnOK").PerformClick()
@@ -40,6 +43,7 @@ Public Class EditorTests
                         m_szPosted = Modal.Ctl(Of ListBox)(F, "ListBoxResults").Items.Cast(Of String).ToArray()
                     End If
                 End Sub, Sub() Click("btnSaveChanges_Click"))
+        Assert.True(Shown.Count = 2 AndAlso Shown.TrueForAll(Function(B) B.IsDisposed))
         Return nChanges
     End Function
 
@@ -256,12 +260,12 @@ Public Class EditorTests
         Next
         CType(Fld("CheckBox_HidePolygons"), CheckBox).Checked = False
         Click("btnZoom3_Click")
-        Dim bLegend As Boolean
+        Dim Legend As Form = Nothing
         m_M.Run(Sub(F)
-                    bLegend = TypeOf F Is QuickMapColorLegend
+                    Legend = F
                     F.Close()
                 End Sub, Sub() Click("btnMapLegend_Click"))
-        Assert.True(bLegend)
+        Assert.True(TypeOf Legend Is QuickMapColorLegend AndAlso Legend.IsDisposed)
         Click("btnModeBullseye_Click")
         MapClick(-81.45, 29.95)
         Assert.Equal(1, CType(Fld("m_Bullseye"), Hashtable).Count)
