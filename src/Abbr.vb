@@ -105,8 +105,7 @@ Public Class Abbr
             pre_tst = data_array.Length - 1
 
             ' And evaluates every operand, so Substring runs even when the length test fails. Here
-            ' the leading direction is discarded, not kept in m_pre: "n 5th" gives name "5th" and
-            ' no prefix.
+            ' the leading direction is kept as the prefix: "n 5th" gives name "5th" and prefix N.
             If foundpre = False _
              And data_array.Length = 2 _
              And IsNumeric(data_array(pre_tst).Substring(0, 1)) _
@@ -119,6 +118,7 @@ Public Class Abbr
              Or data_array(0) = "nw" _
              Or data_array(0) = "sw") _
             Then
+                m_pre = data_array(0)
                 data_array(0) = ""
                 data = Join(data_array, " ").Trim()
                 data_array = data.Split(New [Char]() {" "c})

@@ -250,10 +250,10 @@ Partial Public Class QuickMapGridEdit
             ' Fields 2–5 are the left and right address ranges, taken from the part of the row
             ' before the first comma. Each range is tested in both orders so a range stored
             ' high-to-low, such as 1299 to 1201, still matches 1250.
-            If (address >= parts(2) And address <= parts(3)) Or _
-               (address >= parts(4) And address <= parts(5)) Or _
-               (address >= parts(3) And address <= parts(2)) Or _
-               (address >= parts(5) And address <= parts(4)) Then
+            If (address >= Val(parts(2)) And address <= Val(parts(3))) Or _
+               (address >= Val(parts(4)) And address <= Val(parts(5))) Or _
+               (address >= Val(parts(3)) And address <= Val(parts(2))) Or _
+               (address >= Val(parts(5)) And address <= Val(parts(4))) Then
 
                 Dim line As New PolyMap.MapLine(m_StreetSearchParam.m_Results(i))
                 Dim r As PolyMap.MapRect = line.Extent()
@@ -337,10 +337,10 @@ Partial Public Class QuickMapGridEdit
         For i = 0 To m_StreetSearchParam.m_Results.Count - 1
             parts = m_StreetSearchParam.m_Results.Item(i).Split(",")(0).Split(":")
             address = CLng(Val(m_StreetSearchParam.m_szAddress))
-            If (address >= parts(2) And address <= parts(3)) Or _
-               (address >= parts(4) And address <= parts(5)) Or _
-               (address >= parts(3) And address <= parts(2)) Or _
-               (address >= parts(5) And address <= parts(4)) Then
+            If (address >= Val(parts(2)) And address <= Val(parts(3))) Or _
+               (address >= Val(parts(4)) And address <= Val(parts(5))) Or _
+               (address >= Val(parts(3)) And address <= Val(parts(2))) Or _
+               (address >= Val(parts(5)) And address <= Val(parts(4))) Then
 
                 Dim line As New PolyMap.MapLine(m_StreetSearchParam.m_Results(i))
                 Dim r As PolyMap.MapRect = line.Extent()

@@ -337,7 +337,7 @@ Partial Public Class QuickMapGridEdit
 
         Dim bmp As New Bitmap(Me.Map.Image)
         Dim rect As New Rectangle(0, 0, bmp.Width, bmp.Height)
-        Dim bmpDat As System.Drawing.Imaging.BitmapData = bmp.LockBits(rect, System.Drawing.Imaging.ImageLockMode.ReadOnly, bmp.PixelFormat)
+        Dim bmpDat As System.Drawing.Imaging.BitmapData = bmp.LockBits(rect, System.Drawing.Imaging.ImageLockMode.ReadWrite, bmp.PixelFormat)
         Dim ptr As IntPtr = bmpDat.Scan0
         ' The byte count assumes 4 bytes per pixel and rows with no padding. The same count is
         ' used to copy out and to copy back.
@@ -383,18 +383,18 @@ Partial Public Class QuickMapGridEdit
 
             'search for exact match
             For Each q As CLorvemexQuad In m_Data.m_LORVEMEX_Quads
-                ' The exact match on m_szNumber is replaced by any later substring match on
-                ' m_szQuad. If two or more substring matches are found, the search is rejected
-                ' even when an exact match exists. If no substring match is found, the exact match
-                ' is kept.
+                ' An exact match on m_szNumber is kept; the substring match on m_szQuad below is
+                ' tried only when there is none.
                 If q.m_szNumber = szQuadname Then quad = q
             Next
 
             'if fail, then try a like comparison
             Dim nQuads As Integer = 0
-            For Each q As CLorvemexQuad In m_Data.m_LORVEMEX_Quads
-                If q.m_szQuad.ToUpper.IndexOf(szQuadname) >= 0 Then quad = q : nQuads += 1
-            Next
+            If quad Is Nothing Then
+                For Each q As CLorvemexQuad In m_Data.m_LORVEMEX_Quads
+                    If q.m_szQuad.ToUpper.IndexOf(szQuadname) >= 0 Then quad = q : nQuads += 1
+                Next
+            End If
 
             If nQuads > 1 Then MsgBox("More than 1 quad matches, please narrow your search.", MsgBoxStyle.Information, Nothing) : Exit Sub
             If quad Is Nothing Then MsgBox("Quad not found!", MsgBoxStyle.Information, Nothing) : Exit Sub

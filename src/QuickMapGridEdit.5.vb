@@ -114,7 +114,8 @@ Partial Public Class QuickMapGridEdit
             For Each p As PolyMap.MapPoints In mapLine.Parts.Part
                 ' Name fields are full name, class and flag, in the order requested in szCmd.
                 ' Outline widths run 2 px wider than the matching colour stroke, leaving a 1 px
-                ' edge each side.
+                ' edge each side. Only A3 at 1000 or more is outlined in gray.
+                penStreetOutlineBase.Color = Color.Red
                 Select Case mapLine.Name.Split(":")(1)
                     Case "A1"
                         If counter < 1000 Then

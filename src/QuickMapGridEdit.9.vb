@@ -441,8 +441,9 @@ NoString:
                 Dim Lin As New PolyMap.MapLine(parts(I))
                 RP = Lin.Name.Split(":")
                 ' The label runs from the lesser of the two from-addresses to the greater of the
-                ' two to-addresses. For example, "100", "198", "101" and "199" give "100-199".
-                s = IIf(RP(0) < RP(2), RP(0), RP(2)) + "-" + IIf(RP(1) > RP(3), RP(1), RP(3))
+                ' two to-addresses, compared as numbers. For example, "1", "99", "2" and "100"
+                ' give "1-100".
+                s = IIf(Val(RP(0)) < Val(RP(2)), RP(0), RP(2)) + "-" + IIf(Val(RP(1)) > Val(RP(3)), RP(1), RP(3))
 
                 Dim font As New Font("Arial", 8, FontStyle.Bold)
                 Dim upVect As New SizeF(0, 0)

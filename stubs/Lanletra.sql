@@ -63,7 +63,8 @@ INSERT INTO [Layers] ([layer], [state], [county], [name], [shape]) VALUES
     ('Grids', 'FL', 'CLAY', 'CL2A', '-82,29.8,-81.8,29.8,-81.8,30,-82,30,-82,29.8'),
     ('Grids', 'FL', 'CLAY', 'CL2A', '-81.8,29.8,-81.6,29.8,-81.6,30,-81.8,30,-81.8,29.8');
 
--- Roads that cross, with CFCC codes and address ranges; CLAY's also as its migration layer.
+-- Roads that cross, with CFCC codes and address ranges (none on OAK LN's first segment); CLAY's also
+-- as its migration layer, which has two new roads of its own.
 INSERT INTO [Layers] ([layer], [state], [county], [fullname], [fename], [cfcc2], [isalt], [fraddl], [toaddl], [fraddr], [toaddr], [shape]) VALUES
     ('roads', 'FL', 'ST. JOHNS', 'I 95', 'I 95', 'A1', 'False', 0, 0, 0, 0, '-81.5,29.7,-81.48,29.9,-81.45,30.1'),
     ('roads', 'FL', 'ST. JOHNS', 'SR 16', 'SR 16', 'A2', 'False', 100, 998, 101, 999, '-81.6,29.92,-81.4,29.92,-81.3,29.9'),
@@ -71,10 +72,14 @@ INSERT INTO [Layers] ([layer], [state], [county], [fullname], [fename], [cfcc2],
     ('roads', 'FL', 'ST. JOHNS', 'MAIN ST', 'MAIN', 'A4', 'False', 100, 198, 101, 199, '-81.39,29.895,-81.31,29.895'),
     ('roads', 'FL', 'ST. JOHNS', 'KING ST', 'KING', 'A4', 'False', 200, 298, 201, 299, '-81.35,29.86,-81.35,29.94'),
     ('roads', 'FL', 'ST. JOHNS', 'KING STREET EXT', 'KING', 'A4', 'True', 300, 398, 301, 399, '-81.35,29.94,-81.35,29.97'),
+    ('roads', 'FL', 'ST. JOHNS', 'OAK LN', 'OAK', 'A4', 'False', NULL, NULL, NULL, NULL, '-81.58,29.75,-81.55,29.75'),
+    ('roads', 'FL', 'ST. JOHNS', 'OAK LN', 'OAK', 'A4', 'False', 1, 99, 2, 100, '-81.55,29.75,-81.52,29.75'),
     ('roads', 'FL', 'CLAY', 'US 17', 'US 17', 'A2', 'False', 0, 0, 0, 0, '-81.7,29.8,-81.68,30.2'),
     ('roads', 'FL', 'CLAY', 'WALNUT ST', 'WALNUT', 'A4', 'False', 100, 198, 101, 199, '-81.72,29.99,-81.65,29.99'),
     ('tgr12019lkA_new', 'FL', 'CLAY', 'US 17', 'US 17', 'A2', 'False', 0, 0, 0, 0, '-81.7,29.8,-81.68,30.2'),
-    ('tgr12019lkA_new', 'FL', 'CLAY', 'WALNUT ST', 'WALNUT', 'A4', 'False', 100, 198, 101, 199, '-81.72,29.99,-81.65,29.99');
+    ('tgr12019lkA_new', 'FL', 'CLAY', 'WALNUT ST', 'WALNUT', 'A4', 'False', 100, 198, 101, 199, '-81.72,29.99,-81.65,29.99'),
+    ('tgr12019lkA_new', 'FL', 'CLAY', 'CR 209', 'CR 209', 'A3', 'False', 100, 198, 101, 199, '-81.81,30.005,-81.8,30.005'),
+    ('tgr12019lkA_new', 'FL', 'CLAY', 'PINE ST', 'PINE', 'A4', 'False', 100, 198, 101, 199, '-81.815,29.995,-81.785,29.995');
 
 -- Statewide township/range layers (defaultstate UT) and LORVEMEX quads.
 INSERT INTO [Layers] ([layer], [state], [county], [name], [number], [quad], [shape]) VALUES

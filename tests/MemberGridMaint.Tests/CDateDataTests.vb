@@ -16,6 +16,10 @@ Public Class CDateDataTests
         Dim D As New CDateData()
         D.SetForcedFutureBirth(New TimeSpan(2, 0, 0, 0))
         Assert.True(D.Validate())
+        ' Resetting the now date later raises the effective dates to the new earliest allowed.
+        Threading.Thread.Sleep(20)
+        D.RESET_NOW_DATE()
+        Assert.True(D.Validate())
         D.NEW_BIRTH = D.NOW_DATE.AddDays(1)
         Assert.False(D.Validate())
         Assert.StartsWith("Invalid Date: (New/Effective) Date is before earliest allowable", D.GetLastError)

@@ -23,6 +23,20 @@ Public Class EditorToolsTests
         Assert.Equal(0, L.SelectedIndex)
         Assert.Equal(3000, CInt(Fld("m_nAltitude")))
         Assert.Equal(-81.35, CType(Fld("m_MapCoords"), MapCoordinates).CenterX, 6)
+        ' OAK LN's first segment has blank ranges; 50 lies in its second, by street and by cross.
+        Fld("txtSearch_Address").Text = "50"
+        Fld("txtSearch_Street").Text = "Oak"
+        Click("btnSearchStreet_Click")
+        Assert.Equal(1, L.SelectedIndex)
+        Fld("txtSearch_Cross").Text = "Oak"
+        Click("btnSearchCross_Click")
+        Assert.Equal(1, L.SelectedIndex)
+    End Sub
+
+    <Fact>
+    Public Sub StreetSearch_AbbrKeepsTheDirectionOfANumberedStreet()
+        Assert.Equal("N 5th~N~5th~~", New Abbr().abbr("n 5th"))
+        Assert.Equal("5th N~~5th~~N", New Abbr().abbr("5th n"))
     End Sub
 
     <Fact>
@@ -94,6 +108,9 @@ Public Class EditorToolsTests
         Dim B As Collection = Fld("m_Blocks")
         Assert.Equal(1, B.Count)
         Assert.Equal("200-299", CType(B(1), QuickMapGridEdit.BlockLabels).text)
+        ' OAK LN's second segment runs 1-99 and 2-100, so its label ends at 100.
+        Modal.Invoke(m_Editor, "NearStreet", New MapPoint(-81.535, 29.7505, ""))
+        Assert.Equal("1-100", CType(CType(Fld("m_Blocks"), Collection)(2), QuickMapGridEdit.BlockLabels).text)
     End Sub
 
     <Fact>
@@ -193,6 +210,12 @@ Public Class EditorToolsTests
         Click("btnZoom3_Click")
         C.Checked = True
         Assert.NotNull(Fld("m_OrthoStreetsNewStreetsLayer"))
+        ' CR 209 (A3, outlined gray at this altitude) is drawn first; PINE ST's outline stays red.
+        Dim Layer As Bitmap = Fld("m_OrthoStreetsNewStreetsLayer")
+        Dim nX As Integer = CInt(New MapPoint(-81.79, 29.995, "").ToPixPointF(CType(Fld("m_MapCoords"), MapCoordinates)).X)
+        Dim Column() As Integer = Enumerable.Range(0, Layer.Height).Select(Function(Y) Layer.GetPixel(nX, Y).ToArgb).ToArray()
+        Assert.DoesNotContain(Color.Gray.ToArgb, Column)
+        Assert.Contains(Color.Red.ToArgb, Column)
         Dim Map As PictureBox = Fld("Map")
         Dim Base As Color = CType(Map.Image, Bitmap).GetPixel(0, 0)
         Assert.Equal(255, Base.A)
