@@ -57,6 +57,7 @@ Public Class QuickMapColorLegend
             ' gives an 88 by 88 square at (4, 4).
             e.Graphics.FillRectangle(g_Brush, 4, 4, .Width - 8, .Height - 8)
             e.Graphics.DrawRectangle(g_Pen, 4, 4, .Width - 8, .Height - 8)
+            g_Pen.Dispose()
         End With
     End Sub
     Private Sub Picture_Existing_Active_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Picture_Existing_Active.Paint
@@ -65,6 +66,7 @@ Public Class QuickMapColorLegend
             Dim g_Brush As Drawing2D.HatchBrush = m_Brushes_Grids(1)
             e.Graphics.FillRectangle(g_Brush, 4, 4, .Width - 8, .Height - 8)
             e.Graphics.DrawRectangle(g_Pen, 4, 4, .Width - 8, .Height - 8)
+            g_Pen.Dispose()
         End With
     End Sub
     Private Sub Picture_Existing_Active_Expires_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Picture_Existing_Active_Expires.Paint
@@ -73,6 +75,7 @@ Public Class QuickMapColorLegend
             Dim g_Brush As Drawing2D.HatchBrush = m_Brushes_Grids(2)
             e.Graphics.FillRectangle(g_Brush, 4, 4, .Width - 8, .Height - 8)
             e.Graphics.DrawRectangle(g_Pen, 4, 4, .Width - 8, .Height - 8)
+            g_Pen.Dispose()
         End With
     End Sub
     Private Sub Picture_Existing_Future_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Picture_Existing_Future.Paint
@@ -81,6 +84,7 @@ Public Class QuickMapColorLegend
             Dim g_Brush As Drawing2D.HatchBrush = m_Brushes_Grids(3)
             e.Graphics.FillRectangle(g_Brush, 4, 4, .Width - 8, .Height - 8)
             e.Graphics.DrawRectangle(g_Pen, 4, 4, .Width - 8, .Height - 8)
+            g_Pen.Dispose()
         End With
     End Sub
     Private Sub Picture_Existing_Future_Expires_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Picture_Existing_Future_Expires.Paint
@@ -89,6 +93,7 @@ Public Class QuickMapColorLegend
             Dim g_Brush As Drawing2D.HatchBrush = m_Brushes_Grids(4)
             e.Graphics.FillRectangle(g_Brush, 4, 4, .Width - 8, .Height - 8)
             e.Graphics.DrawRectangle(g_Pen, 4, 4, .Width - 8, .Height - 8)
+            g_Pen.Dispose()
         End With
     End Sub
     ''' <summary>
@@ -101,6 +106,7 @@ Public Class QuickMapColorLegend
             Dim g_Brush As Drawing2D.HatchBrush = m_Brushes_Grids(6)
             e.Graphics.FillRectangle(g_Brush, 4, 4, .Width - 8, .Height - 8)
             e.Graphics.DrawRectangle(g_Pen, 4, 4, .Width - 8, .Height - 8)
+            g_Pen.Dispose()
         End With
     End Sub
     Private Sub Picture_New_Active_Expires_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Picture_New_Active_Expires.Paint
@@ -109,6 +115,7 @@ Public Class QuickMapColorLegend
             Dim g_Brush As Drawing2D.HatchBrush = m_Brushes_Grids(7)
             e.Graphics.FillRectangle(g_Brush, 4, 4, .Width - 8, .Height - 8)
             e.Graphics.DrawRectangle(g_Pen, 4, 4, .Width - 8, .Height - 8)
+            g_Pen.Dispose()
         End With
     End Sub
     Private Sub Picture_New_Future_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Picture_New_Future.Paint
@@ -117,6 +124,7 @@ Public Class QuickMapColorLegend
             Dim g_Brush As Drawing2D.HatchBrush = m_Brushes_Grids(8)
             e.Graphics.FillRectangle(g_Brush, 4, 4, .Width - 8, .Height - 8)
             e.Graphics.DrawRectangle(g_Pen, 4, 4, .Width - 8, .Height - 8)
+            g_Pen.Dispose()
         End With
     End Sub
     Private Sub Picture_New_Future_Expires_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Picture_New_Future_Expires.Paint
@@ -125,6 +133,7 @@ Public Class QuickMapColorLegend
             Dim g_Brush As Drawing2D.HatchBrush = m_Brushes_Grids(9)
             e.Graphics.FillRectangle(g_Brush, 4, 4, .Width - 8, .Height - 8)
             e.Graphics.DrawRectangle(g_Pen, 4, 4, .Width - 8, .Height - 8)
+            g_Pen.Dispose()
         End With
     End Sub
 
@@ -138,6 +147,7 @@ Public Class QuickMapColorLegend
             Dim g_Brush As Drawing2D.HatchBrush = m_Brushes_Poly(0)
             e.Graphics.FillRectangle(g_Brush, 4, 4, .Width - 8, .Height - 8)
             e.Graphics.DrawRectangle(g_Pen, 4, 4, .Width - 8, .Height - 8)
+            g_Pen.Dispose()
         End With
     End Sub
     Private Sub Picture_ALT_Existing_Active_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Picture_ALT_Existing_Active.Paint
@@ -146,6 +156,7 @@ Public Class QuickMapColorLegend
             Dim g_Brush As Drawing2D.HatchBrush = m_Brushes_Poly(1)
             e.Graphics.FillRectangle(g_Brush, 4, 4, .Width - 8, .Height - 8)
             e.Graphics.DrawRectangle(g_Pen, 4, 4, .Width - 8, .Height - 8)
+            g_Pen.Dispose()
         End With
     End Sub
     Private Sub Picture_ALT_Existing_Active_Expires_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Picture_ALT_Existing_Active_Expires.Paint
@@ -154,6 +165,7 @@ Public Class QuickMapColorLegend
             Dim g_Brush As Drawing2D.HatchBrush = m_Brushes_Poly(2)
             e.Graphics.FillRectangle(g_Brush, 4, 4, .Width - 8, .Height - 8)
             e.Graphics.DrawRectangle(g_Pen, 4, 4, .Width - 8, .Height - 8)
+            g_Pen.Dispose()
         End With
     End Sub
     Private Sub Picture_ALT_Existing_Future_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Picture_ALT_Existing_Future.Paint
@@ -162,6 +174,7 @@ Public Class QuickMapColorLegend
             Dim g_Brush As Drawing2D.HatchBrush = m_Brushes_Poly(3)
             e.Graphics.FillRectangle(g_Brush, 4, 4, .Width - 8, .Height - 8)
             e.Graphics.DrawRectangle(g_Pen, 4, 4, .Width - 8, .Height - 8)
+            g_Pen.Dispose()
         End With
     End Sub
     Private Sub Picture_ALT_Existing_Future_Expires_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Picture_ALT_Existing_Future_Expires.Paint
@@ -170,6 +183,7 @@ Public Class QuickMapColorLegend
             Dim g_Brush As Drawing2D.HatchBrush = m_Brushes_Poly(4)
             e.Graphics.FillRectangle(g_Brush, 4, 4, .Width - 8, .Height - 8)
             e.Graphics.DrawRectangle(g_Pen, 4, 4, .Width - 8, .Height - 8)
+            g_Pen.Dispose()
         End With
     End Sub
 End Class

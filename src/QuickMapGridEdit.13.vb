@@ -359,7 +359,9 @@ Partial Public Class QuickMapGridEdit
         Runtime.InteropServices.Marshal.Copy(rgbVals, 0, ptr, numBytes)
         bmp.UnlockBits(bmpDat)
 
+        Dim imgOld As Image = Me.Map.Image
         Me.Map.Image = bmp
+        imgOld.Dispose()
 
     End Sub
 

@@ -379,6 +379,8 @@ Partial Public Class QuickMapGridEdit
 
                         ' Get size of text to draw
                         sr = g.MeasureString(linefull, f, sz, sft, fitln, fitr)
+                        f.Dispose()
+                        sft.Dispose()
                         ' Get actual length of line to draw on
                         Dim lnlen As Single = Math.Sqrt((p2.X - p1.X) ^ 2 + (p2.Y - p1.Y) ^ 2)
                         ' Offset along the segment that centres the text on it, e.g. a 120 px
@@ -408,13 +410,16 @@ Partial Public Class QuickMapGridEdit
 
                         path = New System.Drawing.Drawing2D.GraphicsPath(System.Drawing.Drawing2D.FillMode.Alternate)
 
+                        Dim ffArial As New FontFamily("Arial")
                         path.AddString(linefull, _
-                                      New FontFamily("Arial"), _
+                                      ffArial, _
                                       fld, _
                                       fsize, _
                                       tr, _
                                       StringFormat.GenericTypographic)
+                        ffArial.Dispose()
                         path.Transform(matx)
+                        matx.Dispose()
 
                         prnm = True
                         skip = False
@@ -457,15 +462,19 @@ Partial Public Class QuickMapGridEdit
 
                             ' A 2 px white outline under the black fill keeps the name readable
                             ' over road colours and the image.
-                            g.DrawPath(New System.Drawing.Pen(System.Drawing.Color.White, 2), path)
+                            Dim pnHalo As New System.Drawing.Pen(System.Drawing.Color.White, 2)
+                            g.DrawPath(pnHalo, path)
+                            pnHalo.Dispose()
                             g.FillPath(sb, path)
                             Dim c As New collider()
                             c.name = linefull
                             c.rect = path.GetBounds
                             collist.Add(c)
+                            path.Dispose()
                             Exit For
 
                         Else
+                            path.Dispose()
                             If Not bmph AndAlso alt >= 1500 And isalt = 0 And prbd And Not skip Then
                                 linefull = Proper(StreetRoot(linefull))
                                 bmph = True
@@ -623,6 +632,7 @@ Partial Public Class QuickMapGridEdit
         bm2.UnlockBits(memBm2)
 
         m_OrthoStreets = bm2
+        bm.Dispose()
 
     End Sub
 

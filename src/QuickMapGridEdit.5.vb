@@ -309,6 +309,8 @@ Partial Public Class QuickMapGridEdit
                         Dim strFormat As New StringFormat
 
                         layoutSizeText = g.MeasureString(szStreetAbrev, fntStreet, layoutSize, strFormat, foo, foo)
+                        fntStreet.Dispose()
+                        strFormat.Dispose()
 
                         Dim c As PointF
 
@@ -342,9 +344,12 @@ Partial Public Class QuickMapGridEdit
                         Dim pth As New System.Drawing.Drawing2D.GraphicsPath(Drawing2D.FillMode.Alternate)
                         Dim bDraw As Boolean
 
-                        pth.AddString(szStreetAbrev, New FontFamily("Arial"), fntStyle, nFontSize, ptText, StringFormat.GenericTypographic)
+                        Dim famArial As New FontFamily("Arial")
+                        pth.AddString(szStreetAbrev, famArial, fntStyle, nFontSize, ptText, StringFormat.GenericTypographic)
+                        famArial.Dispose()
 
                         pth.Transform(mat)
+                        mat.Dispose()
                         bDraw = True
 
                         Dim bOverwrite As Boolean
@@ -403,15 +408,19 @@ Partial Public Class QuickMapGridEdit
 
                         If bDraw Then
 
-                            g.DrawPath(New Pen(Color.White, 2), pth)
+                            Dim penHalo As New Pen(Color.White, 2)
+                            g.DrawPath(penHalo, pth)
+                            penHalo.Dispose()
                             g.FillPath(brushStreetCenterTextColor, pth)
 
                             Dim clasher As New collider
                             clasher.name = szStreetAbrev
                             clasher.rect = pth.GetBounds
                             arrColliders.Add(clasher)
+                            pth.Dispose()
                             Exit For
                         Else
+                            pth.Dispose()
                             If bVisibleText And Not bOverwrite Then
 
                                 ' One retry per line with the shortened root name, only at
@@ -651,6 +660,7 @@ Partial Public Class QuickMapGridEdit
         b2.UnlockBits(bmd1)
 
         Me.m_OrthoStreetsNewStreetsLayer = b2
+        b1.Dispose()
 
     End Sub
 

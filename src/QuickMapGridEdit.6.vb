@@ -387,6 +387,7 @@ Private Sub UpdateUI()
                     If (cbOrthoStreets.Checked = True And m_OrthoStreets Is Nothing = False) Then
                         e.Graphics.DrawImage(m_OrthoStreets, New Rectangle(ptTest.X, ptTest.Y, m_OrthoStreets.Width, m_OrthoStreets.Height), 0, 0, m_OrthoStreets.Width, m_OrthoStreets.Height, GraphicsUnit.Pixel, attr)
                     End If
+                    attr.Dispose()
 
                     ' A rotated copy is built on every paint and released here. m_OrthoImage
                     ' itself is kept for later paints.
@@ -417,6 +418,7 @@ Private Sub UpdateUI()
                     ' (2,2) and is 4 pixels larger each way. For example, an 800x600 layer maps
                     ' source 804x604 onto 800x600.
                     e.Graphics.DrawImage(m_OrthoStreetsNewStreetsLayer, rectLayer, 2, 2, m_OrthoStreetsNewStreetsLayer.Width + 4, m_OrthoStreetsNewStreetsLayer.Height + 4, System.Drawing.GraphicsUnit.Pixel, attrLayer)
+                    attrLayer.Dispose()
                 End If
             End If
         End If

@@ -90,8 +90,10 @@ Partial Public Class QuickMapGridEdit
             pt = Me.m_ptJumpToLatLong.ToPixPointF(m_MapCoords)
 
             ' The crosshair arms run 10 pixels each way, for a 20-pixel cross 3 pixels wide.
-            G.DrawLine(New Pen(Color.Red, 3), pt.X, pt.Y - 10, pt.X, pt.Y + 10)
-            G.DrawLine(New Pen(Color.Red, 3), pt.X - 10, pt.Y, pt.X + 10, pt.Y)
+            Dim penCross As New Pen(Color.Red, 3)
+            G.DrawLine(penCross, pt.X, pt.Y - 10, pt.X, pt.Y + 10)
+            G.DrawLine(penCross, pt.X - 10, pt.Y, pt.X + 10, pt.Y)
+            penCross.Dispose()
         End If
 
         If (Not (Me.m_ptJumpToGrid Is Nothing)) Then
@@ -99,8 +101,10 @@ Partial Public Class QuickMapGridEdit
 
             pt = Me.m_ptJumpToGrid.ToPixPointF(m_MapCoords)
 
-            G.DrawLine(New Pen(Color.IndianRed, 3), pt.X, pt.Y - 10, pt.X, pt.Y + 10)
-            G.DrawLine(New Pen(Color.IndianRed, 3), pt.X - 10, pt.Y, pt.X + 10, pt.Y)
+            Dim penCross As New Pen(Color.IndianRed, 3)
+            G.DrawLine(penCross, pt.X, pt.Y - 10, pt.X, pt.Y + 10)
+            G.DrawLine(penCross, pt.X - 10, pt.Y, pt.X + 10, pt.Y)
+            penCross.Dispose()
         End If
 
 
@@ -117,10 +121,11 @@ Partial Public Class QuickMapGridEdit
 
                 ' The icon is drawn 32 pixels up so that it stands above the flagged point.
                 G.DrawIcon(IconFlag, CInt(pt.X), CInt(pt.Y - 32))
+                IconFlag.Dispose()
 
                 ' Flag names show only at altitude 1500 or lower.
                 If (m_nAltitude <= 1500) Then
-                    G.DrawString(flag.Name.Trim, Me.m_FontFlags, New System.Drawing.SolidBrush(Color.Black), pt.X + 6, pt.Y - 14)
+                    G.DrawString(flag.Name.Trim, Me.m_FontFlags, Brushes.Black, pt.X + 6, pt.Y - 14)
                 End If
             Next
         End If
@@ -427,13 +432,17 @@ Partial Public Class QuickMapGridEdit
 
         ' Highlighted streets are drawn after the street and cross layers so the red lines sit on
         ' top.
+        Dim penHighlight As New Pen(Color.Red, 3)
         For Each item In Me.m_Highlighted
-            G.DrawLines(New Pen(Color.Red, 3), item.ToMapPoints.ToPixPointF(m_MapCoords))
+            G.DrawLines(penHighlight, item.ToMapPoints.ToPixPointF(m_MapCoords))
         Next
+        penHighlight.Dispose()
 
+        Dim penBlock As New Pen(Color.Yellow, 3)
         For Each DictBlock In Me.m_Blocks
-            G.DrawLines(New Pen(Color.Yellow, 3), DictBlock.line.ToMapPoints.ToPixPointF(m_MapCoords))
+            G.DrawLines(penBlock, DictBlock.line.ToMapPoints.ToPixPointF(m_MapCoords))
         Next
+        penBlock.Dispose()
 
         ' Block labels show only at altitude 5000 or lower. Each filled box is centred on its
         ' point. For example, a 40x12 box at pixel (100,50) starts at (80,44).
@@ -451,7 +460,9 @@ Partial Public Class QuickMapGridEdit
 
         ' The measuring line is drawn only once it has parts.
         If ((Me.DistanceDraw.Parts.Part Is Nothing) = False) Then
-            G.DrawLines(New Pen(Color.Navy, 3), Me.DistanceDraw.ToMapPoints.ToPixPointF(m_MapCoords))
+            Dim penMeasure As New Pen(Color.Navy, 3)
+            G.DrawLines(penMeasure, Me.DistanceDraw.ToMapPoints.ToPixPointF(m_MapCoords))
+            penMeasure.Dispose()
         End If
 
 
@@ -724,8 +735,13 @@ Partial Public Class QuickMapGridEdit
 
         colorText = Color.FromArgb(ForeArgbColor)
         colorBackground = Color.FromArgb(BackArgbColor)
-        G.FillRectangle(New SolidBrush(colorBackground), CSng(x), CSng(y), temp.Width, temp.Height)
-        G.DrawString(gd.Name, font_text, New SolidBrush(colorText), CSng(x), CSng(y))
+        Dim brushBackground As New SolidBrush(colorBackground), brushText As New SolidBrush(colorText)
+        G.FillRectangle(brushBackground, CSng(x), CSng(y), temp.Width, temp.Height)
+        G.DrawString(gd.Name, font_text, brushText, CSng(x), CSng(y))
+        brushBackground.Dispose()
+        brushText.Dispose()
+        font_text.Dispose()
+        StrFmt.Dispose()
     End Sub
 
 End Class

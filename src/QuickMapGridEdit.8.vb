@@ -348,12 +348,14 @@ Partial Public Class QuickMapGridEdit
 							' XOR lines crossing the fixed path change its colour, so the path is
 							' repainted solid yellow after each move.
 							Dim g As Graphics = Map.CreateGraphics
+							Dim penPath As New Pen(Color.Yellow, 3)
 							For i = 1 To m_Measures.Count - 1
 								Dim ptF As Point = CType(m_Measures.Item(i), Point)
 								Dim ptT As Point = CType(m_Measures.Item(i + 1), Point)
 
-								g.DrawLine(New Pen(Color.Yellow, 3), ptF, ptT)
+								g.DrawLine(penPath, ptF, ptT)
 							Next
+							penPath.Dispose()
 							g.Dispose()
 						End If
 					End If
