@@ -223,6 +223,8 @@ Partial Public Class FormGridManage
         Dim ModGS As New SelectionAttributeModification(Me.m_GS_EffectiveNow)
 
         Dim nModifiedGrids As Integer = 0
+        ' Grids already changed by an earlier row, which may now match a later row's key.
+        Dim htChanged As New Hashtable
         Dim lvi As ListViewItem
         For Each lvi In Me.ListView_Effective.Items
 
@@ -251,7 +253,7 @@ Partial Public Class FormGridManage
                         szDEATH = gs.m_dtDeath.ToString("yyyy-MM-dd")
                     End If
                     Dim szGRID_EFFECTIVE_ATTRIBUTES As String = String.Format("{0},{1}", szBIRTH, szDEATH)
-                    If (szOLD_EFFECTIVE_LOOKUP = szGRID_EFFECTIVE_ATTRIBUTES) Then
+                    If (szOLD_EFFECTIVE_LOOKUP = szGRID_EFFECTIVE_ATTRIBUTES) And (htChanged.ContainsKey(gs) = False) Then
                         'POTENTIAL CHANGE ON THIS KEY:
                         Dim b_PotentialChanges As Boolean = False
                         If (ModGS.m_bSetNewEffectiveDate) Then
@@ -283,6 +285,7 @@ Partial Public Class FormGridManage
                             ' The count goes up once for each grid a row changes, whether one date
                             ' or both were set.
                             nModifiedGrids += 1
+                            htChanged(gs) = True
                         End If
                     End If
                 Next
