@@ -94,6 +94,12 @@ Public Class FormGridManageModify
                         e.Cancel = True
                         Exit Sub
                     End If
+                    ' With a new effective date too, the expires date may not be before it (as CDateData.Validate).
+                    If m_Mod.m_bSetNewEffectiveDate And Not m_Mod.m_bNewEffectiveDateIsNow And DateTime.Compare(m_Mod.m_dtNewExpiresDate, m_Mod.m_dtNewEffectiveDate) < 0 Then
+                        MsgBox("Invalid Date: (New) Expires Date is before Effective Date", MsgBoxStyle.Information)
+                        e.Cancel = True
+                        Exit Sub
+                    End If
                 End If
             Else
                 m_Mod.m_bSetNewExpiresDate = False
