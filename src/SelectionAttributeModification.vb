@@ -48,8 +48,9 @@ Public Class SelectionAttributeModification
             If m_bNewEffectiveDateIsNow = True Then
                 szNewEffectiveDate = SelectionAttributeModification.EFFECTIVE_NOW
             Else
-                ' hh with tt gives a 12-hour clock; SetAttributes reads it back with Date.Parse.
-                szNewEffectiveDate = Me.m_dtNewEffectiveDate.ToString("yyyy-MM-dd hh:mm tt")
+                ' HH gives a 24-hour clock, which needs no AM/PM designator (some cultures have none);
+                ' SetAttributes reads it back with Date.Parse.
+                szNewEffectiveDate = Me.m_dtNewEffectiveDate.ToString("yyyy-MM-dd HH:mm")
             End If
         Else
             szNewEffectiveDate = SelectionAttributeModification.NO_CHANGE
@@ -60,7 +61,7 @@ Public Class SelectionAttributeModification
             If m_bNewExpiresDateIsNever = True Then
                 szNewExpiresDate = SelectionAttributeModification.NEVER_EXPIRES
             Else
-                szNewExpiresDate = Me.m_dtNewExpiresDate.ToString("yyyy-MM-dd hh:mm tt")
+                szNewExpiresDate = Me.m_dtNewExpiresDate.ToString("yyyy-MM-dd HH:mm")
             End If
         Else
             szNewExpiresDate = NO_CHANGE

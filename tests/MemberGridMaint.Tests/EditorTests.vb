@@ -197,6 +197,50 @@ Public Class EditorTests
         Assert.Equal("OK: 1 grids were affected by the modification.", m_M.Boxes(1))
         Assert.Equal(New Date(2045, 3, 1), Grid("SJ1B").m_dtDeath)
         Assert.False(Grid("SJ1A").m_bModified)
+        ' Again, under a culture without AM/PM: SJ1B gets SJ2A's row key (2040-01-01,<Never Expires>)
+        ' at 3 PM, once its expiry before that is refused, and SJ2A's row then changes SJ2A alone.
+        Dim C As Globalization.CultureInfo = CType(Globalization.CultureInfo.CurrentCulture.Clone(), Globalization.CultureInfo)
+        C.DateTimeFormat.AMDesignator = ""
+        C.DateTimeFormat.PMDesignator = ""
+        Dim Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = C
+        Dim bFirst As Boolean = True
+        Try
+            m_M.Run(Sub(F)
+                        If TypeOf F Is FormGridManage Then
+                            Dim LV As ListView = Modal.Ctl(Of ListView)(F, "ListView_Effective")
+                            LV.Items(0).Selected = True
+                            Modal.Ctl(Of Button)(F, "btnModify").PerformClick()
+                            LV.Items(0).Selected = False
+                            LV.Items(2).Selected = True
+                            Modal.Ctl(Of Button)(F, "btnModify").PerformClick()
+                            Modal.Ctl(Of Button)(F, "btnOK").PerformClick()
+                        ElseIf bFirst Then
+                            bFirst = False
+                            Modal.Ctl(Of CheckBox)(F, "CheckBox_NEW_BIRTH").Checked = True
+                            Modal.Ctl(Of CheckBox)(F, "CheckBox_NEW_BIRTH_NOW").Checked = False
+                            Modal.Ctl(Of DateTimePicker)(F, "DateTime_NEW_BIRTH").Value = New Date(2040, 1, 1, 15, 0, 0)
+                            Modal.Ctl(Of CheckBox)(F, "CheckBox_NEW_DEATH").Checked = True
+                            Modal.Ctl(Of CheckBox)(F, "CheckBox_NEW_DEATH_NEVER").Checked = False
+                            Modal.Ctl(Of DateTimePicker)(F, "DateTime_NEW_DEATH").Value = New Date(2039, 1, 1)
+                            Modal.Ctl(Of Button)(F, "btnOK").PerformClick()
+                            Modal.Ctl(Of CheckBox)(F, "CheckBox_NEW_DEATH_NEVER").Checked = True
+                            Modal.Ctl(Of Button)(F, "btnOK").PerformClick()
+                        Else
+                            Modal.Ctl(Of CheckBox)(F, "CheckBox_NEW_DEATH").Checked = True
+                            Modal.Ctl(Of CheckBox)(F, "CheckBox_NEW_DEATH_NEVER").Checked = False
+                            Modal.Ctl(Of DateTimePicker)(F, "DateTime_NEW_DEATH").Value = New Date(2045, 3, 1)
+                            Modal.Ctl(Of Button)(F, "btnOK").PerformClick()
+                        End If
+                    End Sub, Sub() Click("btnManageGrids_Click"))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+        End Try
+        Assert.Equal("Invalid Date: (New) Expires Date is before Effective Date", m_M.Boxes(2))
+        Assert.Equal("OK: 2 grids were affected by the modification.", m_M.Boxes(4))
+        Assert.Equal(New Date(2040, 1, 1, 15, 0, 0), Grid("SJ1B").m_dtBirth)
+        Assert.Equal(2050, Grid("SJ1B").m_dtDeath.Year)
+        Assert.Equal(New Date(2045, 3, 1), Grid("SJ2A").m_dtDeath)
     End Sub
 
     <Fact>
