@@ -124,9 +124,11 @@ Public Class FormImport
                 If szLine.Length > 0 Then
                     ' nCurrentInputLine also counts blank lines, so the line numbers in messages
                     ' match the file.
-                    If nCurrentInputLine = 1 Then
+                    ' The first line that is not blank gives the fields; ARR_FIELDS is filled then.
+                    If ARR_FIELDS.Count = 0 Then
                         If bFirstLineHasFieldNames = True Then
                             If PARSE_LINE_CSV(szLine, ARR_FIELDS, sbError) = False Then
+                                MsgBox(sbError, MsgBoxStyle.Exclamation)
                                 reader.Close()
                                 Exit Sub
                             End If
@@ -135,6 +137,7 @@ Public Class FormImport
                         Else
                             '   NO NAMES IN FIRST ROW:
                             If PARSE_LINE_CSV(szLine, ARR_FIELDS, sbError) = False Then
+                                MsgBox(sbError, MsgBoxStyle.Exclamation)
                                 reader.Close()
                                 Exit Sub
                             End If
@@ -284,6 +287,7 @@ Public Class FormImport
         ' c. Fields are appended, so the caller must pass a cleared list.
         Dim bInStringConstant As Boolean
         Dim bHasQuoteChars As Boolean
+        Dim bQuoteClosed As Boolean = False
         Dim c As Char
         Dim FieldBuffer As New System.Text.StringBuilder(1024)
         '   ASSUME NO FUNNY QUOTE MARKS:
@@ -305,11 +309,12 @@ Public Class FormImport
                 If (c = """"c) Or (c = "'"c) Or (c = "#"c) Then
                     bHasQuoteChars = True
                 Else
-                    ' A comma or space at the start of a field is skipped, so blank fields vanish:
-                    ' a,,b gives two fields, not three. Such a row then fails the field-count
-                    ' check in the loader.
+                    ' A space at the start of a field is skipped. A comma there ends an empty
+                    ' field, so a,,b gives three fields, unless it is the one after a closing quote.
                     If (c = ","c) Or (c = " "c) Then
-                        '   BLANK FIELD VALUE OR EXTRA DELIMITER, IGNORE IT....
+                        '   BLANK FIELD VALUE OR EXTRA DELIMITER....
+                        If (c = ","c) And (bQuoteClosed = False) Then ARR_FIELDS.Add("")
+                        If (c = ","c) Then bQuoteClosed = False
                         bInStringConstant = False
                     Else
                         '   NO MARKS, JUST APPEND CHARACTER
@@ -330,6 +335,7 @@ Public Class FormImport
                         FieldBuffer.Length = 0
                         ' The comma after a closing quote is read as the first character of the
                         ' next field and skipped by the branch above.
+                        bQuoteClosed = True
                         bInStringConstant = False
                     Else
                         '   NO ENDING DELIMITER YET, ADD CHARACTER TO BUFFER:
@@ -351,8 +357,8 @@ Public Class FormImport
 
         Next c
 
-        '   PRESERVE TRAILING FIELD:
-        If FieldBuffer.Length > 0 Then
+        '   PRESERVE TRAILING FIELD (EMPTY AFTER A TRAILING COMMA):
+        If (FieldBuffer.Length > 0) Or szLine.EndsWith(",") Then
             '   DO NOT FORGET LAST FIELD PASSED UNTERMINATED DUE TO NO TRAILING COMMA
             ARR_FIELDS.Add(FieldBuffer.ToString().Trim())
         End If
@@ -515,10 +521,12 @@ Public Class FormImport
             If m_Data.m_CountyGrids.ContainsKey(szGridName) = True Then
                 '   WE HAVE A VALID GRID FOR COUNTY:
                 nValid += 1
-                If m_Data.m_MemberGrids.ContainsKey(szGridName) = True Then
+                ' Member grids are keyed by HashKey, which carries the gridlet ("SJ1A-12").
+                Dim szKey As String = New GridSelection(szGridName, nGridlet, False, dtBirth, dtDeath, "").HashKey
+                If m_Data.m_MemberGrids.ContainsKey(szKey) = True Then
                     '   GRID EXISTS IN MEMBER TABLE, UPDATE IT:
                     nModified += 1    '   UPDATEs
-                    GS = CType(m_Data.m_MemberGrids.Item(szGridName), GridSelection)
+                    GS = CType(m_Data.m_MemberGrids.Item(szKey), GridSelection)
                     '   UPDATE GRID MEMBERSHIP INFO:
                     GS.m_dtBirth = dtBirth
                     GS.m_dtDeath = dtDeath

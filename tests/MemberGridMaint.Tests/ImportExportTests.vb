@@ -120,17 +120,26 @@ Public Class ImportExportTests
                    If TypeOf F Is FormImport Then
                        LoadAndPost(F, "CL1A,01/01/2020,01/01/2050" & vbLf & "CL1B,01/01/2030" & vbLf, False)
                        LoadAndPost(F, "grid,birth,death" & vbLf & "CL1B,01/01/2030,01/01/2025" & vbLf, True)
-                       LoadAndPost(F, "grid,birth,death" & vbLf & "CL1B,01/01/2030,01/01/2045" & vbLf & "ZZ9,01/01/2030,01/01/2045" & vbLf, True)
+                       LoadAndPost(F, """" & vbLf & "CL1B,01/01/2030,01/01/2045" & vbLf, True)
+                       ' A blank first line before the names; empty cells (between commas, at the end) stay fields.
+                       ' With gridlets on (as server-gridlets.ini), a gridlet listed twice is added once.
+                       CType(F, FormImport).m_AppData.m_bQuickMapGridding = True
+                       CType(F, FormImport).m_AppData.m_bQuickMapGridlets = True
+                       LoadAndPost(F, vbLf & "grid,note,birth,death,remark" & vbLf & "CL1B,,01/01/2030,01/01/2045," & vbLf & "ZZ9,x,01/01/2030,01/01/2045,y" & vbLf & _
+                                   "CL2A-12,,01/01/2030,01/01/2045," & vbLf & "CL2A-12,,01/01/2031,01/01/2045," & vbLf, True)
+                       F.Close()
                    ElseIf TypeOf F Is QuickMapPostGrids Then
                        Modal.ClosePosting(F)
                    End If
                End Sub)
         Assert.Equal(String.Format("Invalid Data on line 2:{0}{0}Found 2 fields, expected 3", vbCrLf), m_M.Boxes(0))
         Assert.Equal(String.Format("Grid CL1B:{0}{0}Grid birth value is after the death value.", vbCrLf), m_M.Boxes(1))
-        Assert.Equal(String.Format("Invalid Grid Detected:{0}{0}ZZ9{0}{0}Continue?", vbCrLf), m_M.Boxes(2))
-        Assert.StartsWith("CONFIRM POST", m_M.Boxes(4))
-        Assert.Equal(New String() {"CL1A", "CL1B"}, ServerGrids("019"))
-        Assert.Equal(New String() {"2", "3"}, szCounts)
+        Assert.Equal("No field names found.", m_M.Boxes(2))
+        Assert.Equal(String.Format("Invalid Grid Detected:{0}{0}ZZ9{0}{0}Continue?", vbCrLf), m_M.Boxes(3))
+        Assert.StartsWith("CONFIRM POST", m_M.Boxes(5))
+        Assert.Contains("There are 1 grids that will be updated.", m_M.Boxes(5))
+        Assert.Equal(New String() {"CL1A", "CL1B", "CL2A"}, ServerGrids("019"))
+        Assert.Equal(New String() {"3", "3"}, szCounts)
     End Sub
 
     <Fact>
