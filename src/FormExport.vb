@@ -161,6 +161,8 @@ Partial Public Class FormExport
         Else
             szFilename = String.Format("{0}\{1}_{2}.CSV", m_szFolder, Me.m_szFilename, szCounty).Replace("\\", "\")
         End If
+        ' A network share's leading "\\" (\\server\share) was made one by the Replace; it is put back.
+        If m_szFolder.StartsWith("\\") Then szFilename = "\" & szFilename
 
         ' Prepare SQL
         sbSQL = New StringBuilder(1024)
