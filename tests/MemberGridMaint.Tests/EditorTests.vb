@@ -177,6 +177,13 @@ Public Class EditorTests
         Assert.False(Grid("SJ1B").m_bModified)
     End Sub
 
+    ' Sets a new expiry date in the grid modify dialog.
+    Private Shared Sub NewExpiry(ByVal F As Form, ByVal dtDeath As Date)
+        Modal.Ctl(Of CheckBox)(F, "CheckBox_NEW_DEATH").Checked = True
+        Modal.Ctl(Of CheckBox)(F, "CheckBox_NEW_DEATH_NEVER").Checked = False
+        Modal.Ctl(Of DateTimePicker)(F, "DateTime_NEW_DEATH").Value = dtDeath
+    End Sub
+
     <Fact>
     Public Sub ManageGrids_NewExpiryForOneDateGroup()
         OpenEditor(m_AppData)
@@ -191,9 +198,7 @@ Public Class EditorTests
                         Modal.Ctl(Of Button)(F, "btnModify").PerformClick()
                         Modal.Ctl(Of Button)(F, "btnOK").PerformClick()
                     Else
-                        Modal.Ctl(Of CheckBox)(F, "CheckBox_NEW_DEATH").Checked = True
-                        Modal.Ctl(Of CheckBox)(F, "CheckBox_NEW_DEATH_NEVER").Checked = False
-                        Modal.Ctl(Of DateTimePicker)(F, "DateTime_NEW_DEATH").Value = New Date(2045, 3, 1)
+                        NewExpiry(F, New Date(2045, 3, 1))
                         Modal.Ctl(Of Button)(F, "btnOK").PerformClick()
                     End If
                 End Sub, Sub() Click("btnManageGrids_Click"))
@@ -224,16 +229,12 @@ Public Class EditorTests
                             Modal.Ctl(Of CheckBox)(F, "CheckBox_NEW_BIRTH").Checked = True
                             Modal.Ctl(Of CheckBox)(F, "CheckBox_NEW_BIRTH_NOW").Checked = False
                             Modal.Ctl(Of DateTimePicker)(F, "DateTime_NEW_BIRTH").Value = New Date(2040, 1, 1, 15, 0, 0)
-                            Modal.Ctl(Of CheckBox)(F, "CheckBox_NEW_DEATH").Checked = True
-                            Modal.Ctl(Of CheckBox)(F, "CheckBox_NEW_DEATH_NEVER").Checked = False
-                            Modal.Ctl(Of DateTimePicker)(F, "DateTime_NEW_DEATH").Value = New Date(2039, 1, 1)
+                            NewExpiry(F, New Date(2039, 1, 1))
                             Modal.Ctl(Of Button)(F, "btnOK").PerformClick()
                             Modal.Ctl(Of CheckBox)(F, "CheckBox_NEW_DEATH_NEVER").Checked = True
                             Modal.Ctl(Of Button)(F, "btnOK").PerformClick()
                         Else
-                            Modal.Ctl(Of CheckBox)(F, "CheckBox_NEW_DEATH").Checked = True
-                            Modal.Ctl(Of CheckBox)(F, "CheckBox_NEW_DEATH_NEVER").Checked = False
-                            Modal.Ctl(Of DateTimePicker)(F, "DateTime_NEW_DEATH").Value = New Date(2045, 3, 1)
+                            NewExpiry(F, New Date(2045, 3, 1))
                             Modal.Ctl(Of Button)(F, "btnOK").PerformClick()
                         End If
                     End Sub, Sub() Click("btnManageGrids_Click"))
