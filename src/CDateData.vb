@@ -68,12 +68,13 @@ Public Class CDateData
         Dim dtNow As DateTime = DateTime.Now
 
         Me.m_GS_EffectiveNow = dtNow
+        Dim dtEarliest As DateTime = Me.NOW_DATE(True)
         ' Also we update the effective date because the
         ' date can't be before the now date (plus the forced future birth, if set).
-        If DateTime.Compare(Me.m_GS_New_EffectiveDate, Me.NOW_DATE(True)) < 0 Then Me.m_GS_New_EffectiveDate = Me.NOW_DATE(True)
+        If DateTime.Compare(Me.m_GS_New_EffectiveDate, dtEarliest) < 0 Then Me.m_GS_New_EffectiveDate = dtEarliest
         If DateTime.Compare(Me.m_GS_New_ExpireDate, dtNow) < 0 Then Me.m_GS_New_ExpireDate = dtNow
         If DateTime.Compare(Me.m_GS_New_ExpireDate, Me.m_GS_New_EffectiveDate) < 0 Then Me.m_GS_New_ExpireDate = Me.m_GS_New_EffectiveDate
-        If DateTime.Compare(Me.m_GS_Current_EffectiveDate, Me.NOW_DATE(True)) < 0 Then Me.m_GS_Current_EffectiveDate = Me.NOW_DATE(True)
+        If DateTime.Compare(Me.m_GS_Current_EffectiveDate, dtEarliest) < 0 Then Me.m_GS_Current_EffectiveDate = dtEarliest
         If DateTime.Compare(Me.m_GS_Current_ExpireDate, dtNow) < 0 Then Me.m_GS_Current_ExpireDate = dtNow
         If DateTime.Compare(Me.m_GS_Current_ExpireDate, Me.m_GS_Current_EffectiveDate) < 0 Then Me.m_GS_Current_ExpireDate = Me.m_GS_Current_EffectiveDate
 
