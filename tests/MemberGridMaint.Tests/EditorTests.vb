@@ -177,11 +177,12 @@ Public Class EditorTests
         Assert.False(Grid("SJ1B").m_bModified)
     End Sub
 
-    ' Sets a new expiry date in the grid modify dialog.
+    ' Sets a new expiry date in the grid modify dialog and presses its OK.
     Private Shared Sub NewExpiry(ByVal F As Form, ByVal dtDeath As Date)
         Modal.Ctl(Of CheckBox)(F, "CheckBox_NEW_DEATH").Checked = True
         Modal.Ctl(Of CheckBox)(F, "CheckBox_NEW_DEATH_NEVER").Checked = False
         Modal.Ctl(Of DateTimePicker)(F, "DateTime_NEW_DEATH").Value = dtDeath
+        Modal.Ctl(Of Button)(F, "btnOK").PerformClick()
     End Sub
 
     <Fact>
@@ -199,7 +200,6 @@ Public Class EditorTests
                         Modal.Ctl(Of Button)(F, "btnOK").PerformClick()
                     Else
                         NewExpiry(F, New Date(2045, 3, 1))
-                        Modal.Ctl(Of Button)(F, "btnOK").PerformClick()
                     End If
                 End Sub, Sub() Click("btnManageGrids_Click"))
         Assert.Equal(New String() {"2019-01-01,2021-06-30,1", "2020-01-01,<Never Expires>,1", "2040-01-01,<Never Expires>,1"}, szRows.ToArray)
@@ -230,12 +230,10 @@ Public Class EditorTests
                             Modal.Ctl(Of CheckBox)(F, "CheckBox_NEW_BIRTH_NOW").Checked = False
                             Modal.Ctl(Of DateTimePicker)(F, "DateTime_NEW_BIRTH").Value = New Date(2040, 1, 1, 15, 0, 0)
                             NewExpiry(F, New Date(2039, 1, 1))
-                            Modal.Ctl(Of Button)(F, "btnOK").PerformClick()
                             Modal.Ctl(Of CheckBox)(F, "CheckBox_NEW_DEATH_NEVER").Checked = True
                             Modal.Ctl(Of Button)(F, "btnOK").PerformClick()
                         Else
                             NewExpiry(F, New Date(2045, 3, 1))
-                            Modal.Ctl(Of Button)(F, "btnOK").PerformClick()
                         End If
                     End Sub, Sub() Click("btnManageGrids_Click"))
         Finally
