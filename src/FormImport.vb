@@ -71,7 +71,7 @@ Public Class FormImport
 
     Private Sub btnLOAD_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLOAD.Click
         Dim szLine As String
-        Dim sbError As String
+        Dim szError As String
         Dim szColumnName As String
         Dim i As Integer
 
@@ -127,8 +127,8 @@ Public Class FormImport
                     ' The first line that is not blank gives the fields; ARR_FIELDS is filled then.
                     If ARR_FIELDS.Count = 0 Then
                         If bFirstLineHasFieldNames = True Then
-                            If PARSE_LINE_CSV(szLine, ARR_FIELDS, sbError) = False Then
-                                MsgBox(sbError, MsgBoxStyle.Exclamation)
+                            If PARSE_LINE_CSV(szLine, ARR_FIELDS, szError) = False Then
+                                MsgBox(szError, MsgBoxStyle.Exclamation)
                                 reader.Close()
                                 Exit Sub
                             End If
@@ -136,8 +136,8 @@ Public Class FormImport
                             bValidDataline = False
                         Else
                             '   NO NAMES IN FIRST ROW:
-                            If PARSE_LINE_CSV(szLine, ARR_FIELDS, sbError) = False Then
-                                MsgBox(sbError, MsgBoxStyle.Exclamation)
+                            If PARSE_LINE_CSV(szLine, ARR_FIELDS, szError) = False Then
+                                MsgBox(szError, MsgBoxStyle.Exclamation)
                                 reader.Close()
                                 Exit Sub
                             End If
@@ -166,8 +166,8 @@ Public Class FormImport
                         ARR_VALUES.Clear()
 
                         '   PARSE AND DISPLAY THE DATA
-                        If PARSE_LINE_CSV(szLine, ARR_VALUES, sbError) = False Then
-                            MsgBox(sbError, MsgBoxStyle.Exclamation)
+                        If PARSE_LINE_CSV(szLine, ARR_VALUES, szError) = False Then
+                            MsgBox(szError, MsgBoxStyle.Exclamation)
                             reader.Close()
                             Exit Sub
                         End If
