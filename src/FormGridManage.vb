@@ -88,7 +88,7 @@ Partial Public Class FormGridManage
         'Below we split the string back into two pieces ... [0] and [1] ... and display
         'each pair as one row with two columns on the listview.
         For Each key As String In al
-            Dim pieces() As String = key.Split(",".ToString)
+            Dim pieces() As String = key.Split(",")
             Dim lvi As ListViewItem = Me.ListView_Effective.Items.Add(pieces(0))
             lvi.SubItems.Add(pieces(1))
             lvi.SubItems.Add("<No Change>")
@@ -115,8 +115,8 @@ Partial Public Class FormGridManage
         Dim szBIRTH2 As String
         Dim szDEATH2 As String
         Dim key As String = String.Format("{0},{1}", szBIRTH, szDEATH)
-        For Each dt As DictionaryEntry In Me.m_Data.m_MemberGrids
-            Dim GS As GridSelection = DirectCast(dt.Value, GridSelection)
+        For Each de As DictionaryEntry In Me.m_Data.m_MemberGrids
+            Dim GS As GridSelection = DirectCast(de.Value, GridSelection)
 
 
             If (GS.m_dtBirth = Me.m_GS_EffectiveNow) Then
@@ -166,9 +166,9 @@ Partial Public Class FormGridManage
         ' With one row selected, the dialog starts from that row's current values. With several
         ' rows it starts from defaults, and the result is written to every selected row.
         If (Me.ListView_Effective.SelectedItems.Count = 1) Then
-            Dim mod1 As ListViewItem = Me.ListView_Effective.SelectedItems(0)
+            Dim lviSelected As ListViewItem = Me.ListView_Effective.SelectedItems(0)
             mod0 = New SelectionAttributeModification(Me.m_GS_EffectiveNow)  'template values
-            Call Me.HELPER_LVI_TO_MOD(mod1, mod0)
+            Call Me.HELPER_LVI_TO_MOD(lviSelected, mod0)
         End If
 
         Dim FGMM As FormGridManageModify = New FormGridManageModify
