@@ -129,18 +129,17 @@ Public Class SelectionAttributeModification
     ''' Local midnight on day 1 of next month; December rolls to January of the next year.
     ''' </summary>
     Public Shared Function FirstDayNextMonth() As Date
-        Dim tmp As Date = DateTime.Now
+        Dim dtNow As Date = DateTime.Now
 
-        Dim nextMonth As Integer = tmp.Month + 1
-        Dim year As Integer = tmp.Year
+        Dim nextMonth As Integer = dtNow.Month + 1
+        Dim year As Integer = dtNow.Year
 
         If nextMonth > 12 Then
             nextMonth = 1
             year = year + 1
         End If
 
-        Dim result As New Date(year, nextMonth, 1, (0), (0), (0))
-        Return result
+        Return New Date(year, nextMonth, 1, 0, 0, 0)
 
     End Function
 
