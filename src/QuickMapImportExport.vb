@@ -215,7 +215,7 @@ Public Class QuickMapImportExport
             Dim szCO As String = drThis("co")
 
             ' Build...
-            sqlb.AppendFormat("EXEC GS_DeleteGridSelection '{0}','{1}','{2}','{3}','A';{4}", CStr(Me.m_AppData.ServerUsername).Replace("'", "''"), Me.m_szMemberCode.Replace("'", "''"), szST.Replace("'", "''"), szCO.Replace("'", "''"), vbCrLf)
+            sqlb.AppendFormat("EXEC GS_DeleteGridSelection '{0}','{1}','{2}','{3}','A';{4}", Me.m_AppData.ServerUsername.Replace("'", "''"), Me.m_szMemberCode.Replace("'", "''"), szST.Replace("'", "''"), szCO.Replace("'", "''"), vbCrLf)
         Next
 
         ' Call Server...
@@ -234,7 +234,7 @@ Public Class QuickMapImportExport
                 ' means some deletes may not have run.
                 MsgBox(String.Format("WARNING: Incomplete response from server.{0}Please verify changes were affected.", vbCrLf), MsgBoxStyle.Exclamation)
             Else
-                MsgBox(String.Format("Operation Completed Successfully."), MsgBoxStyle.Information)
+                MsgBox("Operation Completed Successfully.", MsgBoxStyle.Information)
             End If
 
             ds.Dispose()
