@@ -165,7 +165,7 @@ ExitProc:
             Return
         End If
 
-        Dim nSourceToSet As Integer = 255 'Leave the source as whatever it was (by default 0xFF as existing)
+        Dim nGridlet As Integer = 255 'The whole grid (0xFF), as for an existing selection
 
         Dim SELECTION As GridSelection = Nothing
         Dim nTotalChanged As Integer = 0
@@ -175,7 +175,7 @@ ExitProc:
             SELECTION = Me.m_Data.m_MemberGrids(szKey)
             If SELECTION Is Nothing Then
                 'its new
-                SELECTION = New GridSelection(szGrid, nSourceToSet, True, Me.m_DATES.NEW_BIRTH, Me.m_DATES.NEW_DEATH, Me.m_szDefaultRemarks)
+                SELECTION = New GridSelection(szGrid, nGridlet, True, Me.m_DATES.NEW_BIRTH, Me.m_DATES.NEW_DEATH, Me.m_szDefaultRemarks)
                 Me.m_Data.m_MemberGrids.Add(SELECTION.HashKey, SELECTION)
                 nTotalChanged += 1
             Else
@@ -202,8 +202,6 @@ ExitProc:
             Return
         End If
 
-
-        Dim nSourceToSet As Integer = 255 'Leave the source as whatever it was (by default 0xFF as existing)
 
         Dim SELECTION As GridSelection = Nothing
         Dim nTotalChanged As Integer = 0
