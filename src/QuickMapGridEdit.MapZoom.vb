@@ -41,7 +41,7 @@ Partial Public Class QuickMapGridEdit
         ' The magenta fill is the background colour that is made transparent at the end.
         g.FillRectangle(Brushes.Magenta, 0, 0, Me.Map.Width, Me.Map.Height)
 
-        Dim oNewtin As Lanletra = m_Data.m_AppData.m_Lanletra
+        Dim oLanletra As Lanletra = m_Data.m_AppData.m_Lanletra
 
         szCmd = "QMBulk;getshapes;" & szState & ";" & szCounty & ";" & szStreetLayer & ";fullname:cfcc2:isalt;;" & _
                     m_MapCoords.Top & ";" & _
@@ -50,7 +50,7 @@ Partial Public Class QuickMapGridEdit
                     m_MapCoords.Right & _
                     ";False"
 
-        szCmd = oNewtin.GetCommand(szCmd, True)
+        szCmd = oLanletra.GetCommand(szCmd, True)
 
 
         tokens = CType(szCmd, String).Split(";")
