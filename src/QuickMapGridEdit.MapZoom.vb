@@ -53,7 +53,7 @@ Partial Public Class QuickMapGridEdit
         szCmd = oLanletra.GetCommand(szCmd, True)
 
 
-        tokens = CType(szCmd, String).Split(";")
+        tokens = szCmd.Split(";")
         uniquemapLines = New SortedList
 
 
@@ -714,7 +714,7 @@ Partial Public Class QuickMapGridEdit
 
                     If (nAltitude <= 5000) And (nAltitude > 0) Then
 
-                        GetOrthoStreetsNewStreetsLayer(state, county, CInt(Val(altitude)), szAltStreetLayer)
+                        GetOrthoStreetsNewStreetsLayer(state, county, nAltitude, szAltStreetLayer)
 
                     End If
                 End If
