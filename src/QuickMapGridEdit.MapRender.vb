@@ -711,13 +711,13 @@ Partial Public Class QuickMapGridEdit
         Dim temp As New SizeF
         Dim StrFmt As New Drawing.StringFormat
 
-        Dim dLongestXPixels As Integer, number_of_lines_filled As Integer
+        Dim nCharactersFitted As Integer, number_of_lines_filled As Integer
 
         coord = gd.Extent(m_MapCoords)
 
         centroid = gd.Centroid.ToPixPointF(m_MapCoords)
 
-        temp = G.MeasureString(gd.Name, font_text, measure_area, StrFmt, dLongestXPixels, number_of_lines_filled)
+        temp = G.MeasureString(gd.Name, font_text, measure_area, StrFmt, nCharactersFitted, number_of_lines_filled)
 
         ' Centred labels sit on the centroid shifted by half the text size. For example, 60x14
         ' text at centroid (200,100) starts at (170,93). Otherwise the label starts at the
