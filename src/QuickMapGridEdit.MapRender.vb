@@ -26,9 +26,9 @@ Partial Public Class QuickMapGridEdit
 #End Region
 
     Private Sub Map_Render(ByRef G As Graphics)
-        Dim e As Boolean = False
+        Dim bDisplayGridNames As Boolean = False
         Dim bGridlets As Boolean
-        Dim f As Boolean = False
+        Dim bDisplayGridDates As Boolean = False
         Dim bbox_screen As New MapRect
         Dim bbox_grid As New MapRect
 
@@ -43,18 +43,18 @@ Partial Public Class QuickMapGridEdit
             m_dtReferenceDate = Now()
         End If
 
-        ' e turns grid names on and f turns grid dates on. Names show for altitudes 0 through
+        ' Names show for altitudes 0 through
         ' 5000. Dates also need the dates box and an altitude of 1 through 3000, so at altitude 0
         ' names show without dates.
-        e = Me.CheckBoxGridNames.Checked
+        bDisplayGridNames = Me.CheckBoxGridNames.Checked
 
-        f = False
-        If (e = True) Then
+        bDisplayGridDates = False
+        If (bDisplayGridNames = True) Then
             If (((m_nAltitude < 0) Or (m_nAltitude > 5000)) = True) Then
-                e = False
+                bDisplayGridNames = False
             ElseIf (Me.CheckBoxGridDates.Checked = True) Then
                 If (((m_nAltitude > 0) And (m_nAltitude <= 3000)) = True) Then
-                    f = True
+                    bDisplayGridDates = True
                 End If
             End If
         End If
@@ -173,7 +173,7 @@ Partial Public Class QuickMapGridEdit
                                     G.DrawPolygon(Pen_CountyGrids, PixPoints)
                                 Next
 
-                                If (e = True) Then
+                                If (bDisplayGridNames = True) Then
                                     Me.Map_DrawTextGD(polygonScreen, poly, G, False, Nothing)
                                 End If
                             End If
@@ -299,8 +299,8 @@ Partial Public Class QuickMapGridEdit
                                 G.FillPolygon(Brush_P, PixPoints)
                             Next
 
-                            If (e = True) Then
-                                Map_DrawTextGD2(polygonScreen, p, G, f, poly_selection)
+                            If (bDisplayGridNames = True) Then
+                                Map_DrawTextGD2(polygonScreen, p, G, bDisplayGridDates, poly_selection)
                             End If
                         End If
                     End If
@@ -332,7 +332,7 @@ Partial Public Class QuickMapGridEdit
                 ' Draw grids first, then gridlets
 
                 If (bDrawGrids_AllStatii = True) Then
-                    Me.Map_Render_MemberGrids(G, bbox_screen, bbox_grid, e, f)
+                    Me.Map_Render_MemberGrids(G, bbox_screen, bbox_grid, bDisplayGridNames, bDisplayGridDates)
                 End If
 
                 If (bGridlets = True) Then
@@ -346,14 +346,14 @@ Partial Public Class QuickMapGridEdit
                 End If
 
                 If (bDrawGrids_AllStatii = True) Then
-                    Me.Map_Render_MemberGrids(G, bbox_screen, bbox_grid, e, f)
+                    Me.Map_Render_MemberGrids(G, bbox_screen, bbox_grid, bDisplayGridNames, bDisplayGridDates)
                 End If
             End If
         Else
             ' Always draw grids first, then gridlets
 
             If (bDrawGrids_AllStatii = True) Then
-                Me.Map_Render_MemberGrids(G, bbox_screen, bbox_grid, e, f)
+                Me.Map_Render_MemberGrids(G, bbox_screen, bbox_grid, bDisplayGridNames, bDisplayGridDates)
             End If
 
             If (bGridlets = True) Then
