@@ -219,8 +219,8 @@ Partial Public Class QuickMapGridEdit
 			' Draw a new rectangle (we need to squeeze it down to the same proportions as
 			' the Map; we'll use the width as our reference)
 			'--------------------------------------------------------------------------------
-			ptCur.X = CType(Map.PointToClient(Control.MousePosition).X, Integer)
-			ptCur.Y = CType(Map.PointToClient(Control.MousePosition).Y, Integer)
+			ptCur.X = Map.PointToClient(Control.MousePosition).X
+			ptCur.Y = Map.PointToClient(Control.MousePosition).Y
 
 			' Squeeze the rect into the same ratio as the Map
 			ptCur.X = CInt((ptCur.Y - m_ZoomStartPoint.Y) * (Map.Width / Map.Height) * Sign(ptCur.Y - m_ZoomStartPoint.Y) * _
@@ -301,8 +301,8 @@ Partial Public Class QuickMapGridEdit
 						Dim ptFrom As Point = CType(m_Measures.Item(m_Measures.Count), Point)
 						Dim ptTo As Point
 
-						ptTo.X = CType(Map.PointToClient(Control.MousePosition).X, Integer)
-						ptTo.Y = CType(Map.PointToClient(Control.MousePosition).Y, Integer)
+						ptTo.X = Map.PointToClient(Control.MousePosition).X
+						ptTo.Y = Map.PointToClient(Control.MousePosition).Y
 						DrawXorLine(Map, ptFrom, ptTo)
 
 						m_Measure_LastLine.Push(ptFrom)
@@ -367,8 +367,8 @@ Partial Public Class QuickMapGridEdit
 					'--------------------------------------------------------------------------------
 					' Get the point clicked and calculate the county poly based on that click event
 					'--------------------------------------------------------------------------------
-					Dim ClickPoint As PolyMap.MapPoint = New PolyMap.MapPoint(CType(Map.PointToClient(Control.MousePosition).X, Integer), _
-												   CType(Map.PointToClient(Control.MousePosition).Y, Integer), _
+					Dim ClickPoint As PolyMap.MapPoint = New PolyMap.MapPoint(Map.PointToClient(Control.MousePosition).X, _
+												   Map.PointToClient(Control.MousePosition).Y, _
 												   Me.m_MapCoords, "")
 
 					' Read the cached county before the lookup, because Map_GetCountyPolyFromPoint
@@ -465,8 +465,8 @@ Partial Public Class QuickMapGridEdit
 			Not m_bZooming Then
 			m_bZooming = True
 			m_ZoomStartPoint = New Point _
-				(CType(Map.PointToClient(Control.MousePosition).X, Integer), _
-				 CType(Map.PointToClient(Control.MousePosition).Y, Integer))
+				(Map.PointToClient(Control.MousePosition).X, _
+				 Map.PointToClient(Control.MousePosition).Y)
 			m_ZoomLast = New Stack
 			Exit Sub
 		End If
@@ -485,8 +485,8 @@ Partial Public Class QuickMapGridEdit
 
 		' The cache was cleared just above, so this lookup does a full search. It then leaves this
 		' county cached, and in county mode later moves inside the same county do nothing.
-		ClickPoint = New PolyMap.MapPoint(CType(Map.PointToClient(Control.MousePosition).X, Integer), _
-									   CType(Map.PointToClient(Control.MousePosition).Y, Integer), _
+		ClickPoint = New PolyMap.MapPoint(Map.PointToClient(Control.MousePosition).X, _
+									   Map.PointToClient(Control.MousePosition).Y, _
 									   Me.m_MapCoords, "")
 		objCountyPoly = Map_GetCountyPolyFromPoint(ClickPoint)
 		If objCountyPoly Is Nothing Then Exit Sub
