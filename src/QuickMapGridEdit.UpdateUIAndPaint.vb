@@ -410,8 +410,7 @@ Private Sub UpdateUI()
                     ' over the grids.
                     attrLayer.SetColorKey(Color.Magenta, Color.Magenta, System.Drawing.Imaging.ColorAdjustType.Bitmap)
 
-                    Dim newPt As New Point(4, 4)
-                    Dim ptLayer As New System.Drawing.Point(newPt.X, newPt.Y)
+                    Dim ptLayer As New System.Drawing.Point(4, 4)
                     Dim rectLayer As New Rectangle(ptLayer.X, ptLayer.Y, m_OrthoStreetsNewStreetsLayer.Width, m_OrthoStreetsNewStreetsLayer.Height)
 
                     ' The destination is the layer's own size at (4,4), but the source starts at
