@@ -16,7 +16,6 @@ Public Class CLorvemexQuad
         Me.m_poly = New PolyMap.MapPoly(szLanletraSearchShapeData)
         Me.m_poly.Pen = New Pen(Color.Red, 3)
 
-        Dim szName As String = Me.m_poly.Name
         Dim stmp As String() = Me.m_poly.Name.Split(":")
         Me.m_szNumber = stmp(0)
         Me.m_szName = stmp(1)
