@@ -108,7 +108,7 @@ Partial Class QuickMapGridEdit
         Me.tbImageGreen = New System.Windows.Forms.TrackBar
         Me.Label35 = New System.Windows.Forms.Label
         Me.tbImageBlue = New System.Windows.Forms.TrackBar
-        Me.lbl235243 = New System.Windows.Forms.Label
+        Me.lblImageGamma = New System.Windows.Forms.Label
         Me.tbImageGamma = New System.Windows.Forms.TrackBar
         Me.txtImageGreen = New System.Windows.Forms.TextBox
         Me.txtImageBlue = New System.Windows.Forms.TextBox
@@ -1105,7 +1105,7 @@ Partial Class QuickMapGridEdit
         Me.GroupBox1.Controls.Add(Me.tbImageGreen)
         Me.GroupBox1.Controls.Add(Me.Label35)
         Me.GroupBox1.Controls.Add(Me.tbImageBlue)
-        Me.GroupBox1.Controls.Add(Me.lbl235243)
+        Me.GroupBox1.Controls.Add(Me.lblImageGamma)
         Me.GroupBox1.Controls.Add(Me.tbImageGamma)
         Me.GroupBox1.Controls.Add(Me.txtImageGreen)
         Me.GroupBox1.Controls.Add(Me.txtImageBlue)
@@ -1183,14 +1183,14 @@ Partial Class QuickMapGridEdit
         Me.tbImageBlue.TabIndex = 5
         Me.tbImageBlue.Value = 10
         '
-        'lbl235243
+        'lblImageGamma
         '
-        Me.lbl235243.Location = New System.Drawing.Point(8, 168)
-        Me.lbl235243.Name = "lbl235243"
-        Me.lbl235243.Size = New System.Drawing.Size(48, 24)
-        Me.lbl235243.TabIndex = 9
-        Me.lbl235243.Text = "Gamma"
-        Me.lbl235243.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.lblImageGamma.Location = New System.Drawing.Point(8, 168)
+        Me.lblImageGamma.Name = "lblImageGamma"
+        Me.lblImageGamma.Size = New System.Drawing.Size(48, 24)
+        Me.lblImageGamma.TabIndex = 9
+        Me.lblImageGamma.Text = "Gamma"
+        Me.lblImageGamma.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
         'tbImageGamma
         '

@@ -164,7 +164,7 @@ Partial Public Class QuickMapGridEdit
     Friend WithEvents ListBoxIntersections As System.Windows.Forms.ListBox
     Friend WithEvents TabIntersection As System.Windows.Forms.TabPage
     Friend WithEvents btnSearchCross As System.Windows.Forms.Button
-    Friend WithEvents lbl235243 As System.Windows.Forms.Label
+    Friend WithEvents lblImageGamma As System.Windows.Forms.Label
     Friend WithEvents btnSwapStreetAndCross As System.Windows.Forms.Button
     Friend WithEvents txtSearch_State As System.Windows.Forms.TextBox
     Friend WithEvents txtSearch_County As System.Windows.Forms.TextBox
