@@ -1,13 +1,4 @@
-Imports CoreUtils
-Imports ApplicationGlobals
 Imports MemberGridMaint.PolyMap
-Imports GlobalSettingsNamespace
-
-#If TARGET_DB = "ACCESS" Then
-  Imports System.Data.OleDb  ' Access
-#ElseIf TARGET_DB = "MYSQL" Then
-  Imports MySql.Data.MySqlClient  ' MySQL
-#End If
 
 Partial Public Class QuickMapGridEdit
   Inherits System.Windows.Forms.Form
