@@ -16,14 +16,11 @@ Partial Public Class QuickMapGridEdit
 
     'Form overrides dispose to clean up the component list.
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
-        ' Managed components are released only on an explicit Dispose, not from the finalizer,
-        ' where they may already have been finalized.
         If disposing Then
             If Not (components Is Nothing) Then
                 components.Dispose()
             End If
         End If
-        ' Runs on both paths so the base form always releases its own resources.
         MyBase.Dispose(disposing)
     End Sub
 
@@ -82,14 +79,8 @@ Partial Public Class QuickMapGridEdit
     Private m_bFormLoadFinished As Boolean = False
     Private m_bMinimized As Boolean = False
     Private m_LastWindowState As FormWindowState = FormWindowState.Maximized
-    ''' <summary>
-    ''' Stack is last-in, first-out: the most recently pushed entry comes back first.
-    ''' </summary>
     Private m_ZoomLast As New Stack
 
-    ''' <summary>
-    ''' Dim at class level declares a Private field.
-    ''' </summary>
     Dim m_bSearchTabOpen As Boolean = False
     Dim m_Abbr As New Abbr
     Dim m_StreetSearchParam As New StreetSearchParam
@@ -127,15 +118,8 @@ Partial Public Class QuickMapGridEdit
     Private m_Brushes_Poly(9) As HatchBrush
 
 
-    ''' <summary>
-    ''' Hashtable keys are unique: Add with an existing key throws, while assigning through the
-    ''' indexer replaces the value.
-    ''' </summary>
     Dim m_Bullseye As New System.Collections.Hashtable
     Dim m_Measures As New Collection
-    ''' <summary>
-    ''' Last-in, first-out, so the most recently pushed line is the first one popped.
-    ''' </summary>
     Dim m_Measure_LastLine As New Stack
     Dim DistanceDraw As New PolyMap.MapLine
 

@@ -14,20 +14,11 @@ Imports MemberGridMaint.GridManagement.classGridManagement
 Partial Public Class QuickMapGridEdit
     Inherits System.Windows.Forms.Form
 #Region " Form Variables and Initialization "
-    ''' <summary>
-    ''' A WithEvents field binds Handles clauses to whatever control it currently refers to.
-    ''' Assigning a new control moves those handlers to it, and renaming the field breaks every
-    ''' Handles clause that names it.
-    ''' </summary>
     Friend WithEvents Label9 As System.Windows.Forms.Label
     Friend WithEvents Label8 As System.Windows.Forms.Label
     Friend WithEvents Label7 As System.Windows.Forms.Label
     Friend WithEvents Map As System.Windows.Forms.PictureBox
     Friend WithEvents StatusBar As System.Windows.Forms.StatusBar
-    ''' <summary>
-    ''' These fields are public, so code outside the form can read and set them before or after it
-    ''' is shown.
-    ''' </summary>
     Public m_szLockString As String
 
     Private m_OrthoStreetsNewStreetsLayer As System.Drawing.Image
@@ -49,9 +40,6 @@ Partial Public Class QuickMapGridEdit
 
     Private m_FormModeGridlets As Boolean
 
-    ''' <summary>
-    ''' This starts as MouseButtons.None, which is the zero value.
-    ''' </summary>
     Private m_MapMouseDownButton As MouseButtons
 
     Private m_polyLastCountyPolyClicked As MapPoly
@@ -80,9 +68,6 @@ Partial Public Class QuickMapGridEdit
 
 #Region " Mouse Variables "
     Private m_bZooming As Boolean
-    ''' <summary>
-    ''' Point is a structure, so this starts at (0, 0) and is never Nothing.
-    ''' </summary>
     Private m_ZoomStartPoint As Point
 #End Region
 
@@ -118,9 +103,6 @@ Partial Public Class QuickMapGridEdit
     Private m_nGridListReport_IDX As Integer
 
     Private m_PrintData As ArrayList
-    ''' <summary>
-    ''' All four flags are Boolean and start False until set.
-    ''' </summary>
     Private m_bReportGridDates, m_bReportGridTimes, m_bReportIncludeExpiredGrids, m_bReportGridRemarks As Boolean
 
     Private components As System.ComponentModel.IContainer
