@@ -30,7 +30,6 @@ Partial Public Class QuickMapGridEdit
         Dim uniquemapLines As SortedList
         Dim count As Integer
         Dim poly As PolyMap.MapPoly
-        Dim counter As Integer
 
 
         Dim rect As System.Drawing.Rectangle
@@ -106,8 +105,6 @@ Partial Public Class QuickMapGridEdit
 
         penStreetOutlineBase.EndCap = Drawing2D.LineCap.Round
 
-        counter = nAltitude
-
         ' draw outline
 
         For Each mapLine As PolyMap.MapLine In uniquemapLines.Values
@@ -118,26 +115,26 @@ Partial Public Class QuickMapGridEdit
                 penStreetOutlineBase.Color = Color.Red
                 Select Case mapLine.Name.Split(":")(1)
                     Case "A1"
-                        If counter < 1000 Then
+                        If nAltitude < 1000 Then
                             penStreetOutlineBase.Width = 9
                         Else
                             penStreetOutlineBase.Width = 7
                         End If
                     Case "A2"
-                        If counter < 1000 Then
+                        If nAltitude < 1000 Then
                             penStreetOutlineBase.Width = 8
                         Else
                             penStreetOutlineBase.Width = 6
                         End If
                     Case "A3"
-                        If counter < 1000 Then
+                        If nAltitude < 1000 Then
                             penStreetOutlineBase.Width = 6
                         Else
                             penStreetOutlineBase.Color = Color.Gray
                             penStreetOutlineBase.Width = 4
                         End If
                     Case Else
-                        If counter < 1000 Then
+                        If nAltitude < 1000 Then
                             penStreetOutlineBase.Width = 7
                         Else
                             penStreetOutlineBase.Width = 3
@@ -160,7 +157,7 @@ Partial Public Class QuickMapGridEdit
             For Each p As PolyMap.MapPoints In mapLine.Parts.Part
                 Select Case mapLine.Name.Split(":")(1)
                     Case "A1"
-                        If counter < 1000 Then
+                        If nAltitude < 1000 Then
                             penStreetOutlineBase.Color = clrA1
                             penStreetOutlineBase.Width = 7
                         Else
@@ -168,7 +165,7 @@ Partial Public Class QuickMapGridEdit
                             penStreetOutlineBase.Width = 5
                         End If
                     Case "A2"
-                        If counter < 1000 Then
+                        If nAltitude < 1000 Then
                             penStreetOutlineBase.Color = clrA2
                             penStreetOutlineBase.Width = 6
                         Else
@@ -176,7 +173,7 @@ Partial Public Class QuickMapGridEdit
                             penStreetOutlineBase.Width = 4
                         End If
                     Case "A3"
-                        If counter < 1000 Then
+                        If nAltitude < 1000 Then
                             penStreetOutlineBase.Color = clrA3
                             penStreetOutlineBase.Width = 4
                         Else
@@ -184,7 +181,7 @@ Partial Public Class QuickMapGridEdit
                             penStreetOutlineBase.Width = 2
                         End If
                     Case Else
-                        If counter < 1000 Then
+                        If nAltitude < 1000 Then
                             penStreetOutlineBase.Color = clrOth
                             penStreetOutlineBase.Width = 5
                         Else
@@ -214,11 +211,11 @@ Partial Public Class QuickMapGridEdit
 
             ' Class codes ending in 4 lose their label above 3000, and all labels are hidden above
             ' 10000.
-            If counter > 3000 And szCFCC.EndsWith("4") Then
+            If nAltitude > 3000 And szCFCC.EndsWith("4") Then
                 szStreetAbrev = ""
             End If
 
-            If counter > 10000 Then
+            If nAltitude > 10000 Then
                 szStreetAbrev = ""
             End If
 
@@ -226,7 +223,7 @@ Partial Public Class QuickMapGridEdit
 
                 Dim segments() As PolyMap.MapLineSegment
 
-                If counter >= 1500 Then
+                If nAltitude >= 1500 Then
                     segments = mapLine.ToMapPoints.ToLineSegments(False)
                 Else
                     segments = mapLine.Simplify(0.00005).ToMapPoints.ToLineSegments(False)
@@ -427,7 +424,7 @@ Partial Public Class QuickMapGridEdit
                                 ' altitude 1500 or more and on lines whose flag field is 0. The
                                 ' shortened name stays in use for the remaining segments of this
                                 ' line.
-                                If (Not bDrawn) And ((counter >= 1500) And (nLoCad = 0)) Then
+                                If (Not bDrawn) And ((nAltitude >= 1500) And (nLoCad = 0)) Then
 
                                     szStreetAbrev = Proper(StreetRoot(szStreetAbrev)) ' trim the type and ditch case change
 
@@ -519,7 +516,7 @@ Partial Public Class QuickMapGridEdit
 
                     Dim segments() As PolyMap.MapLineSegment
 
-                    If counter >= 1500 Then
+                    If nAltitude >= 1500 Then
                         segments = mapLine.ToMapPoints.ToLineSegments(False)
                     Else
                         segments = mapLine.Simplify(0.00005).ToMapPoints.ToLineSegments(False)
