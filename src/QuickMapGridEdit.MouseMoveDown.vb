@@ -1,4 +1,3 @@
-Imports MemberGridMaint.CGlobals
 Imports MemberGridMaint.GridSelection
 Imports MemberGridMaint.PolyMap
 Imports System.Math

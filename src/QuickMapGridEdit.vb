@@ -1,15 +1,9 @@
 Imports MemberGridMaint.PolyMap
 Imports System.Drawing.Drawing2D
-Imports MemberGridMaint.AgencyAssistance
 Imports MemberGridMaint.GridSelection
-Imports MemberGridMaint.MembersAssistance
 Imports System.Threading
 Imports System.Drawing.Printing
 Imports System.Security.Principal
-Imports MemberGridMaint.Globals
-Imports MemberGridMaint.QuickMapStart
-Imports MemberGridMaint.TopoMaps
-Imports MemberGridMaint.GridManagement.classGridManagement
 
 Partial Public Class QuickMapGridEdit
     Inherits System.Windows.Forms.Form
