@@ -22,15 +22,15 @@ Public Class Form1
 
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim sg As String = "MemberGridMaint"
-        Dim dm As New Lanletra
+        Dim szProgramName As String = "MemberGridMaint"
+        Dim oLanletra As New Lanletra
         Dim szT As String
-        szT = dm.LiveUpdate()
+        szT = oLanletra.LiveUpdate()
         ' Only a "WEB" live-update result requires a web login. A login failure ends the process
         ' at once.
         If (szT = "WEB") Then
             Dim szError As String
-            szError = dm.LoginFromWeb(sg)
+            szError = oLanletra.LoginFromWeb(szProgramName)
             If (szError <> "OK") Then
                 MsgBox(szError, vbOKOnly + vbCritical, Nothing)
                 End
@@ -39,7 +39,7 @@ Public Class Form1
 
         ' The session is stored before InitialLoad, so FormInit receives m_AppData with it already
         ' attached.
-        m_AppData.m_Lanletra = dm
+        m_AppData.m_Lanletra = oLanletra
         If (InitialLoad(False) = False) Then
             MsgBox(String.Format("Startup Error:{0}{0}{1}", vbNewLine, m_AppData.m_szLastError), vbOKOnly + vbExclamation + vbDefaultButton1, "Startup Error")
             Me.m_bExiting = True
