@@ -365,17 +365,16 @@ Public Class Form1
                 Return (True)
             End If
 
-            Dim szHostEnum As Boolean = False
             Dim szEntries As String
             szEntries = Me.m_AppData.m_Lanletra.GetCommand("GetIni;geminis=", True)
             ' Trims carriage returns and line feeds from both ends so the last entry carries no
             ' line ending.
             szEntries = szEntries.Trim(vbCr, vbCr, vbLf)
-			Dim dirs As System.Net.IPHostEntry = System.Net.Dns.GetHostByName(Me.m_AppData.m_Lanletra.web_host)
+			Dim hostEntry As System.Net.IPHostEntry = System.Net.Dns.GetHostByName(Me.m_AppData.m_Lanletra.web_host)
 			' The current server is compared as "first resolved IP:port", so a geminis entry
 			' matches it only if written in that same numeric form. A host name entry for the same
 			' server is not skipped.
-			Dim szCurrentHost As String = String.Format("{0}:{1}", dirs.AddressList(0).ToString(), Me.m_AppData.m_Lanletra.web_port)
+			Dim szCurrentHost As String = String.Format("{0}:{1}", hostEntry.AddressList(0).ToString(), Me.m_AppData.m_Lanletra.web_port)
 			Dim entries() As String
             Dim entry As String
             ' The reply is expected as "name=entry1,entry2,...". Everything after the first "=" is
@@ -441,38 +440,38 @@ Public Class Form1
             End If
             MsgBox(String.Format("Maintenance is NOT allowed on the current server.{0}Redirecting to server where maintenance is allowed.", vbNewLine), MsgBoxStyle.OKOnly + MsgBoxStyle.Information)
 
-            Dim szHostEnum As Boolean = False
+            Dim bFoundOtherHost As Boolean = False
             szIni = Me.m_AppData.m_Lanletra.GetCommand("GetIni;geminis=", True)
             szIni = szIni.Trim(vbCr, vbCr, vbLf)
-            Dim dirs As System.Net.IPHostEntry = System.Net.Dns.GetHostByName(Me.m_AppData.m_Lanletra.web_host)
-			Dim szCurrentHost As String = String.Format("{0}:{1}", dirs.AddressList(0).ToString(), Me.m_AppData.m_Lanletra.web_port)
+            Dim hostEntry As System.Net.IPHostEntry = System.Net.Dns.GetHostByName(Me.m_AppData.m_Lanletra.web_host)
+			Dim szCurrentHost As String = String.Format("{0}:{1}", hostEntry.AddressList(0).ToString(), Me.m_AppData.m_Lanletra.web_port)
 			Dim entries() As String
             Dim entry As String
             entries = szIni.Substring(szIni.IndexOf("=") + 1).Split(",")
             For Each entry In entries
                 If (entry.Trim <> szCurrentHost) Then
-                    szHostEnum = True
+                    bFoundOtherHost = True
                     Exit For
                 End If
             Next
-            If (szHostEnum = False) Then
+            If (bFoundOtherHost = False) Then
                 Return (False)
             End If
 
             Dim splitEntry As String() = entry.Split(":")
-            Dim nPort As Integer, nHost As String
+            Dim nPort As Integer, szHost As String
             If (splitEntry.Length = 1) Then
-                nHost = splitEntry(0)
+                szHost = splitEntry(0)
                 nPort = 80
             Else
-                nHost = splitEntry(0)
+                szHost = splitEntry(0)
                 nPort = Integer.Parse(splitEntry(1))
             End If
 
             '== Connect info, same as web site.
             Dim A As String = Me.m_AppData.m_Lanletra.account
             Dim P As String = Me.m_AppData.m_Lanletra.password
-            Me.m_AppData.SetConnectionInfo(nHost, nPort, A, P, Me.m_AppData.ServerLoginTime)
+            Me.m_AppData.SetConnectionInfo(szHost, nPort, A, P, Me.m_AppData.ServerLoginTime)
             '== Test if we can map.
             szIni = Me.m_AppData.m_Lanletra.GetCommand("GetIni;AllowShapeMaintenance=", True)
             If (szIni.ToUpper.IndexOf("=TRUE") > 0) Then
