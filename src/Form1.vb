@@ -175,7 +175,7 @@ Public Class Form1
     End Function
 
     Private Sub UpdateUI()
-        Dim bAllowMaintenance As Boolean
+        Dim bReadOnly As Boolean
         Dim member_sel As Integer
         Dim counties_sel As Integer
         Dim szMemberAccess As String
@@ -184,22 +184,22 @@ Public Class Form1
 
         member_sel = Me.ListViewMembers.SelectedItems.Count
         counties_sel = Me.ListViewCounty.SelectedItems.Count
-        bAllowMaintenance = True
+        bReadOnly = True
 
         If (member_sel = 1) Then
             Dim item As ListViewItem
             item = Me.ListViewMembers.SelectedItems(0)
             szMemberAccess = item.SubItems(1).Text
             ' Edit is allowed only when the access text has "EDIT" after its first character, as
-            ' in "VIEW/EDIT" (index 5). "VIEW" stays False here, which keeps btnEdit disabled
+            ' in "VIEW/EDIT" (index 5). "VIEW" leaves bReadOnly True, which keeps btnEdit disabled
             ' through the Not below.
             If (szMemberAccess.IndexOf("EDIT") > 0) Then
-                bAllowMaintenance = False
+                bReadOnly = False
             End If
         End If
 
         If (member_sel = 1 And counties_sel = 1) Then
-            Me.btnEdit.Enabled = Not (bAllowMaintenance)
+            Me.btnEdit.Enabled = Not (bReadOnly)
             Me.btnView.Enabled = True
         Else
             Me.btnEdit.Enabled = False
@@ -825,16 +825,16 @@ Public Class Form1
 		Dim szMemberCode As String
 		Dim member_id As Integer
 		Dim szMemberAccess As String
-		Dim bAllowMaintenance As Boolean
+		Dim bReadOnly As Boolean
 
 		'== Member must have been selected ...
 		item = Me.ListViewMembers.SelectedItems(0)
 		member_id = CInt(item.Tag)
 		szMemberCode = item.Text
 		szMemberAccess = item.SubItems(1).Text
-		bAllowMaintenance = True
+		bReadOnly = True
 		If (szMemberAccess.IndexOf("EDIT") > 0) Then
-			bAllowMaintenance = False
+			bReadOnly = False
 		End If
         Dim ds As DataSet = Nothing
         Dim builder As New System.Text.StringBuilder(1024)
@@ -861,9 +861,9 @@ Public Class Form1
         F.m_AppData = Me.m_AppData
 		F.m_szMemberCode = szMemberCode
 		F.m_nMemberID = member_id
-		' bAllowMaintenance is True unless the access text contains "EDIT", so members shown as
+		' bReadOnly is True unless the access text contains "EDIT", so members shown as
 		' "VIEW" open the import/export form read-only.
-		F.m_bReadOnly = bAllowMaintenance
+		F.m_bReadOnly = bReadOnly
 		F.m_szLockString = szLockString
         F.m_DS_GRID_COUNTS = ds
         F.ShowDialog(Me)
