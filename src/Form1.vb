@@ -680,7 +680,6 @@ Public Class Form1
 		Dim W As StreamWriter
 		Dim szFileName As String
 		Dim szData As String
-        Dim szPolygon As String
         Dim dtStart As DateTime
 
         While True
@@ -730,9 +729,8 @@ Public Class Form1
 		Dim grids As New Collection
 		For nIndex As Integer = 1 To A.Length - 1
 			szReply = A(nIndex)
-			szPolygon = szReply
 
-			Dim objPoly As New MapPoly(szPolygon)
+			Dim objPoly As New MapPoly(szReply)
 			objPoly.Pen = New Pen(Color.Red, 3)
 			grids.Add(objPoly)
 		Next
