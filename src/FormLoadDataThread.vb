@@ -92,7 +92,7 @@ Public Class FormLoadDataThread
         Dim aryFields() As String
         Dim ii As Integer
 
-        Dim szCurrPart As String
+        Dim szRemark As String
 
         Dim dtTimeDiff As TimeSpan = New TimeSpan(1, 0, 0)
 
@@ -226,7 +226,7 @@ lblGetGrids:
 
         ' One hour before the current time.
         dtStaleDate = DateTime.Now
-        dtStaleDate = dtStaleDate.Subtract((dtTimeDiff))
+        dtStaleDate = dtStaleDate.Subtract(dtTimeDiff)
 
         If m_Param.m_AppData.Gridlets = False Then szGridlet = CStr(255)
         For Each dr In dsMemberGrids.Tables(0).Rows
@@ -257,20 +257,20 @@ lblGetGrids:
 
                 If m_Param.m_bPolygonRemarks Then
                     If Not IsDBNull(dr("remark")) Then
-                        szCurrPart = CStr(dr("remark"))
+                        szRemark = CStr(dr("remark"))
                     Else
-                        szCurrPart = ""
+                        szRemark = ""
                     End If
 
                     ' Two separate GridSelection objects are built, so edits to m_MemberGrids
                     ' leave m_MemberGridsUnmodified unchanged. A repeated HashKey makes Add throw,
                     ' and the whole load then fails through Run's Catch.
                     gsel = New GridSelection(szResult, CInt(szGridlet), False, _
-                                             dtBirth, dtDeath, szCurrPart)
+                                             dtBirth, dtDeath, szRemark)
 
                     m_Param.m_MemberGrids.Add(gsel.HashKey, gsel)
                     gsel = New GridSelection(szResult, CInt(szGridlet), False, _
-                                             dtBirth, dtDeath, szCurrPart)
+                                             dtBirth, dtDeath, szRemark)
 
                     m_Param.m_MemberGridsUnmodified.Add(gsel.HashKey, gsel)
 
