@@ -908,7 +908,7 @@ Public Class Form1
             '== First, get the distinct member ids having polygon data.
             dt_source = Me.m_AppData.m_DS_MemberCodes.Tables(0)
             nNumMemberCodes = dt_source.Rows.Count
-            alMemberID_ALL = New ArrayList((nNumMemberCodes + 1))
+            alMemberID_ALL = New ArrayList(nNumMemberCodes + 1)
             For Each DR In dt_source.Rows
                 alMemberID_ALL.Add(CInt(DR("member_id")))
             Next
