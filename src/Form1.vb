@@ -22,15 +22,15 @@ Public Class Form1
 
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim sg As String = "MemberGridMaint"
-        Dim dm As New Lanletra
+        Dim szProgramName As String = "MemberGridMaint"
+        Dim oLanletra As New Lanletra
         Dim szT As String
-        szT = dm.LiveUpdate()
+        szT = oLanletra.LiveUpdate()
         ' Only a "WEB" live-update result requires a web login. A login failure ends the process
         ' at once.
         If (szT = "WEB") Then
             Dim szError As String
-            szError = dm.LoginFromWeb(sg)
+            szError = oLanletra.LoginFromWeb(szProgramName)
             If (szError <> "OK") Then
                 MsgBox(szError, vbOKOnly + vbCritical, Nothing)
                 End
@@ -39,7 +39,7 @@ Public Class Form1
 
         ' The session is stored before InitialLoad, so FormInit receives m_AppData with it already
         ' attached.
-        m_AppData.m_Lanletra = dm
+        m_AppData.m_Lanletra = oLanletra
         If (InitialLoad(False) = False) Then
             MsgBox(String.Format("Startup Error:{0}{0}{1}", vbNewLine, m_AppData.m_szLastError), vbOKOnly + vbExclamation + vbDefaultButton1, "Startup Error")
             Me.m_bExiting = True
@@ -175,7 +175,7 @@ Public Class Form1
     End Function
 
     Private Sub UpdateUI()
-        Dim bAllowMaintenance As Boolean
+        Dim bReadOnly As Boolean
         Dim member_sel As Integer
         Dim counties_sel As Integer
         Dim szMemberAccess As String
@@ -184,22 +184,22 @@ Public Class Form1
 
         member_sel = Me.ListViewMembers.SelectedItems.Count
         counties_sel = Me.ListViewCounty.SelectedItems.Count
-        bAllowMaintenance = True
+        bReadOnly = True
 
         If (member_sel = 1) Then
             Dim item As ListViewItem
             item = Me.ListViewMembers.SelectedItems(0)
             szMemberAccess = item.SubItems(1).Text
             ' Edit is allowed only when the access text has "EDIT" after its first character, as
-            ' in "VIEW/EDIT" (index 5). "VIEW" stays False here, which keeps btnEdit disabled
+            ' in "VIEW/EDIT" (index 5). "VIEW" leaves bReadOnly True, which keeps btnEdit disabled
             ' through the Not below.
             If (szMemberAccess.IndexOf("EDIT") > 0) Then
-                bAllowMaintenance = False
+                bReadOnly = False
             End If
         End If
 
         If (member_sel = 1 And counties_sel = 1) Then
-            Me.btnEdit.Enabled = Not (bAllowMaintenance)
+            Me.btnEdit.Enabled = Not (bReadOnly)
             Me.btnView.Enabled = True
         Else
             Me.btnEdit.Enabled = False
@@ -365,17 +365,16 @@ Public Class Form1
                 Return (True)
             End If
 
-            Dim szHostEnum As Boolean = False
             Dim szEntries As String
             szEntries = Me.m_AppData.m_Lanletra.GetCommand("GetIni;geminis=", True)
             ' Trims carriage returns and line feeds from both ends so the last entry carries no
             ' line ending.
             szEntries = szEntries.Trim(vbCr, vbCr, vbLf)
-			Dim dirs As System.Net.IPHostEntry = System.Net.Dns.GetHostByName(Me.m_AppData.m_Lanletra.web_host)
+			Dim hostEntry As System.Net.IPHostEntry = System.Net.Dns.GetHostByName(Me.m_AppData.m_Lanletra.web_host)
 			' The current server is compared as "first resolved IP:port", so a geminis entry
 			' matches it only if written in that same numeric form. A host name entry for the same
 			' server is not skipped.
-			Dim szCurrentHost As String = String.Format("{0}:{1}", dirs.AddressList(0).ToString(), Me.m_AppData.m_Lanletra.web_port)
+			Dim szCurrentHost As String = String.Format("{0}:{1}", hostEntry.AddressList(0).ToString(), Me.m_AppData.m_Lanletra.web_port)
 			Dim entries() As String
             Dim entry As String
             ' The reply is expected as "name=entry1,entry2,...". Everything after the first "=" is
@@ -441,38 +440,38 @@ Public Class Form1
             End If
             MsgBox(String.Format("Maintenance is NOT allowed on the current server.{0}Redirecting to server where maintenance is allowed.", vbNewLine), MsgBoxStyle.OKOnly + MsgBoxStyle.Information)
 
-            Dim szHostEnum As Boolean = False
+            Dim bFoundOtherHost As Boolean = False
             szIni = Me.m_AppData.m_Lanletra.GetCommand("GetIni;geminis=", True)
             szIni = szIni.Trim(vbCr, vbCr, vbLf)
-            Dim dirs As System.Net.IPHostEntry = System.Net.Dns.GetHostByName(Me.m_AppData.m_Lanletra.web_host)
-			Dim szCurrentHost As String = String.Format("{0}:{1}", dirs.AddressList(0).ToString(), Me.m_AppData.m_Lanletra.web_port)
+            Dim hostEntry As System.Net.IPHostEntry = System.Net.Dns.GetHostByName(Me.m_AppData.m_Lanletra.web_host)
+			Dim szCurrentHost As String = String.Format("{0}:{1}", hostEntry.AddressList(0).ToString(), Me.m_AppData.m_Lanletra.web_port)
 			Dim entries() As String
             Dim entry As String
             entries = szIni.Substring(szIni.IndexOf("=") + 1).Split(",")
             For Each entry In entries
                 If (entry.Trim <> szCurrentHost) Then
-                    szHostEnum = True
+                    bFoundOtherHost = True
                     Exit For
                 End If
             Next
-            If (szHostEnum = False) Then
+            If (bFoundOtherHost = False) Then
                 Return (False)
             End If
 
             Dim splitEntry As String() = entry.Split(":")
-            Dim nPort As Integer, nHost As String
+            Dim nPort As Integer, szHost As String
             If (splitEntry.Length = 1) Then
-                nHost = splitEntry(0)
+                szHost = splitEntry(0)
                 nPort = 80
             Else
-                nHost = splitEntry(0)
+                szHost = splitEntry(0)
                 nPort = Integer.Parse(splitEntry(1))
             End If
 
             '== Connect info, same as web site.
             Dim A As String = Me.m_AppData.m_Lanletra.account
             Dim P As String = Me.m_AppData.m_Lanletra.password
-            Me.m_AppData.SetConnectionInfo(nHost, nPort, A, P, Me.m_AppData.ServerLoginTime)
+            Me.m_AppData.SetConnectionInfo(szHost, nPort, A, P, Me.m_AppData.ServerLoginTime)
             '== Test if we can map.
             szIni = Me.m_AppData.m_Lanletra.GetCommand("GetIni;AllowShapeMaintenance=", True)
             If (szIni.ToUpper.IndexOf("=TRUE") > 0) Then
@@ -681,7 +680,6 @@ Public Class Form1
 		Dim W As StreamWriter
 		Dim szFileName As String
 		Dim szData As String
-        Dim szPolygon As String
         Dim dtStart As DateTime
 
         While True
@@ -731,9 +729,8 @@ Public Class Form1
 		Dim grids As New Collection
 		For nIndex As Integer = 1 To A.Length - 1
 			szReply = A(nIndex)
-			szPolygon = szReply
 
-			Dim objPoly As New MapPoly(szPolygon)
+			Dim objPoly As New MapPoly(szReply)
 			objPoly.Pen = New Pen(Color.Red, 3)
 			grids.Add(objPoly)
 		Next
@@ -826,16 +823,16 @@ Public Class Form1
 		Dim szMemberCode As String
 		Dim member_id As Integer
 		Dim szMemberAccess As String
-		Dim bAllowMaintenance As Boolean
+		Dim bReadOnly As Boolean
 
 		'== Member must have been selected ...
 		item = Me.ListViewMembers.SelectedItems(0)
 		member_id = CInt(item.Tag)
 		szMemberCode = item.Text
 		szMemberAccess = item.SubItems(1).Text
-		bAllowMaintenance = True
+		bReadOnly = True
 		If (szMemberAccess.IndexOf("EDIT") > 0) Then
-			bAllowMaintenance = False
+			bReadOnly = False
 		End If
         Dim ds As DataSet = Nothing
         Dim builder As New System.Text.StringBuilder(1024)
@@ -862,9 +859,9 @@ Public Class Form1
         F.m_AppData = Me.m_AppData
 		F.m_szMemberCode = szMemberCode
 		F.m_nMemberID = member_id
-		' bAllowMaintenance is True unless the access text contains "EDIT", so members shown as
+		' bReadOnly is True unless the access text contains "EDIT", so members shown as
 		' "VIEW" open the import/export form read-only.
-		F.m_bReadOnly = bAllowMaintenance
+		F.m_bReadOnly = bReadOnly
 		F.m_szLockString = szLockString
         F.m_DS_GRID_COUNTS = ds
         F.ShowDialog(Me)
@@ -911,7 +908,7 @@ Public Class Form1
             '== First, get the distinct member ids having polygon data.
             dt_source = Me.m_AppData.m_DS_MemberCodes.Tables(0)
             nNumMemberCodes = dt_source.Rows.Count
-            alMemberID_ALL = New ArrayList((nNumMemberCodes + 1))
+            alMemberID_ALL = New ArrayList(nNumMemberCodes + 1)
             For Each DR In dt_source.Rows
                 alMemberID_ALL.Add(CInt(DR("member_id")))
             Next
