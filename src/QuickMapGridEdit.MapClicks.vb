@@ -104,16 +104,16 @@ Partial Public Class QuickMapGridEdit
 
         ' The column width is also used as the row step, so cells are square in map units and the
         ' point is clamped into the 5 by 5 block.
-        Dim X_Divid As Double = (right - left) / 5
+        Dim X_Divid As Double = (right - left) / GRID_WIDTH
 
         I = Math.Floor((P.X - left) / X_Divid)
         J = Math.Floor((top - P.Y) / X_Divid)
 
         If J < 0 Then J = 0
-        If J > 5 - 1 Then J = 5 - 1
+        If J > GRID_HEIGHT - 1 Then J = GRID_HEIGHT - 1
 
         If I < 0 Then I = 0
-        If I > 5 - 1 Then I = 5 - 1
+        If I > GRID_WIDTH - 1 Then I = GRID_WIDTH - 1
 
         ' The result encodes the row in the tens and the column in the units. With a 0.05 wide
         ' extent the step is 0.01, so a point 0.032 right of left and 0.011 below top gives 1 * 10
@@ -210,8 +210,6 @@ Partial Public Class QuickMapGridEdit
             Exit Sub
 
         ElseIf m_FormMode = QuickMapMode.Idenfity Then
-
-            Dim Pixel As New PolyMap.MapPoint(Map.PointToClient(Control.MousePosition).X, Map.PointToClient(Control.MousePosition).Y, m_MapCoords)
 
             Dim pt As New PolyMap.MapPoint(Map.PointToClient(Control.MousePosition).X, Map.PointToClient(Control.MousePosition).Y, m_MapCoords)
             NearStreet(pt)
@@ -428,8 +426,7 @@ NoString:
         Dim Street As String = linNEAR.Name.Split(":")(1).Trim.ToLower
         If Street.Length = 0 Or (Street = "noname") Or (Street = "no name") Then Gra.Dispose() : Exit Sub
 
-        Dim szSQL As String = m_Data.m_AppData.m_Lanletra.GetCommand("QMBulk;searchshapes;" + m_Data.m_szState + ";" + m_Data.m_szCounty + ";roads;fraddl:toaddl:fraddr:toaddr;fullname='" + linNEAR.Name.Split(":")(1).Replace("'", "''") + "';False", True)
-        parts = szSQL.Split(";")
+        parts = m_Data.m_AppData.m_Lanletra.GetCommand("QMBulk;searchshapes;" + m_Data.m_szState + ";" + m_Data.m_szCounty + ";roads;fraddl:toaddl:fraddr:toaddr;fullname='" + linNEAR.Name.Split(":")(1).Replace("'", "''") + "';False", True).Split(";")
         If parts.Length > 1 Then
             If parts(0) <> "OK" Then
                 Gra.Dispose()
