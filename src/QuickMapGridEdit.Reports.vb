@@ -89,8 +89,8 @@ Partial Public Class QuickMapGridEdit
 
         ' Find the longest grid name
         For Each sel In m_PrintData
-            If CInt(sel.HashKey.Length) > nLongestName Then
-                nLongestName = CInt(sel.HashKey.Length)
+            If sel.HashKey.Length > nLongestName Then
+                nLongestName = sel.HashKey.Length
             End If
         Next
 
@@ -100,7 +100,7 @@ Partial Public Class QuickMapGridEdit
         ' Columns are sized for 82 characters of the longest padded name, less one. Example: a
         ' longest name of 10 becomes 12 with padding, 82 \ 12 = 6, so 5 columns go across the
         ' page.
-        nNumColumns = CInt((82 \ nLongestName) - 1)
+        nNumColumns = (82 \ nLongestName) - 1
         nColWidth_GridName = e.Graphics.MeasureString(New String("A"c, nLongestName), print_font).Width
         column_width = nColWidth_GridName
 
@@ -138,7 +138,7 @@ Partial Public Class QuickMapGridEdit
         If m_nPrintPageNumber = 1 Then
             ' Title, member, print time and county appear on page 1 only. The three lines they
             ' take push the column headers down on that page.
-            y_margin = CSng(start_top)
+            y_margin = start_top
             x_margin = CSng(e.MarginBounds.Left)
 
             ' Draw the page header.
@@ -535,7 +535,7 @@ Partial Public Class QuickMapGridEdit
 
         ''''''''''''''''''' Page Header ''''''''''''''''''''''''''''''
         If m_nPrintPageNumber = 1 Then
-            y_margin = CSng(start_top)
+            y_margin = start_top
             x_margin = CSng(e.MarginBounds.Left)
 
             ' Draw the page header.
@@ -544,7 +544,7 @@ Partial Public Class QuickMapGridEdit
             x_margin = CSng(e.MarginBounds.Left + (e.MarginBounds.Width / 2))
             e.Graphics.DrawString(String.Format("Member: {0}", m_Data.m_szMemberCode), print_font, print_brush, x_margin, y_margin, string_format)
 
-            y_margin = CSng(start_top + line_height)
+            y_margin = start_top + line_height
             x_margin = CSng(e.MarginBounds.Left)
             e.Graphics.DrawString(Date.Now.ToString("g"), print_font, print_brush, x_margin, y_margin, string_format)
 
@@ -557,7 +557,7 @@ Partial Public Class QuickMapGridEdit
 
         ''''''''''''''''''' Column Headers ''''''''''''''''''''''''''''
 
-        y_margin = CSng(start_top + (nLineOffset * line_height))
+        y_margin = start_top + (nLineOffset * line_height)
         x_margin = start_left
 
         e.Graphics.DrawString("Grid Name", print_font, print_brush, x_margin, y_margin, string_format)
@@ -573,7 +573,7 @@ Partial Public Class QuickMapGridEdit
         ' Draw a line under the column headers
         ' to separate them from the data.
         nLineOffset = nLineOffset + 1
-        y_margin = CSng(start_top + (nLineOffset * line_height))
+        y_margin = start_top + (nLineOffset * line_height)
 
         ' draw the headers line
         e.Graphics.DrawLine(print_pen, e.MarginBounds.X, y_margin, e.MarginBounds.X + e.MarginBounds.Width, y_margin)
@@ -598,7 +598,7 @@ Partial Public Class QuickMapGridEdit
             m_nGridListReport_IDX = m_nGridListReport_IDX + 1
 
             ' grid eff/exp dates and remarks
-            y_margin = CSng(start_top + (nLastLine * line_height))
+            y_margin = start_top + (nLastLine * line_height)
             x_margin = start_left
 
             e.Graphics.DrawString(col_1_GridName, print_font, print_brush, x_margin, y_margin, string_format)
@@ -627,7 +627,7 @@ Partial Public Class QuickMapGridEdit
 
             ' now print the other copy of the grid - the one that is not modified:
             If Not (IsNothing(sel_Unmodified)) Then
-                y_margin = CSng(start_top + (nLastLine * line_height))
+                y_margin = start_top + (nLastLine * line_height)
                 ' The earlier copy starts at the Effective column and leaves the name blank, so it
                 ' reads as the struck-out old values of the row above.
                 x_margin = start_left + nColWidth_GridName
