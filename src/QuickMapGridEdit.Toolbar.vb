@@ -249,7 +249,7 @@ Partial Public Class QuickMapGridEdit
             J += 1
         Loop
 
-        Dim result As Windows.Forms.DialogResult = V.ShowDialog(Me)
+        V.ShowDialog(Me)
         V.Dispose()
 
     End Sub
@@ -399,7 +399,7 @@ Partial Public Class QuickMapGridEdit
         V.m_Color_New_Grid = Me.m_Pen_New_Grid.Color
         V.m_Color_Expired_Grid = Me.m_Pen_Expired_Grid.Color
 
-        Dim result As Windows.Forms.DialogResult = V.ShowDialog(Me)
+        V.ShowDialog(Me)
         V.Dispose()
 
     End Sub
@@ -478,9 +478,8 @@ Partial Public Class QuickMapGridEdit
         e.Graphics.DrawString(sz2print, m_Font_Courier8, Brushes.Black, marginBounds.Right - SZ.Width, marginBounds.Top + SZ.Height)
 
         'print entire map image on remaining rectangle...
-        Dim R As Rectangle = New Rectangle(marginBounds.Left, CInt(marginBounds.Top + (SZ.Height * 2.5)), marginBounds.Width, CInt(marginBounds.Height - (SZ.Height * 2.5)))
+        Dim rect As Rectangle = New Rectangle(marginBounds.Left, CInt(marginBounds.Top + (SZ.Height * 2.5)), marginBounds.Width, CInt(marginBounds.Height - (SZ.Height * 2.5)))
         ' Calculate the scaling factor.
-        Dim rect As Rectangle = R
         Dim W0, H0 As Integer
 
         W0 = m_PrintBitmap.Width
