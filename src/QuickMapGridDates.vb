@@ -22,8 +22,6 @@ Public Class QuickMapGridDates
     ' ************************************************************************************************
     Private Sub QuickMapGridDates_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Dim dt As DateTime
-
         Dim DATE_DATA As CDateData = Nothing
         DATE_DATA = m_DATES
 
@@ -37,8 +35,6 @@ Public Class QuickMapGridDates
         CheckBox_NEW_ExpireIsNever.Checked = DATE_DATA.NEW_DEATH_IsNever()
         CheckBox_CURRENT_EffectiveIsNow.Checked = DATE_DATA.UPDATE_BIRTH_IsNow()
         CheckBox_CURRENT_ExpireIsNever.Checked = DATE_DATA.UPDATE_DEATH_IsNever()
-
-        dt = DATE_DATA(False)
 
         DateTime_NEW_Effective.Value = DATE_DATA.NEW_BIRTH()
         CheckBox_NEW_EffectiveIsNow.Checked = DATE_DATA.NEW_BIRTH_IsNow()
@@ -106,7 +102,7 @@ Public Class QuickMapGridDates
 
 
     ' ************************************************************************************************
-    Private Sub CheckBox_CURRENT_ExpireIsNow_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox_CURRENT_ExpireIsNever.CheckedChanged
+    Private Sub CheckBox_CURRENT_ExpireIsNever_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox_CURRENT_ExpireIsNever.CheckedChanged
         UpdateUI()
     End Sub
 
