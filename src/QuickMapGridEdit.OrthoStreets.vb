@@ -610,8 +610,8 @@ Partial Public Class QuickMapGridEdit
         p.Dispose()
         sb.Dispose()
 
-        ' Copying into a new Bitmap gives a 32 bpp ARGB image; the 16 bpp 565 format has no alpha
-        ' channel to clear.
+        ' Copying into a new Bitmap gives a 32 bpp ARGB image, whose alpha channel is cleared
+        ' below.
         m_OrthoStreets = bm
         ' Turn the background color to Transparent so we get rid of the rural highways
         Dim bm2 As New System.Drawing.Bitmap(m_OrthoStreets)
