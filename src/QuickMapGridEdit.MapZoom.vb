@@ -245,7 +245,7 @@ Partial Public Class QuickMapGridEdit
 
                 For Each segLine As PolyMap.MapLineSegment In segmentLines.Values
 
-                    Dim bDrawn As Boolean = 0
+                    Dim bShortened As Boolean = 0
 
                     While True
 
@@ -424,11 +424,11 @@ Partial Public Class QuickMapGridEdit
                                 ' altitude 1500 or more and on lines whose flag field is 0. The
                                 ' shortened name stays in use for the remaining segments of this
                                 ' line.
-                                If (Not bDrawn) And ((nAltitude >= 1500) And (nLoCad = 0)) Then
+                                If (Not bShortened) And ((nAltitude >= 1500) And (nLoCad = 0)) Then
 
                                     szStreetAbrev = Proper(StreetRoot(szStreetAbrev)) ' trim the type and ditch case change
 
-                                    bDrawn = True
+                                    bShortened = True
 
                                 Else
 

@@ -285,14 +285,14 @@ Partial Public Class QuickMapGridEdit
         Dim tr As PointF
         Dim matx As System.Drawing.Drawing2D.Matrix
         Dim rot As Single
-        Dim bmph As Boolean
+        Dim bShortened As Boolean
         Dim sd As SortedList
         Dim si As Integer
         Dim skip As Boolean
         Dim fld As FontStyle
         Dim path As System.Drawing.Drawing2D.GraphicsPath
-        Dim prnm As Boolean
-        Dim prbd As Boolean
+        Dim bDraw As Boolean
+        Dim bVisibleText As Boolean
 
         sb.Color = System.Drawing.Color.Black
 
@@ -308,35 +308,35 @@ Partial Public Class QuickMapGridEdit
             If linefull.Length > 0 Then
 
                 ' For the streetnames - lines are segmented here
-                Dim sidats As MapLineSegment()
+                Dim segments As MapLineSegment()
                 ' Below 1500 the line was not simplified above, so it is simplified here to give
                 ' longer segments to fit names on.
                 If alt >= 1500 Then
-                    sidats = ln.ToMapPoints.ToLineSegments(False)
+                    segments = ln.ToMapPoints.ToLineSegments(False)
                 Else
-                    sidats = ln.Simplify(0.00005).ToMapPoints.ToLineSegments(False)
+                    segments = ln.Simplify(0.00005).ToMapPoints.ToLineSegments(False)
                 End If
 
                 sd = New SortedList
                 si = 1
-                For Each sidat In sidats
+                For Each segment In segments
                     ' Longest segment first: a 300 ft segment keys to 999700.x and a 50 ft one to
                     ' 999950.x. The label is tried on the longest segment, and the first one drawn
                     ' ends the loop, so each line gets at most one label.
-                    sd.Add(1000000 - Int(sidat.LengthInMiles * 5280) + si / 100000, sidat)
+                    sd.Add(1000000 - Int(segment.LengthInMiles * 5280) + si / 100000, segment)
                     si += 1
                 Next
 
-                For Each sidat As MapLineSegment In sd.Values
-                    bmph = False
+                For Each segment As MapLineSegment In sd.Values
+                    bShortened = False
                     ' The first pass tries the full name. One retry with the shortened
                     ' Proper(StreetRoot(...)) form is allowed only at altitude 1500 or more, for
                     ' primary names, when the label was not mostly off screen and no same-name
                     ' label is nearby.
                     Do
                         ' p1 is the left-most point, p2 is right most
-                        Dim p1 As PointF = sidat.Point1.ToPixPointF(m_MapCoords)
-                        Dim p2 As PointF = sidat.Point2.ToPixPointF(m_MapCoords)
+                        Dim p1 As PointF = segment.Point1.ToPixPointF(m_MapCoords)
+                        Dim p2 As PointF = segment.Point2.ToPixPointF(m_MapCoords)
                         ' Swapping so p1 is left-most keeps text reading left to right and holds
                         ' rot between -90 and 90 degrees.
                         If p1.X > p2.X Then
@@ -421,21 +421,21 @@ Partial Public Class QuickMapGridEdit
                         path.Transform(matx)
                         matx.Dispose()
 
-                        prnm = True
+                        bDraw = True
                         skip = False
-                        prbd = True
+                        bVisibleText = True
 
                         Dim ovr As RectangleF = RectangleF.Intersect( _
                           New RectangleF(0, 0, Map.Width, Map.Height), _
                           path.GetBounds)
 
                         ' A label with less than half its width or height inside the map is
-                        ' dropped. prbd = False also blocks the shortened retry, since a shorter
+                        ' dropped. bVisibleText = False also blocks the shortened retry, since a shorter
                         ' name would still be off screen.
                         If ovr.Height < path.GetBounds.Height / 2 Or _
                           ovr.Width < path.GetBounds.Width / 2 Then
-                            prnm = False
-                            prbd = False
+                            bDraw = False
+                            bVisibleText = False
                         Else
                             Dim tgtr As RectangleF = path.GetBounds
                             Dim bdr As RectangleF = path.GetBounds
@@ -446,19 +446,19 @@ Partial Public Class QuickMapGridEdit
                             bdr.Inflate(Map.Width / 4, Map.Height / 4)
                             For Each col As Object In collist
                                 If tgtr.IntersectsWith(CType(col, collider).rect) Then
-                                    prnm = False
+                                    bDraw = False
                                     Exit For
                                 End If
                                 If linefull = CType(col, collider).name AndAlso _
                                   bdr.IntersectsWith(CType(col, collider).rect) Then
-                                    prnm = False
+                                    bDraw = False
                                     skip = True
                                     Exit For
                                 End If
                             Next
                         End If
 
-                        If prnm Then
+                        If bDraw Then
 
                             ' A 2 px white outline under the black fill keeps the name readable
                             ' over road colours and the image.
@@ -475,9 +475,9 @@ Partial Public Class QuickMapGridEdit
 
                         Else
                             path.Dispose()
-                            If Not bmph AndAlso alt >= 1500 And isalt = 0 And prbd And Not skip Then
+                            If Not bShortened AndAlso alt >= 1500 And isalt = 0 And bVisibleText And Not skip Then
                                 linefull = Proper(StreetRoot(linefull))
-                                bmph = True
+                                bShortened = True
                             Else
                                 Exit Do
                             End If
@@ -529,20 +529,20 @@ Partial Public Class QuickMapGridEdit
                         im = New System.Drawing.Icon(Me.GetType, "icoMapCountyRoad.ico")
                     End If
 
-                    Dim sidats As MapLineSegment()
+                    Dim segments As MapLineSegment()
                     If alt >= 1500 Then
-                        sidats = ln.ToMapPoints.ToLineSegments(False)
+                        segments = ln.ToMapPoints.ToLineSegments(False)
                     Else
-                        sidats = ln.Simplify(0.00005).ToMapPoints.ToLineSegments(False)
+                        segments = ln.Simplify(0.00005).ToMapPoints.ToLineSegments(False)
                     End If
 
                     ' Each segment tries its midpoint, then Point1, then Point2. The first spot
                     ' that is on screen (with a 5 px margin), clear of labels and shields, and not
                     ' near a shield of the same number gets the shield, and Exit For then limits
                     ' it to one per line.
-                    For Each sidat In sidats
+                    For Each segment In segments
                         Dim ws = 0
-                        Dim roadp As PointF = sidat.MidPoint.ToPixPointF(m_MapCoords)
+                        Dim roadp As PointF = segment.MidPoint.ToPixPointF(m_MapCoords)
                         Do
                             roadp.X = roadp.X - im.Width / 2
                             roadp.Y = roadp.Y - im.Height / 2
@@ -594,9 +594,9 @@ Partial Public Class QuickMapGridEdit
                             End If
                             ws += 1
                             If ws = 1 Then
-                                roadp = sidat.Point1.ToPixPointF(m_MapCoords)
+                                roadp = segment.Point1.ToPixPointF(m_MapCoords)
                             ElseIf ws = 2 Then
-                                roadp = sidat.Point2.ToPixPointF(m_MapCoords)
+                                roadp = segment.Point2.ToPixPointF(m_MapCoords)
                             Else
                                 Exit Do
                             End If
