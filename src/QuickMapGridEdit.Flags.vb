@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On 
 Imports MemberGridMaint.PolyMap
-Imports MemberGridMaint.ZoneDesignMapCache
 Imports System.Drawing.Imaging
 Imports System.Drawing.Drawing2D
 

@@ -186,7 +186,6 @@ Partial Public Class QuickMapGridEdit
             Exit Sub
         End If
 
-        ' K003
         m_StreetSearchParam.m_szState = m_Data.m_szState
         m_StreetSearchParam.m_szCounty = m_Data.m_szCounty
         m_StreetSearchParam.m_szPlace = ComboSearch_Place.Text.Trim
