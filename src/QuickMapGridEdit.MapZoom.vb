@@ -207,7 +207,7 @@ Partial Public Class QuickMapGridEdit
 
             Dim szStreetAbrev As String = mapLine.Name.Split(":")(0).Trim
             Dim szCFCC As String = mapLine.Name.Split(":")(1).Trim
-            Dim nLoCad As Integer = CInt(mapLine.Name.Split(":")(2).Trim)
+            Dim nIsAlt As Integer = CInt(mapLine.Name.Split(":")(2).Trim)
 
             ' Class codes ending in 4 lose their label above 3000, and all labels are hidden above
             ' 10000.
@@ -278,7 +278,7 @@ Partial Public Class QuickMapGridEdit
                         Dim nFontSize As Integer = 0
 
                         Dim fntStyle As FontStyle
-                        Dim foo As Integer
+                        Dim nFitted As Integer
 
                         Select Case szCFCC.Substring(1)
                             Case "1"
@@ -305,7 +305,7 @@ Partial Public Class QuickMapGridEdit
                         Dim layoutSize As New SizeF(200, 100)
                         Dim strFormat As New StringFormat
 
-                        layoutSizeText = g.MeasureString(szStreetAbrev, fntStreet, layoutSize, strFormat, foo, foo)
+                        layoutSizeText = g.MeasureString(szStreetAbrev, fntStreet, layoutSize, strFormat, nFitted, nFitted)
                         fntStreet.Dispose()
                         strFormat.Dispose()
 
@@ -424,7 +424,7 @@ Partial Public Class QuickMapGridEdit
                                 ' altitude 1500 or more and on lines whose flag field is 0. The
                                 ' shortened name stays in use for the remaining segments of this
                                 ' line.
-                                If (Not bShortened) And ((nAltitude >= 1500) And (nLoCad = 0)) Then
+                                If (Not bShortened) And ((nAltitude >= 1500) And (nIsAlt = 0)) Then
 
                                     szStreetAbrev = Proper(StreetRoot(szStreetAbrev)) ' trim the type and ditch case change
 
