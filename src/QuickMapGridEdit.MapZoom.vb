@@ -84,7 +84,7 @@ Partial Public Class QuickMapGridEdit
                 ' they sort, and draw, last. The count / 100000 fraction keeps keys distinct,
                 ' because SortedList.Add throws on a duplicate key. Example: a 0.5 mile flagged
                 ' line added third gives 1000000 + 2640 + 0.00003.
-                uniquemapLines.Add(IIf(line.Name.EndsWith(":1"), 1000000, 0) + Int((line.LengthInMiles() * 5280)) + (count / 100000), line)
+                uniquemapLines.Add(IIf(line.Name.EndsWith(":1"), 1000000, 0) + Int(line.LengthInMiles() * 5280) + (count / 100000), line)
 
                 count += 1
 
@@ -245,7 +245,7 @@ Partial Public Class QuickMapGridEdit
 
                 For Each segLine As PolyMap.MapLineSegment In segmentLines.Values
 
-                    Dim bShortened As Boolean = 0
+                    Dim bShortened As Boolean = False
 
                     While True
 
@@ -309,8 +309,6 @@ Partial Public Class QuickMapGridEdit
                         fntStreet.Dispose()
                         strFormat.Dispose()
 
-                        Dim c As PointF
-
                         Dim lineLengthPX As Single = System.Math.Sqrt((p2.X - p1.X) ^ 2 + (p2.Y - p1.Y) ^ 2)
 
                         ' Distance from p1 at which the text starts so that it is centred on the
@@ -319,8 +317,7 @@ Partial Public Class QuickMapGridEdit
                         ' p1.
                         Dim lengthPX As Single = (lineLengthPX / 2) - (layoutSizeText.Width / 2)
 
-                        c = New PointF(p1.X, p1.Y)
-                        ptText = c
+                        ptText = New PointF(p1.X, p1.Y)
 
                         ptText.X += ((p2.X - p1.X) / lineLengthPX) * lengthPX
                         ptText.Y += ((p2.Y - p1.Y) / lineLengthPX) * lengthPX
