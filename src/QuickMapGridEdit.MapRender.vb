@@ -135,12 +135,6 @@ Partial Public Class QuickMapGridEdit
                 Dim gp As DictionaryEntry
                 Dim poly As MapPoly
 
-                Dim Pen_CountyGrids As Pen
-                Pen_CountyGrids = m_Pen_CountyGrids
-
-                Dim Brush_CountyGrids As HatchBrush
-                Brush_CountyGrids = m_Brush_CountyGrids
-
                 Dim render As Boolean
                 Dim parts() As MapPoints
                 Dim part As MapPoints
@@ -170,7 +164,7 @@ Partial Public Class QuickMapGridEdit
                                 parts = poly.Parts.Part
                                 For Each part In parts
                                     PixPoints = part.ToPixPointF(m_MapCoords)
-                                    G.DrawPolygon(Pen_CountyGrids, PixPoints)
+                                    G.DrawPolygon(m_Pen_CountyGrids, PixPoints)
                                 Next
 
                                 If (bDisplayGridNames = True) Then
@@ -510,7 +504,7 @@ Partial Public Class QuickMapGridEdit
                         poly = Me.m_Data.m_CountyGrids(GridSel.m_szName & "+")
                     End If
 
-                    If ((IsNothing(poly) = False)) Then
+                    If (IsNothing(poly) = False) Then
                         render = True
                         If (m_nAltitude >= 0) Then
                             ' BBox_Grid is only a scratch box that is overwritten for each
@@ -626,7 +620,7 @@ Partial Public Class QuickMapGridEdit
                 ' number. Nothing is drawn when no polygon comes back.
                 poly = MapGrid.Get_Gridlet_Polygon(MapGrid.GridUnformat(GridSel.m_szName), GridSel.m_nGridlet, 5)
 
-                If ((IsNothing(poly) = False)) Then
+                If (IsNothing(poly) = False) Then
                     render = True
                     If (m_nAltitude >= 0) Then
                         GetPolyBoundingBox(poly, BBox_Grid)
