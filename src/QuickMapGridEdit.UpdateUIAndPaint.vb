@@ -284,7 +284,7 @@ Private Sub UpdateUI()
             Dim cm As System.Drawing.Imaging.ColorMatrix
             Dim mapTemp As MapPoint
             Dim rectDraw As New Rectangle
-            Dim ptTest As System.Drawing.Point
+            Dim ptOrigin As System.Drawing.Point
 
             Dim szCompCode As String
             Dim aOrthoAdj As COrthoAdjustmentEntry
@@ -376,8 +376,8 @@ Private Sub UpdateUI()
                         newImage = RotateImage(m_OrthoImage, aOrthoAdj.m_nAngle, aOrthoAdj.m_nXZoom, aOrthoAdj.m_nYZoom, aOrthoAdj.m_nXOffset, aOrthoAdj.m_nYOffset, Map.Width, Map.Height)
                     End If
                     ' Converting from PointF to Point rounds each coordinate to a whole pixel.
-                    ptTest = New System.Drawing.Point(ptTemp.X, ptTemp.Y)
-                    rectDraw = New Rectangle(ptTest.X, ptTest.Y, newImage.Width, newImage.Height)
+                    ptOrigin = New System.Drawing.Point(ptTemp.X, ptTemp.Y)
+                    rectDraw = New Rectangle(ptOrigin.X, ptOrigin.Y, newImage.Width, newImage.Height)
                     ' The rotated copy is drawn at its own pixel size, not stretched to fit the
                     ' map.
                     e.Graphics.DrawImage(newImage, rectDraw, 0, 0, newImage.Width, newImage.Height, System.Drawing.GraphicsUnit.Pixel, attr)
@@ -385,7 +385,7 @@ Private Sub UpdateUI()
                     ' The streets use the same attributes as the photo, so the colour, gamma and
                     ' transparency sliders affect both layers.
                     If (cbOrthoStreets.Checked = True And m_OrthoStreets Is Nothing = False) Then
-                        e.Graphics.DrawImage(m_OrthoStreets, New Rectangle(ptTest.X, ptTest.Y, m_OrthoStreets.Width, m_OrthoStreets.Height), 0, 0, m_OrthoStreets.Width, m_OrthoStreets.Height, GraphicsUnit.Pixel, attr)
+                        e.Graphics.DrawImage(m_OrthoStreets, New Rectangle(ptOrigin.X, ptOrigin.Y, m_OrthoStreets.Width, m_OrthoStreets.Height), 0, 0, m_OrthoStreets.Width, m_OrthoStreets.Height, GraphicsUnit.Pixel, attr)
                     End If
                     attr.Dispose()
 
