@@ -386,8 +386,8 @@ Partial Public Class QuickMapGridEdit
     Else
       ' Sorted before filling, so the combo lists quads in the order CLorvemexQuad sorts by.
       m_Data.m_LORVEMEX_Quads.Sort()
-      For Each upsquad As CLorvemexQuad In m_Data.m_LORVEMEX_Quads
-        ComboBoxLorvemexQuad.Items.Add(upsquad)
+      For Each oQuad As CLorvemexQuad In m_Data.m_LORVEMEX_Quads
+        ComboBoxLorvemexQuad.Items.Add(oQuad)
       Next
     End If
 
