@@ -37,7 +37,6 @@ Partial Public Class QuickMapGridEdit
 		End If
 
 		Dim textsize As SizeF = New SizeF
-		Dim textbound As MapRect = gd.Extent(m_MapCoords)
 
 		textsize = G.MeasureString(gd.Name, m_FontGrids)
 		Dim ptCenter As PolyMap.MapPoint = polyIntersection.Centroid
