@@ -197,7 +197,7 @@ Partial Public Class QuickMapGridEdit
 			' We need to erase the last and redraw a new box.  XOR draws that to toggle
 			' a drawing condition, so we just need to draw again.
 			'--------------------------------------------------------------------------------
-			ReDim ptVertices(3)			  ' 0..3; left,top,right,bottom (4 points; see PolyMap.MapRect)
+			ReDim ptVertices(3)			  ' 0..3; the four corners of the box
 
 			' XOR drawing undoes itself, so redrawing the previous box restores the pixels under
 			' it. This works only because the saved corners are the same clamped points that were
@@ -238,9 +238,9 @@ Partial Public Class QuickMapGridEdit
 				ptVertices(3) = New Point(ptCur.X, m_ZoomStartPoint.Y)
 			End If
 
-			' (MapRect points)
-			' 0 = m_ptLeftTop,     1 = m_ptRightTop
-			' 3 = m_ptLeftBottom,  2 = m_ptRightBottom
+			' (box corners)
+			' 0 = left top,     1 = right top
+			' 3 = left bottom,  2 = right bottom
 
 			' Keep the box from going out of bounds
 			If ptVertices(0).X < 0 Then ptVertices(0).X = 0
