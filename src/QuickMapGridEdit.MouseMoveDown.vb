@@ -27,11 +27,11 @@ Partial Public Class QuickMapGridEdit
 								ByVal G As Drawing.Graphics, _
 								ByVal bDisplayDates As Boolean, _
 								ByRef objGS As GridSelection)
-		' Draw the gridlet name in the center of the gridlet
+		' Draw the grid name in the center of the grid
 
 		Dim polyIntersection As MapPoly = polyMapView.Intersection(gd)
-		' Draws the name, and optionally the dates and remarks, for a gridlet's visible part. A
-		' gridlet entirely outside the view draws nothing.
+		' Draws the name, and optionally the dates and remarks, for a grid's visible part. A
+		' grid entirely outside the view draws nothing.
 		If polyIntersection Is Nothing Then
 			Exit Sub
 		End If
@@ -50,7 +50,7 @@ Partial Public Class QuickMapGridEdit
 
 		' If the text is bigger than our polygon, then forget it
 		If textsize.Width > polyIntersection.Extent(m_MapCoords).Width() Then
-			' Skipping here also suppresses the dates and remarks for this gridlet.
+			' Skipping here also suppresses the dates and remarks for this grid.
 			Exit Sub
 		End If
 		G.FillRectangle(Brushes.Yellow, x, y, textsize.Width, textsize.Height)
@@ -110,7 +110,7 @@ Partial Public Class QuickMapGridEdit
 								ByVal G As Drawing.Graphics, _
 								ByVal bDisplayDates As Boolean, _
 								ByRef objPS As PolygonSelection)
-		' Draw the gridlet name from the centroid of the gridlet
+		' Draw the polygon name from the centroid of the polygon
 
 		Dim textsize As SizeF = New SizeF
 		Dim sizeCurrentMaxArea As SizeF = New SizeF(100, 200)
