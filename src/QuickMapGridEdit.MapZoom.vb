@@ -84,7 +84,7 @@ Partial Public Class QuickMapGridEdit
                 ' they sort, and draw, last. The count / 100000 fraction keeps keys distinct,
                 ' because SortedList.Add throws on a duplicate key. Example: a 0.5 mile flagged
                 ' line added third gives 1000000 + 2640 + 0.00003.
-                uniquemapLines.Add(IIf(line.Name.EndsWith(":1"), 1000000, 0) + Int((line.LengthInMiles() * 5280)) + (count / 100000), line)
+                uniquemapLines.Add(IIf(line.Name.EndsWith(":1"), 1000000, 0) + Int(line.LengthInMiles() * 5280) + (count / 100000), line)
 
                 count += 1
 
@@ -207,7 +207,7 @@ Partial Public Class QuickMapGridEdit
 
             Dim szStreetAbrev As String = mapLine.Name.Split(":")(0).Trim
             Dim szCFCC As String = mapLine.Name.Split(":")(1).Trim
-            Dim nLoCad As Integer = CInt(mapLine.Name.Split(":")(2).Trim)
+            Dim nIsAlt As Integer = CInt(mapLine.Name.Split(":")(2).Trim)
 
             ' Class codes ending in 4 lose their label above 3000, and all labels are hidden above
             ' 10000.
@@ -245,7 +245,7 @@ Partial Public Class QuickMapGridEdit
 
                 For Each segLine As PolyMap.MapLineSegment In segmentLines.Values
 
-                    Dim bShortened As Boolean = 0
+                    Dim bShortened As Boolean = False
 
                     While True
 
@@ -278,7 +278,7 @@ Partial Public Class QuickMapGridEdit
                         Dim nFontSize As Integer = 0
 
                         Dim fntStyle As FontStyle
-                        Dim foo As Integer
+                        Dim nFitted As Integer
 
                         Select Case szCFCC.Substring(1)
                             Case "1"
@@ -305,11 +305,9 @@ Partial Public Class QuickMapGridEdit
                         Dim layoutSize As New SizeF(200, 100)
                         Dim strFormat As New StringFormat
 
-                        layoutSizeText = g.MeasureString(szStreetAbrev, fntStreet, layoutSize, strFormat, foo, foo)
+                        layoutSizeText = g.MeasureString(szStreetAbrev, fntStreet, layoutSize, strFormat, nFitted, nFitted)
                         fntStreet.Dispose()
                         strFormat.Dispose()
-
-                        Dim c As PointF
 
                         Dim lineLengthPX As Single = System.Math.Sqrt((p2.X - p1.X) ^ 2 + (p2.Y - p1.Y) ^ 2)
 
@@ -319,8 +317,7 @@ Partial Public Class QuickMapGridEdit
                         ' p1.
                         Dim lengthPX As Single = (lineLengthPX / 2) - (layoutSizeText.Width / 2)
 
-                        c = New PointF(p1.X, p1.Y)
-                        ptText = c
+                        ptText = New PointF(p1.X, p1.Y)
 
                         ptText.X += ((p2.X - p1.X) / lineLengthPX) * lengthPX
                         ptText.Y += ((p2.Y - p1.Y) / lineLengthPX) * lengthPX
@@ -424,7 +421,7 @@ Partial Public Class QuickMapGridEdit
                                 ' altitude 1500 or more and on lines whose flag field is 0. The
                                 ' shortened name stays in use for the remaining segments of this
                                 ' line.
-                                If (Not bShortened) And ((nAltitude >= 1500) And (nLoCad = 0)) Then
+                                If (Not bShortened) And ((nAltitude >= 1500) And (nIsAlt = 0)) Then
 
                                     szStreetAbrev = Proper(StreetRoot(szStreetAbrev)) ' trim the type and ditch case change
 

@@ -27,17 +27,16 @@ Partial Public Class QuickMapGridEdit
 								ByVal G As Drawing.Graphics, _
 								ByVal bDisplayDates As Boolean, _
 								ByRef objGS As GridSelection)
-		' Draw the gridlet name in the center of the gridlet
+		' Draw the grid name in the center of the grid
 
 		Dim polyIntersection As MapPoly = polyMapView.Intersection(gd)
-		' Draws the name, and optionally the dates and remarks, for a gridlet's visible part. A
-		' gridlet entirely outside the view draws nothing.
+		' Draws the name, and optionally the dates and remarks, for a grid's visible part. A
+		' grid entirely outside the view draws nothing.
 		If polyIntersection Is Nothing Then
 			Exit Sub
 		End If
 
 		Dim textsize As SizeF = New SizeF
-		Dim textbound As MapRect = gd.Extent(m_MapCoords)
 
 		textsize = G.MeasureString(gd.Name, m_FontGrids)
 		Dim ptCenter As PolyMap.MapPoint = polyIntersection.Centroid
@@ -51,7 +50,7 @@ Partial Public Class QuickMapGridEdit
 
 		' If the text is bigger than our polygon, then forget it
 		If textsize.Width > polyIntersection.Extent(m_MapCoords).Width() Then
-			' Skipping here also suppresses the dates and remarks for this gridlet.
+			' Skipping here also suppresses the dates and remarks for this grid.
 			Exit Sub
 		End If
 		G.FillRectangle(Brushes.Yellow, x, y, textsize.Width, textsize.Height)
@@ -111,7 +110,7 @@ Partial Public Class QuickMapGridEdit
 								ByVal G As Drawing.Graphics, _
 								ByVal bDisplayDates As Boolean, _
 								ByRef objPS As PolygonSelection)
-		' Draw the gridlet name from the centroid of the gridlet
+		' Draw the polygon name from the centroid of the polygon
 
 		Dim textsize As SizeF = New SizeF
 		Dim sizeCurrentMaxArea As SizeF = New SizeF(100, 200)
@@ -198,7 +197,7 @@ Partial Public Class QuickMapGridEdit
 			' We need to erase the last and redraw a new box.  XOR draws that to toggle
 			' a drawing condition, so we just need to draw again.
 			'--------------------------------------------------------------------------------
-			ReDim ptVertices(3)			  ' 0..3; left,top,right,bottom (4 points; see PolyMap.MapRect)
+			ReDim ptVertices(3)			  ' 0..3; the four corners of the box
 
 			' XOR drawing undoes itself, so redrawing the previous box restores the pixels under
 			' it. This works only because the saved corners are the same clamped points that were
@@ -239,9 +238,9 @@ Partial Public Class QuickMapGridEdit
 				ptVertices(3) = New Point(ptCur.X, m_ZoomStartPoint.Y)
 			End If
 
-			' (MapRect points)
-			' 0 = m_ptLeftTop,     1 = m_ptRightTop
-			' 3 = m_ptLeftBottom,  2 = m_ptRightBottom
+			' (box corners)
+			' 0 = left top,     1 = right top
+			' 3 = left bottom,  2 = right bottom
 
 			' Keep the box from going out of bounds
 			If ptVertices(0).X < 0 Then ptVertices(0).X = 0
