@@ -57,7 +57,7 @@ Public Class FormGridListAddRemove
 
         Dim SR As StringReader = Nothing
         Dim Result As Boolean = False
-        Dim bShowWarnings As Boolean = False
+        Dim bSuppressWarnings As Boolean = False
         Dim bAbort As Boolean = False
         Dim szInvalidGrids As New System.Text.StringBuilder
 
@@ -85,9 +85,9 @@ Public Class FormGridListAddRemove
                         szInvalidGrids.Append(szGrid)
 
 
-                        ' bShowWarnings becomes True after NO, and from then on the prompt is
+                        ' bSuppressWarnings becomes True after NO, and from then on the prompt is
                         ' skipped and every invalid grid is treated as YES.
-                        If bShowWarnings = False Then
+                        If bSuppressWarnings = False Then
                             Response = MsgBox("WARNING: Grid in list not found in county:" & Microsoft.VisualBasic.vbNewLine & Microsoft.VisualBasic.vbNewLine & szGrid _
                                               & Microsoft.VisualBasic.vbNewLine & Microsoft.VisualBasic.vbNewLine & "YES to Continue" _
                                               & Microsoft.VisualBasic.vbNewLine & "NO to Continue and suppress further warnings" _
@@ -97,7 +97,7 @@ Public Class FormGridListAddRemove
                         End If
                         Select Case Response
                             Case MsgBoxResult.No
-                                bShowWarnings = True
+                                bSuppressWarnings = True
                             Case MsgBoxResult.Cancel
                                 bAbort = True
                                 ' Cancel empties the list so nothing is applied. The jump out of
