@@ -141,9 +141,9 @@ Partial Public Class FormExport
     End Sub
 
     Private Function EXPORT_COUNTY(ByVal szST As String, ByVal szCO As String, ByVal szCounty As String) As Integer
-        Dim sbSQL As StringBuilder
+        Dim sb As StringBuilder
         Dim oDs As DataSet
-        Dim oStdOut As System.IO.StreamWriter
+        Dim oStream As System.IO.StreamWriter
         Dim nNumGridsCounted As Integer
         Dim oRow As DataRow
         Dim szFilename As String
@@ -165,18 +165,18 @@ Partial Public Class FormExport
         If m_szFolder.StartsWith("\\") Then szFilename = "\" & szFilename
 
         ' Prepare SQL
-        sbSQL = New StringBuilder(1024)
-        sbSQL.Append("SELECT P.[name], PM.[birth], PM.[death]")
-        sbSQL.Append(" FROM [Polygon_Members] PM WITH (NOLOCK INDEX(member_id)), [Polygons] P WITH (NOLOCK INDEX(polygon))")
-        sbSQL.AppendFormat(" WHERE P.[polygon] = PM.[polygon] AND P.[st] = '{0}' AND P.[co]='{1}'", SqlQuote(szST), SqlQuote(szCO))
-        sbSQL.AppendFormat(" AND PM.[member_id] = {0}", m_nMemberID)
+        sb = New StringBuilder(1024)
+        sb.Append("SELECT P.[name], PM.[birth], PM.[death]")
+        sb.Append(" FROM [Polygon_Members] PM WITH (NOLOCK INDEX(member_id)), [Polygons] P WITH (NOLOCK INDEX(polygon))")
+        sb.AppendFormat(" WHERE P.[polygon] = PM.[polygon] AND P.[st] = '{0}' AND P.[co]='{1}'", SqlQuote(szST), SqlQuote(szCO))
+        sb.AppendFormat(" AND PM.[member_id] = {0}", m_nMemberID)
 
         oDs = Nothing
         bStreamOpened = False
         nNumGridsCounted = 0
         Try
             ' Get grids
-            oDs = Me.m_AppData.m_Lanletra.GetSqlDs(sbSQL.ToString(), False)
+            oDs = Me.m_AppData.m_Lanletra.GetSqlDs(sb.ToString(), False)
 
             If oDs Is Nothing Then
                 Throw New Exception("Error communicating with server.")
@@ -187,19 +187,19 @@ Partial Public Class FormExport
             End If
 
             ' Open file
-            oStdOut = New StreamWriter(szFilename)
+            oStream = New StreamWriter(szFilename)
             bStreamOpened = True
 
             ' Output header row
-            sbSQL.Length = 0
-            sbSQL.Append("""grid""")
+            sb.Length = 0
+            sb.Append("""grid""")
             If m_bOutput_FIPS Then
-                sbSQL.Append(",""FIPS""")
+                sb.Append(",""FIPS""")
             End If
             If m_bOutput_BirthDeath Then
-                sbSQL.Append(",""birth"",""death""")
+                sb.Append(",""birth"",""death""")
             End If
-            oStdOut.WriteLine(sbSQL.ToString())
+            oStream.WriteLine(sb.ToString())
 
             ' Output rows
             For Each oRow In oDs.Tables(0).Rows
@@ -222,21 +222,21 @@ Partial Public Class FormExport
                     bOutputThisGrid = True
                 End If
                 If bOutputThisGrid = True Then
-                    sbSQL.Length = 0
-                    sbSQL.AppendFormat("""{0}""", oRow("name"))
+                    sb.Length = 0
+                    sb.AppendFormat("""{0}""", oRow("name"))
                     If m_bOutput_FIPS Then
-                        sbSQL.AppendFormat(",""{0}{1}""", szST, szCO)
+                        sb.AppendFormat(",""{0}{1}""", szST, szCO)
                     End If
                     If m_bOutput_BirthDeath Then
-                        sbSQL.AppendFormat(",""{0}"",""{1}""", dtBirth.ToString("g"), dtDeath.ToString("g"))
+                        sb.AppendFormat(",""{0}"",""{1}""", dtBirth.ToString("g"), dtDeath.ToString("g"))
                     End If
-                    oStdOut.WriteLine(sbSQL.ToString())
+                    oStream.WriteLine(sb.ToString())
                     nNumGridsCounted = nNumGridsCounted + 1
                 End If
             Next
             ' The stream must be closed before the empty file can be deleted. Clearing the flag
             ' keeps Finally from closing it a second time.
-            oStdOut.Close()
+            oStream.Close()
             bStreamOpened = False
 
             ' Delete file if no grids ended up being output
@@ -259,7 +259,7 @@ Partial Public Class FormExport
                 oDs = Nothing
             End If
             If bStreamOpened = True Then
-                oStdOut.Close()
+                oStream.Close()
             End If
         End Try
 
