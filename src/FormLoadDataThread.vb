@@ -92,6 +92,7 @@ Public Class FormLoadDataThread
         Dim aryFields() As String
         Dim ii As Integer
 
+        Dim szGridName As String
         Dim szRemark As String
 
         Dim dtTimeDiff As TimeSpan = New TimeSpan(1, 0, 0)
@@ -232,7 +233,7 @@ lblGetGrids:
         For Each dr In dsMemberGrids.Tables(0).Rows
 
 
-            szResult = CStr(dr("name"))  ' grid code (name)
+            szGridName = CStr(dr("name"))  ' grid code (name)
             If m_Param.m_AppData.Gridlets = True Then
                 ' Gridlets only when enabled; otherwise every selection counts as the whole grid
                 ' (255).
@@ -250,7 +251,7 @@ lblGetGrids:
             End If
 
             ' Selections whose grid name is not among the county grids are skipped without error.
-            If Not IsNothing(m_Param.m_CountyGrids(szResult)) Then
+            If Not IsNothing(m_Param.m_CountyGrids(szGridName)) Then
                 dtBirth = CDate(dr("birth"))
                 dtDeath = CDate(dr("death"))
 
@@ -265,21 +266,21 @@ lblGetGrids:
                     ' Two separate GridSelection objects are built, so edits to m_MemberGrids
                     ' leave m_MemberGridsUnmodified unchanged. A repeated HashKey makes Add throw,
                     ' and the whole load then fails through Run's Catch.
-                    gsel = New GridSelection(szResult, CInt(szGridlet), False, _
+                    gsel = New GridSelection(szGridName, CInt(szGridlet), False, _
                                              dtBirth, dtDeath, szRemark)
 
                     m_Param.m_MemberGrids.Add(gsel.HashKey, gsel)
-                    gsel = New GridSelection(szResult, CInt(szGridlet), False, _
+                    gsel = New GridSelection(szGridName, CInt(szGridlet), False, _
                                              dtBirth, dtDeath, szRemark)
 
                     m_Param.m_MemberGridsUnmodified.Add(gsel.HashKey, gsel)
 
                 Else
-                    gsel = New GridSelection(szResult, CInt(szGridlet), False, _
+                    gsel = New GridSelection(szGridName, CInt(szGridlet), False, _
                                              dtBirth, dtDeath, Nothing)
                     m_Param.m_MemberGrids.Add(gsel.HashKey, gsel)
 
-                    gsel = New GridSelection(szResult, CInt(szGridlet), False, _
+                    gsel = New GridSelection(szGridName, CInt(szGridlet), False, _
                                              dtBirth, dtDeath, Nothing)
                     m_Param.m_MemberGridsUnmodified.Add(gsel.HashKey, gsel)
                 End If
