@@ -85,10 +85,10 @@ Public Class Form1
             Next
         End With
 
-        Dim DT_MemberCode As DataTable = Me.m_AppData.m_DS_MemberCodes.Tables(0)
+        Dim DT As DataTable = Me.m_AppData.m_DS_MemberCodes.Tables(0)
         Dim DR As DataRow
 
-        For Each DR In DT_MemberCode.Rows
+        For Each DR In DT.Rows
             Dim szCode As String = CStr(DR("code"))
             member_id = CInt(DR("member_id"))
             item = Me.ListViewMembers.Items.Add(szCode)
@@ -135,8 +135,8 @@ Public Class Form1
             item.Tag = member_id
         Next
 
-        DT_MemberCode = Me.m_AppData.m_DS_Counties.Tables(0)
-        For Each DR In DT_MemberCode.Rows
+        DT = Me.m_AppData.m_DS_Counties.Tables(0)
+        For Each DR In DT.Rows
             ' st and co are joined without a separator. For example, st "12" and co "345" give
             ' "12345", the key used for the migration checks and the FIPS column.
             Dim szSTCO As String = String.Format("{0}{1}", DR("st"), DR("co"))
@@ -674,7 +674,7 @@ Public Class Form1
 		Dim szST As String = CStr(DR("st"))
 		Dim szCO As String = CStr(DR("co"))
 
-		Dim szCommand As String
+		Dim szResult As String
 		Dim szReply As String
 		Dim A() As String
 		Dim W As StreamWriter
@@ -684,10 +684,10 @@ Public Class Form1
 
         While True
             dtStart = Now
-            szCommand = Me.m_AppData.m_Lanletra.GetCommand(String.Format("QMbulk;searchshapes;{0};{1};County;County;;False", szState, szCounty), True)
-            A = szCommand.Split(";")
+            szResult = Me.m_AppData.m_Lanletra.GetCommand(String.Format("QMbulk;searchshapes;{0};{1};County;County;;False", szState, szCounty), True)
+            A = szResult.Split(";")
 			If (A(0) <> "OK") Then
-				Select Case MsgBox(szCommand, MsgBoxStyle.RetryCancel)
+				Select Case MsgBox(szResult, MsgBoxStyle.RetryCancel)
 					Case MsgBoxResult.Retry
 						Continue While
 					Case Else
@@ -709,10 +709,10 @@ Public Class Form1
 
 		While True
 			dtStart = Now
-			szCommand = Me.m_AppData.m_Lanletra.GetCommand(String.Format("QMbulk;searchshapes;{0};{1};Grids;name;;False", szState, szCounty), True)
-			A = szCommand.Split(";")
+			szResult = Me.m_AppData.m_Lanletra.GetCommand(String.Format("QMbulk;searchshapes;{0};{1};Grids;name;;False", szState, szCounty), True)
+			A = szResult.Split(";")
 			If (A(0) <> "OK") Then
-				Select Case MsgBox(szCommand, MsgBoxStyle.RetryCancel)
+				Select Case MsgBox(szResult, MsgBoxStyle.RetryCancel)
 					Case MsgBoxResult.Retry
 						Continue While
 					Case Else
