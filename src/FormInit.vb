@@ -295,15 +295,15 @@ Public Class FormInitThread
         Dim DR As DataRow
 
         'extract member IDs
-        Dim SI As Integer = DT_TEMP.Rows.Count
-        Dim AL As New ArrayList(SI + 1)
+        Dim nMemberCount As Integer = DT_TEMP.Rows.Count
+        Dim AL As New ArrayList(nMemberCount + 1)
         For Each DR In DT_TEMP.Rows
             AL.Add(CInt(DR.Item("member_id")))
         Next
 
-        If SI <= 50 Then
+        If nMemberCount <= 50 Then
             'get the grid counts
-            RaiseEvent StatusUpdate(String.Format("Getting Grid Counts ({0} Member{1})", SI, IIf(SI = 1, "", "s")))
+            RaiseEvent StatusUpdate(String.Format("Getting Grid Counts ({0} Member{1})", nMemberCount, IIf(nMemberCount = 1, "", "s")))
 
             Dim SB As New System.Text.StringBuilder(1024)
             SB.Length = 0
