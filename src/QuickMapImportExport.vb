@@ -192,14 +192,14 @@ Public Class QuickMapImportExport
         End If
 
         ' Confirm...
-        Dim szThis As String
+        Dim szMsg As String
         If (nItems = 1) Then
             Dim lvItem As ListViewItem = Me.ListViewCounty.CheckedItems(0)
-            szThis = String.Format("MEMBER: {0}{2}COUNTY: {1}{2}{2}Delete All Grid Selections?", Me.m_szMemberCode, lvItem.Text, vbCrLf)
+            szMsg = String.Format("MEMBER: {0}{2}COUNTY: {1}{2}{2}Delete All Grid Selections?", Me.m_szMemberCode, lvItem.Text, vbCrLf)
         Else
-            szThis = String.Format("MEMBER: {0}{1}{1}Delete All Grid Selections from {2} counties?", Me.m_szMemberCode, vbCrLf, nItems)
+            szMsg = String.Format("MEMBER: {0}{1}{1}Delete All Grid Selections from {2} counties?", Me.m_szMemberCode, vbCrLf, nItems)
         End If
-        If MsgBox(szThis, MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.No Then
+        If MsgBox(szMsg, MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.No Then
             Exit Sub
         End If
 
