@@ -236,13 +236,13 @@ Public Class Form1
     Private Sub ListViewMembers_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListViewMembers.SelectedIndexChanged
         Dim item As ListViewItem
 		Dim ctl As Control
-		Dim nSelection As Integer
+		Dim nMemberID As Integer
 
         UpdateUI()
         If (Me.ListViewMembers.SelectedItems.Count = 1) Then
             item = Me.ListViewMembers.SelectedItems.Item(0)
-            nSelection = CInt(item.Tag)
-			UpdateCountyShapeCounts(nSelection)
+            nMemberID = CInt(item.Tag)
+			UpdateCountyShapeCounts(nMemberID)
 
 			ctl = Me.ActiveControl()
 			If (IsNothing(ctl) = False) Then
