@@ -882,7 +882,7 @@ Public Class Form1
         Para.m_AppData = Me.m_AppData
 
         Dim alMemberID_ALL As ArrayList = Nothing
-        Dim szDataCommand As New System.Text.StringBuilder(1024)
+        Dim sbDataCommand As New System.Text.StringBuilder(1024)
         Dim htMemberID_HAS_POLYGON_DATA As New Hashtable(2048)
         Dim alMemberID As ArrayList = Nothing
 
@@ -947,14 +947,14 @@ Public Class Form1
             ' Member ids are sent in batches of nSplit per query. For example, 60 ids give batches
             ' 0-24, 25-49 and 50-59, which makes three queries.
             For nIndex = 0 To nNumMemberCodes - 1 Step nSplit
-                szDataCommand.Length = 0
-                szDataCommand.Append("SELECT PM.[member_id], P.[st], P.[co], COUNT(*) AS [CNT] FROM [Polygon_Members] PM WITH (NOLOCK INDEX(member_id)) JOIN [Polygons] P WITH (NOLOCK INDEX(polygon)) ON PM.[polygon] = P.[polygon]")
+                sbDataCommand.Length = 0
+                sbDataCommand.Append("SELECT PM.[member_id], P.[st], P.[co], COUNT(*) AS [CNT] FROM [Polygon_Members] PM WITH (NOLOCK INDEX(member_id)) JOIN [Polygons] P WITH (NOLOCK INDEX(polygon)) ON PM.[polygon] = P.[polygon]")
                 ' For the "MI" default state, only polygons whose map starts with "QM" are
                 ' counted. This is added to the join condition ahead of the WHERE clause.
                 If (Me.m_AppData.m_szDefaultState = "MI") Then
-                    szDataCommand.Append(" AND P.[map] LIKE 'QM%'")
+                    sbDataCommand.Append(" AND P.[map] LIKE 'QM%'")
                 End If
-                szDataCommand.Append(" WHERE PM.[member_id] IN (")
+                sbDataCommand.Append(" WHERE PM.[member_id] IN (")
                 bFirst = True
                 ' nMemberID is reused here as an index into alMemberID. The bound check stops the
                 ' last batch at the end of the list.
@@ -963,13 +963,13 @@ Public Class Form1
                         If (bFirst) Then
                             bFirst = False
                         Else
-                            szDataCommand.Append(",")
+                            sbDataCommand.Append(",")
                         End If
-                        szDataCommand.AppendFormat("{0}", CInt(alMemberID(nMemberID)))
+                        sbDataCommand.AppendFormat("{0}", CInt(alMemberID(nMemberID)))
                     End If
                 Next
-                szDataCommand.Append(") GROUP BY PM.[member_id], P.[st], P.[co]")
-                szSQL = szDataCommand.ToString()
+                sbDataCommand.Append(") GROUP BY PM.[member_id], P.[st], P.[co]")
+                szSQL = sbDataCommand.ToString()
                 ' bFirst still True means no id was appended, and such a query with an empty IN
                 ' list is not queued.
                 If (bFirst = False) Then
