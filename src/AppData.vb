@@ -449,13 +449,11 @@ Public Class AppData
     End Sub
 
     Public Function GetShapeCountForMemberCounty(ByVal nMemberID As Integer, ByVal szST As String, ByVal szCO As String) As Integer
-        Dim nCount As Integer = 0
         Dim szKey As String = String.Format("{0}.{1}{2}", nMemberID, szST, szCO)
         If (Not (Me.m_HASH_ShapeCounts.ContainsKey(szKey))) Then
             Return 0
         End If
-        nCount = CInt(Me.m_HASH_ShapeCounts(szKey))
-        Return nCount
+        Return CInt(Me.m_HASH_ShapeCounts(szKey))
     End Function
 
     Public Sub LOAD_GridCounts(ByRef DS As DataSet)
@@ -498,7 +496,6 @@ Public Class AppData
     End Function
 
     Public Function GetGridCountForMemberCounty(ByVal nMemberID As Integer, ByVal szST As String, ByVal szCO As String) As Integer
-        Dim nCount As Integer = 0
         Dim szKey As String = String.Format("{0}.{1}{2}", nMemberID, szST, szCO)
         ' Returns -1 while counts are deferred, as distinct from 0, which means the member has no
         ' loaded count for that county.
@@ -508,8 +505,7 @@ Public Class AppData
         If (Not (Me.m_HASH_GridCounts.ContainsKey(szKey))) Then
             Return 0
         End If
-        nCount = CInt(Me.m_HASH_GridCounts(szKey))
-        Return nCount
+        Return CInt(Me.m_HASH_GridCounts(szKey))
     End Function
 
     Public Function GET_SQL_MEMBER_GRIDS(ByVal bPolygonRemarks As Boolean, ByVal nMemberID As Integer, ByVal szCountyFilter As String) As String
