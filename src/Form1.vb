@@ -85,10 +85,10 @@ Public Class Form1
             Next
         End With
 
-        Dim DT_MemberCode As DataTable = Me.m_AppData.m_DS_MemberCodes.Tables(0)
+        Dim DT As DataTable = Me.m_AppData.m_DS_MemberCodes.Tables(0)
         Dim DR As DataRow
 
-        For Each DR In DT_MemberCode.Rows
+        For Each DR In DT.Rows
             Dim szCode As String = CStr(DR("code"))
             member_id = CInt(DR("member_id"))
             item = Me.ListViewMembers.Items.Add(szCode)
@@ -135,8 +135,8 @@ Public Class Form1
             item.Tag = member_id
         Next
 
-        DT_MemberCode = Me.m_AppData.m_DS_Counties.Tables(0)
-        For Each DR In DT_MemberCode.Rows
+        DT = Me.m_AppData.m_DS_Counties.Tables(0)
+        For Each DR In DT.Rows
             ' st and co are joined without a separator. For example, st "12" and co "345" give
             ' "12345", the key used for the migration checks and the FIPS column.
             Dim szSTCO As String = String.Format("{0}{1}", DR("st"), DR("co"))
@@ -236,13 +236,13 @@ Public Class Form1
     Private Sub ListViewMembers_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListViewMembers.SelectedIndexChanged
         Dim item As ListViewItem
 		Dim ctl As Control
-		Dim nSelection As Integer
+		Dim nMemberID As Integer
 
         UpdateUI()
         If (Me.ListViewMembers.SelectedItems.Count = 1) Then
             item = Me.ListViewMembers.SelectedItems.Item(0)
-            nSelection = CInt(item.Tag)
-			UpdateCountyShapeCounts(nSelection)
+            nMemberID = CInt(item.Tag)
+			UpdateCountyShapeCounts(nMemberID)
 
 			ctl = Me.ActiveControl()
 			If (IsNothing(ctl) = False) Then
@@ -674,7 +674,7 @@ Public Class Form1
 		Dim szST As String = CStr(DR("st"))
 		Dim szCO As String = CStr(DR("co"))
 
-		Dim szCommand As String
+		Dim szResult As String
 		Dim szReply As String
 		Dim A() As String
 		Dim W As StreamWriter
@@ -684,10 +684,10 @@ Public Class Form1
 
         While True
             dtStart = Now
-            szCommand = Me.m_AppData.m_Lanletra.GetCommand(String.Format("QMbulk;searchshapes;{0};{1};County;County;;False", szState, szCounty), True)
-            A = szCommand.Split(";")
+            szResult = Me.m_AppData.m_Lanletra.GetCommand(String.Format("QMbulk;searchshapes;{0};{1};County;County;;False", szState, szCounty), True)
+            A = szResult.Split(";")
 			If (A(0) <> "OK") Then
-				Select Case MsgBox(szCommand, MsgBoxStyle.RetryCancel)
+				Select Case MsgBox(szResult, MsgBoxStyle.RetryCancel)
 					Case MsgBoxResult.Retry
 						Continue While
 					Case Else
@@ -709,10 +709,10 @@ Public Class Form1
 
 		While True
 			dtStart = Now
-			szCommand = Me.m_AppData.m_Lanletra.GetCommand(String.Format("QMbulk;searchshapes;{0};{1};Grids;name;;False", szState, szCounty), True)
-			A = szCommand.Split(";")
+			szResult = Me.m_AppData.m_Lanletra.GetCommand(String.Format("QMbulk;searchshapes;{0};{1};Grids;name;;False", szState, szCounty), True)
+			A = szResult.Split(";")
 			If (A(0) <> "OK") Then
-				Select Case MsgBox(szCommand, MsgBoxStyle.RetryCancel)
+				Select Case MsgBox(szResult, MsgBoxStyle.RetryCancel)
 					Case MsgBoxResult.Retry
 						Continue While
 					Case Else
@@ -882,7 +882,7 @@ Public Class Form1
         Para.m_AppData = Me.m_AppData
 
         Dim alMemberID_ALL As ArrayList = Nothing
-        Dim szDataCommand As New System.Text.StringBuilder(1024)
+        Dim sbDataCommand As New System.Text.StringBuilder(1024)
         Dim htMemberID_HAS_POLYGON_DATA As New Hashtable(2048)
         Dim alMemberID As ArrayList = Nothing
 
@@ -947,14 +947,14 @@ Public Class Form1
             ' Member ids are sent in batches of nSplit per query. For example, 60 ids give batches
             ' 0-24, 25-49 and 50-59, which makes three queries.
             For nIndex = 0 To nNumMemberCodes - 1 Step nSplit
-                szDataCommand.Length = 0
-                szDataCommand.Append("SELECT PM.[member_id], P.[st], P.[co], COUNT(*) AS [CNT] FROM [Polygon_Members] PM WITH (NOLOCK INDEX(member_id)) JOIN [Polygons] P WITH (NOLOCK INDEX(polygon)) ON PM.[polygon] = P.[polygon]")
+                sbDataCommand.Length = 0
+                sbDataCommand.Append("SELECT PM.[member_id], P.[st], P.[co], COUNT(*) AS [CNT] FROM [Polygon_Members] PM WITH (NOLOCK INDEX(member_id)) JOIN [Polygons] P WITH (NOLOCK INDEX(polygon)) ON PM.[polygon] = P.[polygon]")
                 ' For the "MI" default state, only polygons whose map starts with "QM" are
                 ' counted. This is added to the join condition ahead of the WHERE clause.
                 If (Me.m_AppData.m_szDefaultState = "MI") Then
-                    szDataCommand.Append(" AND P.[map] LIKE 'QM%'")
+                    sbDataCommand.Append(" AND P.[map] LIKE 'QM%'")
                 End If
-                szDataCommand.Append(" WHERE PM.[member_id] IN (")
+                sbDataCommand.Append(" WHERE PM.[member_id] IN (")
                 bFirst = True
                 ' nMemberID is reused here as an index into alMemberID. The bound check stops the
                 ' last batch at the end of the list.
@@ -963,13 +963,13 @@ Public Class Form1
                         If (bFirst) Then
                             bFirst = False
                         Else
-                            szDataCommand.Append(",")
+                            sbDataCommand.Append(",")
                         End If
-                        szDataCommand.AppendFormat("{0}", CInt(alMemberID(nMemberID)))
+                        sbDataCommand.AppendFormat("{0}", CInt(alMemberID(nMemberID)))
                     End If
                 Next
-                szDataCommand.Append(") GROUP BY PM.[member_id], P.[st], P.[co]")
-                szSQL = szDataCommand.ToString()
+                sbDataCommand.Append(") GROUP BY PM.[member_id], P.[st], P.[co]")
+                szSQL = sbDataCommand.ToString()
                 ' bFirst still True means no id was appended, and such a query with an empty IN
                 ' list is not queued.
                 If (bFirst = False) Then
