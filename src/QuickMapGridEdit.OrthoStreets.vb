@@ -135,7 +135,7 @@ Partial Public Class QuickMapGridEdit
         Dim lnsegs() As String = retstr.Split(";") ' these are the roads
 
         Dim sortedlines As New SortedList
-        Dim numactivepoints As Integer = 1
+        Dim numlines As Integer = 1
         Dim mapview As New MapPoly(m_MapCoords.ToPolygon)
 
         Dim ln As MapLine
@@ -148,7 +148,7 @@ Partial Public Class QuickMapGridEdit
             ln.Name = ln.Name.Replace(":True", ":1").Replace(":False", ":0")
 
             ' 07-18-2014 - Changed the levels to 4999 and 10000 to get rid of what is considered "the hole" in the center of each zoom
-            Select Case Val(m_nAltitude)
+            Select Case m_nAltitude
                 ' Simplify tolerance grows with altitude; below 1500 lines are kept unsimplified
                 ' here.
                 Case 1500 To 2499
@@ -168,14 +168,14 @@ Partial Public Class QuickMapGridEdit
             If ln.Intersects(mapview) Then
                 ' Sort key: alternate names (":1") get 1,000,000 added so they sort after every
                 ' primary name. Then comes the length in feet, so shorter lines come first.
-                ' numactivepoints / 100000 keeps keys distinct so SortedList.Add does not throw on
+                ' numlines / 100000 keeps keys distinct so SortedList.Add does not throw on
                 ' equal lengths; this holds while fewer than 100,000 lines match. For example, a
                 ' 0.5 mile primary line found 37th gets 0 + 2640 + 0.00037 = 2640.00037.
                 sortedlines.Add( _
                          IIf(ln.Name.EndsWith(":1"), 1000000, 0) + _
                          Int(ln.LengthInMiles * 5280) + _
-                         numactivepoints / 100000, ln)
-                numactivepoints += 1
+                         numlines / 100000, ln)
+                numlines += 1
             End If
         Next
 
@@ -282,14 +282,14 @@ Partial Public Class QuickMapGridEdit
         ' Then the names
         Dim collist As New ArrayList
         Dim sft As System.Drawing.StringFormat
-        Dim tr As PointF
+        Dim ptText As PointF
         Dim matx As System.Drawing.Drawing2D.Matrix
         Dim rot As Single
         Dim bShortened As Boolean
-        Dim sd As SortedList
+        Dim sortedsegs As SortedList
         Dim si As Integer
         Dim skip As Boolean
-        Dim fld As FontStyle
+        Dim fntStyle As FontStyle
         Dim path As System.Drawing.Drawing2D.GraphicsPath
         Dim bDraw As Boolean
         Dim bVisibleText As Boolean
@@ -317,17 +317,17 @@ Partial Public Class QuickMapGridEdit
                     segments = ln.Simplify(0.00005).ToMapPoints.ToLineSegments(False)
                 End If
 
-                sd = New SortedList
+                sortedsegs = New SortedList
                 si = 1
                 For Each segment In segments
                     ' Longest segment first: a 300 ft segment keys to 999700.x and a 50 ft one to
                     ' 999950.x. The label is tried on the longest segment, and the first one drawn
                     ' ends the loop, so each line gets at most one label.
-                    sd.Add(1000000 - Int(segment.LengthInMiles * 5280) + si / 100000, segment)
+                    sortedsegs.Add(1000000 - Int(segment.LengthInMiles * 5280) + si / 100000, segment)
                     si += 1
                 Next
 
-                For Each segment As MapLineSegment In sd.Values
+                For Each segment As MapLineSegment In sortedsegs.Values
                     bShortened = False
                     ' The first pass tries the full name. One retry with the shortened
                     ' Proper(StreetRoot(...)) form is allowed only at altitude 1500 or more, for
@@ -353,69 +353,68 @@ Partial Public Class QuickMapGridEdit
                         Select Case linefcc.Substring(1)
                             Case "1"
                                 fsize = 18
-                                fld = FontStyle.Bold
+                                fntStyle = FontStyle.Bold
                             Case "2"
                                 fsize = 16
-                                fld = FontStyle.Bold
+                                fntStyle = FontStyle.Bold
                             Case "3"
                                 fsize = 14
-                                fld = FontStyle.Bold
+                                fntStyle = FontStyle.Bold
                             Case "4"
                                 fsize = 14
-                                fld = FontStyle.Regular
+                                fntStyle = FontStyle.Regular
                             Case Else
                                 fsize = 14
-                                fld = FontStyle.Regular
+                                fntStyle = FontStyle.Regular
                         End Select
 
-                        f = New System.Drawing.Font("Arial", fsize, fld)
+                        f = New System.Drawing.Font("Arial", fsize, fntStyle)
 
                         ' Added to keep the text centered
-                        Dim sr As New SizeF()
-                        Dim sz As SizeF = New SizeF(200, 100)
-                        Dim fitr As Integer
-                        Dim fitln As Integer
+                        Dim sizeText As New SizeF()
+                        Dim sizeLayout As SizeF = New SizeF(200, 100)
+                        Dim nLinesFilled As Integer
+                        Dim nCharactersFitted As Integer
                         sft = New System.Drawing.StringFormat()
 
                         ' Get size of text to draw
-                        sr = g.MeasureString(linefull, f, sz, sft, fitln, fitr)
+                        sizeText = g.MeasureString(linefull, f, sizeLayout, sft, nCharactersFitted, nLinesFilled)
                         f.Dispose()
                         sft.Dispose()
                         ' Get actual length of line to draw on
                         Dim lnlen As Single = Math.Sqrt((p2.X - p1.X) ^ 2 + (p2.Y - p1.Y) ^ 2)
                         ' Offset along the segment that centres the text on it, e.g. a 120 px
                         ' segment with 80 px of text gives deltax = 20.
-                        Dim deltax As Single = lnlen / 2 - sr.Width / 2
+                        Dim deltax As Single = lnlen / 2 - sizeText.Width / 2
 
                         ' This is the stuff that will keep the labels centered
-                        Dim ctrpt As New PointF(p1.X, p1.Y)
-                        tr = ctrpt
-                        tr.X = tr.X + (p2.X - p1.X) / lnlen * deltax
-                        tr.Y = tr.Y + (p2.Y - p1.Y) / lnlen * deltax
+                        ptText = New PointF(p1.X, p1.Y)
+                        ptText.X = ptText.X + (p2.X - p1.X) / lnlen * deltax
+                        ptText.Y = ptText.Y + (p2.Y - p1.Y) / lnlen * deltax
 
                         ' Moves the label half its height plus 5 px off the line so it does not
                         ' sit on the road. Which axis moves depends on whether the segment is
                         ' nearer horizontal or vertical.
                         If (rot > -45 And rot < 45) Then
-                            tr.Y = tr.Y - (sr.Height / 2) - 5
+                            ptText.Y = ptText.Y - (sizeText.Height / 2) - 5
                         ElseIf rot >= 45 Then
-                            tr.X = tr.X + (sr.Height / 2) + 5
+                            ptText.X = ptText.X + (sizeText.Height / 2) + 5
                         ElseIf rot <= -45 Then
-                            tr.X = tr.X - (sr.Height / 2) - 5
+                            ptText.X = ptText.X - (sizeText.Height / 2) - 5
                         End If
 
-                        ' Rotation is about tr, the same point the string is laid out from, so the
+                        ' Rotation is about ptText, the same point the string is laid out from, so the
                         ' text turns in place.
-                        matx.RotateAt(rot, tr, Drawing2D.MatrixOrder.Append)
+                        matx.RotateAt(rot, ptText, Drawing2D.MatrixOrder.Append)
 
                         path = New System.Drawing.Drawing2D.GraphicsPath(System.Drawing.Drawing2D.FillMode.Alternate)
 
                         Dim ffArial As New FontFamily("Arial")
                         path.AddString(linefull, _
                                       ffArial, _
-                                      fld, _
+                                      fntStyle, _
                                       fsize, _
-                                      tr, _
+                                      ptText, _
                                       StringFormat.GenericTypographic)
                         ffArial.Dispose()
                         path.Transform(matx)
@@ -437,20 +436,20 @@ Partial Public Class QuickMapGridEdit
                             bDraw = False
                             bVisibleText = False
                         Else
-                            Dim tgtr As RectangleF = path.GetBounds
-                            Dim bdr As RectangleF = path.GetBounds
+                            Dim rectLabel As RectangleF = path.GetBounds
+                            Dim rectNearby As RectangleF = path.GetBounds
                             ' Shrinking by 2 px lets labels that only touch still be drawn. The
                             ' grown box, a quarter of the map each way, keeps the same name from
                             ' repeating close by, and skip then stops the shortened retry.
-                            tgtr.Inflate(-2, -2)
-                            bdr.Inflate(Map.Width / 4, Map.Height / 4)
+                            rectLabel.Inflate(-2, -2)
+                            rectNearby.Inflate(Map.Width / 4, Map.Height / 4)
                             For Each col As Object In collist
-                                If tgtr.IntersectsWith(CType(col, collider).rect) Then
+                                If rectLabel.IntersectsWith(CType(col, collider).rect) Then
                                     bDraw = False
                                     Exit For
                                 End If
                                 If linefull = CType(col, collider).name AndAlso _
-                                  bdr.IntersectsWith(CType(col, collider).rect) Then
+                                  rectNearby.IntersectsWith(CType(col, collider).rect) Then
                                     bDraw = False
                                     skip = True
                                     Exit For
@@ -492,18 +491,18 @@ Partial Public Class QuickMapGridEdit
         For Each ln In sortedlines.Values
             Dim linefcc As String = (ln.Name.Split(":")(1)).Trim
             If linefcc = "A1" Or linefcc = "A2" Or linefcc = "A3" Then
-                Dim linefull = ((ln.Name.Split(":")(0))).Trim
+                Dim routeno = ln.Name.Split(":")(0).Trim
                 Dim fndnum As Boolean = False
-                Dim tlin As String = linefull
-                linefull = ""
+                Dim fullname As String = routeno
+                routeno = ""
                 ' Keeps the first run of digits, plus any of the listed letters or '-' after the
                 ' first digit. A following character outside that set clears fndnum, so only names
                 ' that end in their number get a shield: "State Route 7" gives "7" and "Route 29N"
                 ' gives "29N", but "Route 7 Bypass" gives none.
-                For Each cc As Char In tlin
+                For Each cc As Char In fullname
                     If IsNumeric(cc) OrElse _
                       (fndnum And "ABCDEFGHIJKLMNSTVWXY-".IndexOf(cc) <> -1) Then
-                        linefull += cc
+                        routeno += cc
                         fndnum = True
                     ElseIf fndnum Then
                         fndnum = False
@@ -511,7 +510,7 @@ Partial Public Class QuickMapGridEdit
                     End If
                 Next
                 ' Numbers longer than 4 characters would not fit in the icon.
-                If fndnum = True And linefull.Length <= 4 Then
+                If fndnum = True And routeno.Length <= 4 Then
                     Dim sc As System.Drawing.Color
                     Dim fsz As Integer
                     Dim im As System.Drawing.Icon
@@ -541,48 +540,48 @@ Partial Public Class QuickMapGridEdit
                     ' near a shield of the same number gets the shield, and Exit For then limits
                     ' it to one per line.
                     For Each segment In segments
-                        Dim ws = 0
+                        Dim nTry = 0
                         Dim roadp As PointF = segment.MidPoint.ToPixPointF(m_MapCoords)
                         Do
                             roadp.X = roadp.X - im.Width / 2
                             roadp.Y = roadp.Y - im.Height / 2
-                            Dim ovr As New RectangleF(roadp.X, roadp.Y, im.Width, im.Height)
-                            Dim fnd As New RectangleF(roadp.X, roadp.Y, im.Width, im.Height)
-                            ovr.Inflate(5, 5)
-                            fnd.Inflate(Map.Width / 4, Map.Height / 4)
-                            Dim prct As Boolean = True
+                            Dim rectShield As New RectangleF(roadp.X, roadp.Y, im.Width, im.Height)
+                            Dim rectNearby As New RectangleF(roadp.X, roadp.Y, im.Width, im.Height)
+                            rectShield.Inflate(5, 5)
+                            rectNearby.Inflate(Map.Width / 4, Map.Height / 4)
+                            Dim bDrawShield As Boolean = True
                             ' roadp is shifted by half the icon at the top of each pass, so every
                             ' candidate point is used as the icon centre.
-                            If Not ovr.IntersectsWith(New RectangleF(0, 0, Map.Width, Map.Height)) Then
-                                prct = False
+                            If Not rectShield.IntersectsWith(New RectangleF(0, 0, Map.Width, Map.Height)) Then
+                                bDrawShield = False
                             Else
                                 For Each col As Object In collist
-                                    If CType(col, collider).rect.IntersectsWith(ovr) Then
-                                        prct = False
+                                    If CType(col, collider).rect.IntersectsWith(rectShield) Then
+                                        bDrawShield = False
                                         Exit For
                                     End If
-                                    If linefull = CType(col, collider).name AndAlso _
-                                      fnd.IntersectsWith(CType(col, collider).rect) Then
-                                        prct = False
+                                    If routeno = CType(col, collider).name AndAlso _
+                                      rectNearby.IntersectsWith(CType(col, collider).rect) Then
+                                        bDrawShield = False
                                         Exit For
                                     End If
                                 Next
                             End If
-                            If prct Then
+                            If bDrawShield Then
                                 Dim c As New collider
-                                c.name = linefull
-                                c.rect = ovr
+                                c.name = routeno
+                                c.rect = rectShield
                                 collist.Add(c)
                                 g.DrawIcon(im, roadp.X, roadp.Y)
                                 Dim ffs As New FontFamily("Arial"), fs As New Font("Arial", fsz, FontStyle.Bold), bs As New SolidBrush(sc)
                                 path = New System.Drawing.Drawing2D.GraphicsPath()
-                                path.AddString(linefull, _
+                                path.AddString(routeno, _
                                                ffs, _
                                                1, _
                                                fsz - 2, _
                                                roadp, _
                                                StringFormat.GenericTypographic)
-                                g.DrawString(linefull, _
+                                g.DrawString(routeno, _
                                              fs, _
                                              bs, _
                                              roadp.X + im.Width / 2 - _
@@ -592,10 +591,10 @@ Partial Public Class QuickMapGridEdit
                                 ffs.Dispose() : fs.Dispose() : bs.Dispose()
                                 Exit For
                             End If
-                            ws += 1
-                            If ws = 1 Then
+                            nTry += 1
+                            If nTry = 1 Then
                                 roadp = segment.Point1.ToPixPointF(m_MapCoords)
-                            ElseIf ws = 2 Then
+                            ElseIf nTry = 2 Then
                                 roadp = segment.Point2.ToPixPointF(m_MapCoords)
                             Else
                                 Exit Do
