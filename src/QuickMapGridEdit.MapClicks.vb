@@ -143,7 +143,7 @@ Partial Public Class QuickMapGridEdit
                     Grid = m_Data.m_MemberGrids.Item(poly.Name)
                     ' A county grid that is not among the member grids ends the click without
                     ' copying. A click outside every grid also does nothing.
-                    If IsNothing(Grid) Then GoTo NoString
+                    If IsNothing(Grid) Then GoTo NoGrid
                     CopyGridInfo(Grid)
                     Exit Sub
                 End If
@@ -239,7 +239,7 @@ Partial Public Class QuickMapGridEdit
 
         End If
 
-NoString:
+NoGrid:
 
     End Sub
 
@@ -255,7 +255,7 @@ NoString:
 
         Dim PLACEMCD As Boolean = True
 
-        Dim szSQL As String
+        Dim szCmd As String
         ' The point is widened by 0.000001 in each direction to make a tiny search box. The reply
         ' is "OK" followed by one entry per ";"-separated field.
         Dim parts() As String = m_Data.m_AppData.m_Lanletra.GetCommand("QMBulk;getattribs;" + m_Data.m_szState + ";" + m_Data.m_szCounty + ";places;name;name<>'';" + (point.Y + 0.000001).ToString + ";" + (point.Y - 0.000001).ToString + ";" + (point.X - 0.000001).ToString + ";" + (point.X + 0.000001).ToString + ";False", True).Split(";")
@@ -277,12 +277,12 @@ NoString:
                 If PLACEMCD Then
                     ' Single quotes are doubled so the name stays one quoted literal in the
                     ' filter.
-                    szSQL = "QMBulk;searchshapes;" + m_Data.m_szState + ";" + m_Data.m_szCounty + ";places;name;name='" + parts(1).Replace("'", "''") + "';False"
+                    szCmd = "QMBulk;searchshapes;" + m_Data.m_szState + ";" + m_Data.m_szCounty + ";places;name;name='" + parts(1).Replace("'", "''") + "';False"
                 Else
-                    szSQL = "QMBulk;searchshapes;" + m_Data.m_szState + ";" + m_Data.m_szCounty + ";mcds;name;name='" + parts(1).Replace("'", "''") + "';False"
+                    szCmd = "QMBulk;searchshapes;" + m_Data.m_szState + ";" + m_Data.m_szCounty + ";mcds;name;name='" + parts(1).Replace("'", "''") + "';False"
                 End If
 
-                parts = m_Data.m_AppData.m_Lanletra.GetCommand(szSQL, True).Split(";")
+                parts = m_Data.m_AppData.m_Lanletra.GetCommand(szCmd, True).Split(";")
                 If parts.Length > 1 Then
 
                     If parts(0) <> "OK" Then
@@ -314,7 +314,7 @@ NoString:
                         Dim J, u As Integer
                         For J = 0 To poly.Parts.Count - 1
 
-                            Dim WE_OVR As Boolean = False
+                            Dim bHole As Boolean = False
                             For u = J + 1 To poly.Parts.Count - 1
 
                                 Try
@@ -322,7 +322,7 @@ NoString:
                                     ' it. Parts that throw during the test count as outer rings.
                                     If poly.Parts.Part.Item(u).Contains(poly.Parts.Part.Item(J)) Then
                                         InnerParts.Add(poly.Parts.Part.Item(J))
-                                        WE_OVR = True
+                                        bHole = True
                                         Exit For
                                     End If
                                 Catch ex As Exception
@@ -330,7 +330,7 @@ NoString:
 
                             Next
 
-                            If WE_OVR = False Then
+                            If bHole = False Then
                                 OutterParts.Add(poly.Parts.Part.Item(J))
                             End If
 
@@ -448,7 +448,6 @@ NoString:
                 s = IIf(Val(RP(0)) < Val(RP(2)), RP(0), RP(2)) + "-" + IIf(Val(RP(1)) > Val(RP(3)), RP(1), RP(3))
 
                 Dim font As New Font("Arial", 8, FontStyle.Bold)
-                Dim upVect As New SizeF(0, 0)
                 Dim boxsz As New SizeF(100, 200)
                 Dim fmt As StringFormat = New StringFormat()
                 Dim txtChars, txtLines As Integer
