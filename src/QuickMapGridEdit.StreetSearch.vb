@@ -406,8 +406,8 @@ Partial Public Class QuickMapGridEdit
         End If
 
         Dim coll_StreetLns As New Collection 'strores street lines found for the selected street; one or more street segments
-        Dim flt_AllStreetLns As New Collection 'stores street lines found for all streets
-        Dim flt_AllCrossLns As New Collection  'stores street lines fouund for all cross streets
+        Dim coll_AllStreetNames As New Collection 'stores the names of the street lines found for all streets
+        Dim coll_AllCrossNames As New Collection  'stores the names of the street lines found for all cross streets
         Dim coll_CrossLns As New Collection 'strores street lines found for the selected cross street; one or more street segments
         Dim i As Integer, j As Integer
 
@@ -419,41 +419,41 @@ Partial Public Class QuickMapGridEdit
         ' The statement below lets this routine lookup all lines that represent the same street with different spellings
         m_Abbr.abbr(txtSearch_Street.Text.Trim)
         Dim szRows() As String
-        Dim szCmd As String
+        Dim szReply As String
 
         ' get all of the lines for the selected Streets
         If sender Is btnFindIntersection Then
             ' The Find button filters on the full name, and the Search button filters on the base
             ' name. Both come from m_Abbr, which was just filled from the street box.
-            szCmd = m_Data.m_AppData.m_Lanletra.GetCommand("QMcmd;searchshapes;" & m_Data.m_szState & ";" & m_Data.m_szCounty & ";roads;fullname:fraddl:toaddl:fraddr:toaddr;fullname='" & QuoteFilterText(m_Abbr.ful) & "';True", True)
+            szReply = m_Data.m_AppData.m_Lanletra.GetCommand("QMcmd;searchshapes;" & m_Data.m_szState & ";" & m_Data.m_szCounty & ";roads;fullname:fraddl:toaddl:fraddr:toaddr;fullname='" & QuoteFilterText(m_Abbr.ful) & "';True", True)
         Else
-            szCmd = m_Data.m_AppData.m_Lanletra.GetCommand("QMcmd;searchshapes;" & m_Data.m_szState & ";" & m_Data.m_szCounty & ";roads;fullname:fraddl:toaddl:fraddr:toaddr;fename='" & QuoteFilterText(m_Abbr.nme) & "';True", True)
+            szReply = m_Data.m_AppData.m_Lanletra.GetCommand("QMcmd;searchshapes;" & m_Data.m_szState & ";" & m_Data.m_szCounty & ";roads;fullname:fraddl:toaddl:fraddr:toaddr;fename='" & QuoteFilterText(m_Abbr.nme) & "';True", True)
         End If
 
-        szRows = szCmd.Split(";")  ' get rows
+        szRows = szReply.Split(";")  ' get rows
         For i = 1 To szRows.Length - 1 Step 1 ' start with index 1 because first item is commmand string
             Dim ml As New PolyMap.MapLine(szRows(i))
             ' Only the first two ":" fields are kept as the street's display name.
             ml.Name = ml.Name.Split(":")(0) & ":" & ml.Name.Split(":")(1) ' street name and type
             coll_StreetLns.Add(ml)
-            flt_AllStreetLns.Add(ml.Name)
+            coll_AllStreetNames.Add(ml.Name)
         Next
 
         ' get all of the lines for the selected Cross Streets
         m_Abbr.abbr(Me.txtSearch_Cross.Text.Trim)
         If sender Is btnFindIntersection Then
-            szCmd = m_Data.m_AppData.m_Lanletra.GetCommand("QMcmd;searchshapes;" & m_Data.m_szState & ";" & m_Data.m_szCounty & ";roads;fullname:fraddl:toaddl:fraddr:toaddr;fullname='" & QuoteFilterText(m_Abbr.ful) & "';True", True)
+            szReply = m_Data.m_AppData.m_Lanletra.GetCommand("QMcmd;searchshapes;" & m_Data.m_szState & ";" & m_Data.m_szCounty & ";roads;fullname:fraddl:toaddl:fraddr:toaddr;fullname='" & QuoteFilterText(m_Abbr.ful) & "';True", True)
         Else
-            szCmd = m_Data.m_AppData.m_Lanletra.GetCommand("QMcmd;searchshapes;" & m_Data.m_szState & ";" & m_Data.m_szCounty & ";roads;fullname:fraddl:toaddl:fraddr:toaddr;fename='" & QuoteFilterText(m_Abbr.nme) & "';True", True)
+            szReply = m_Data.m_AppData.m_Lanletra.GetCommand("QMcmd;searchshapes;" & m_Data.m_szState & ";" & m_Data.m_szCounty & ";roads;fullname:fraddl:toaddl:fraddr:toaddr;fename='" & QuoteFilterText(m_Abbr.nme) & "';True", True)
         End If
-        szRows = szCmd.Split(";")  ' get rows
+        szRows = szReply.Split(";")  ' get rows
         For j = 1 To szRows.Length - 1 Step 1 ' start with index 1 because first item is commmand string
             Dim ml As New PolyMap.MapLine(szRows(j))
             ' Cross names keep only the second ":" field. btnIntersectionCopy_Click relies on this
             ' "n) a:b & c" shape.
             ml.Name = ml.Name.Split(":")(1) 'street name and type
             coll_CrossLns.Add(ml)
-            flt_AllCrossLns.Add(ml.Name)
+            coll_AllCrossNames.Add(ml.Name)
         Next
 
 
