@@ -106,12 +106,12 @@ Partial Public Class QuickMapGridEdit
             ' Zooms at the current altitude rather than refitting, so the user's zoom level is
             ' kept.
             Map_Zoom(m_Data.m_szState, m_Data.m_szCounty, pt.Y, pt.X, m_nAltitude.ToString, Map, m_MapCoords)
-            Dim newPt As PointF = pt.ToPixPointF(m_MapCoords)
-            Dim oldPt As PointF = newPt
+            Dim ptFlag As PointF = pt.ToPixPointF(m_MapCoords)
+            Dim ptTop As PointF = ptFlag
             ' The marker line runs 32 pixels straight up from the flag, since pixel Y grows
             ' downward.
-            oldPt.Y = oldPt.Y - 32
-            m_FlashLn.AddLine(newPt, oldPt)
+            ptTop.Y = ptTop.Y - 32
+            m_FlashLn.AddLine(ptFlag, ptTop)
             FlasherStart()
         End If
     End Sub
