@@ -81,34 +81,34 @@ Public Class Abbr
             End If
 
             Dim foundpst As Boolean = False
-            Dim pre_tst As Integer = data_array.Length - 1
+            Dim last_idx As Integer = data_array.Length - 1
             ' Tested after the prefix is removed: "n main st" leaves two tokens and no postfix,
             ' while "n main st e" yields postfix E.
             If data_array.Length > 2 _
-                AndAlso (data_array(pre_tst) = "e" _
-                    Or data_array(pre_tst) = "w" _
-                    Or data_array(pre_tst) = "n" _
-                    Or data_array(pre_tst) = "s" _
-                    Or data_array(pre_tst) = "ne" _
-                    Or data_array(pre_tst) = "se" _
-                    Or data_array(pre_tst) = "nw" _
-                    Or data_array(pre_tst) = "sw") _
+                AndAlso (data_array(last_idx) = "e" _
+                    Or data_array(last_idx) = "w" _
+                    Or data_array(last_idx) = "n" _
+                    Or data_array(last_idx) = "s" _
+                    Or data_array(last_idx) = "ne" _
+                    Or data_array(last_idx) = "se" _
+                    Or data_array(last_idx) = "nw" _
+                    Or data_array(last_idx) = "sw") _
                 Then
-                m_pst = data_array(pre_tst)
-                data_array(pre_tst) = ""
+                m_pst = data_array(last_idx)
+                data_array(last_idx) = ""
                 data = Join(data_array, " ").Trim()
                 data_array = data.Split(New [Char]() {" "c})
                 foundpst = True
             End If
 
             'dir with no street name.
-            pre_tst = data_array.Length - 1
+            last_idx = data_array.Length - 1
 
             ' And evaluates every operand, so Substring runs even when the length test fails. Here
             ' the leading direction is kept as the prefix: "n 5th" gives name "5th" and prefix N.
             If foundpre = False _
              And data_array.Length = 2 _
-             And IsNumeric(data_array(pre_tst).Substring(0, 1)) _
+             And IsNumeric(data_array(last_idx).Substring(0, 1)) _
              And (data_array(0) = "e" _
              Or data_array(0) = "w" _
              Or data_array(0) = "n" _
@@ -125,23 +125,23 @@ Public Class Abbr
             End If
 
             'dir with no street name.
-            pre_tst = data_array.Length - 1
+            last_idx = data_array.Length - 1
             ' A trailing direction after a number is kept as the postfix: "5th n" gives name "5th"
             ' and postfix N.
             If foundpst = False _
              And data_array.Length = 2 _
              And IsNumeric(data_array(0).Substring(0, 1)) _
-             And (data_array(pre_tst) = "e" _
-             Or data_array(pre_tst) = "w" _
-             Or data_array(pre_tst) = "n" _
-             Or data_array(pre_tst) = "s" _
-             Or data_array(pre_tst) = "ne" _
-             Or data_array(pre_tst) = "se" _
-             Or data_array(pre_tst) = "nw" _
-             Or data_array(pre_tst) = "sw") _
+             And (data_array(last_idx) = "e" _
+             Or data_array(last_idx) = "w" _
+             Or data_array(last_idx) = "n" _
+             Or data_array(last_idx) = "s" _
+             Or data_array(last_idx) = "ne" _
+             Or data_array(last_idx) = "se" _
+             Or data_array(last_idx) = "nw" _
+             Or data_array(last_idx) = "sw") _
             Then
-                m_pst = data_array(pre_tst)
-                data_array(pre_tst) = ""
+                m_pst = data_array(last_idx)
+                data_array(last_idx) = ""
                 data = Join(data_array, " ").Trim()
                 data_array = data.Split(New [Char]() {" "c})
             End If
@@ -150,17 +150,17 @@ Public Class Abbr
             ' Commas around the token force a whole-word match in the list, and an empty token
             ' never matches. Two tokens are needed, so a lone remaining word is never taken as a
             ' suffix.
-            pre_tst = data_array.Length - 1
+            last_idx = data_array.Length - 1
             'sometimes someone puts in the street name to the sfx field.
             'else do not chaeck for sfx on streets.
             If ((data_array.Length >= 2) _
                 AndAlso _
-                ((",allee,alley,ally,aly,anex,annex,annx,anx,arc,arcade,av,ave,aven,avenida,avenu,avenue,avn,avnue,bayoo,bayou,bch,beach,bend,bg,bgs,blf,blfs,bluf,bluff,bluffs,blvd,bnd,bot,bottm,bottom,boul,boulevard,boulv,br,branch,brdge,brg,bridge,brk,brks,brnch,brook,brooks,btm,burg,burgs,byp,bypa,bypas,bypass,byps,byu,calle,cam,caminito,camino,camp,canyn,canyon,cape,causeway,causway,cen,cent,center,centers,centr,centre,cer,cerrada,cir,circ,circl,circle,circles,circulo,cirs,ck,clb,clf,clfs,cliff,cliffs,cll,club,cmn,cmp,cmt,cnter,cntr,cnyn,common,cor,corner,corners,cors,course,court,courts,cove,coves,cp,cpe,cr,crcl,crcle,crecent,creek,cres,crescent,cresent,crest,crk,crossing,crossroad,crscnt,crse,crsent,crsnt,crssing,crssng,crst,crt,cswy,ct,ctr,ctrs,cts,curv,curve,cv,cvs,cyn,dale,dam,div,divide,dl,dm,dr,driv,drive,drives,drs,drv,dv,dvd,ent,entrada,est,estate,estates,ests,exp,expr,express,expressway,expw,expy,ext,extension,extensions,extn,extnsn,exts,fall,falls,ferry,field,fields,flat,flats,fld,flds,fls,flt,flts,ford,fords,forest,forests,forg,forge,forges,fork,forks,fort,frd,frds,freeway,freewy,frg,frgs,frk,frks,frry,frst,frt,frway,frwy,fry,ft,fwy,garden,gardens,gardn,gateway,gatewy,gatway,gdn,gdns,glen,glens,gln,glns,grden,grdn,grdns,green,greens,grn,grns,grov,grove,groves,grv,grvs,gtway,gtwy,harb,harbor,harbors,harbr,haven,havn,hbr,hbrs,height,heights,hgts,highway,highwy,hill,hills,hiway,hiwy,hl,hllw,hls,hollow,hollows,holw,holws,hrbor,ht,hts,hvn,hway,hwy,inlet,inlt,is,island,islands,isle,isles,islnd,islnds,iss,jct,jction,jctn,jctns,jcts,junction,junctions,junctn,juncton,key,keys,knl,knls,knol,knoll,knolls,ky,kys,la,lake,lakes,land,landing,lane,lanes,lck,lcks,ldg,ldge,lf,lgt,lgts,light,lights,lk,lks,ln,lndg,lndng,loaf,lock,locks,lodg,lodge,loop,loops,mall,manor,manors,mdw,mdws,meadow,meadows,medows,mews,mill,mills,mission,missn,ml,mls,mnr,mnrs,mnt,mntain,mntn,mntns,motorway,mount,mountain,mountains,mountin,msn,mssn,mt,mtin,mtn,mtns,mtwy,nck,neck,opas,orch,orchard,orchrd,oval,overpass,ovl,park,parks,parkway,parkways,parkwy,paseo,pass,passage,path,paths,pike,pikes,pine,pines,pk,pkway,pkwy,pkwys,pky,pl,pla,place,placita,plain,plaines,plains,plaza,pln,plns,plz,plza,pne,pnes,point,points,port,ports,pr,prairie,prarie,prk,prr,prt,prts,psge,pso,pt,pts,rad,radial,radiel,radl,ramp,ranch,ranches,rancho,rapid,rapids,rch,rd,rdg,rdge,rdgs,rds,rest,ridge,ridges,riv,river,rivr,rnch,rnchs,road,roads,route,row,rpd,rpds,rst,rte,rue,run,rvr,shl,shls,shoal,shoals,shoar,shoars,shore,shores,shr,shrs,skwy,skyway,smt,spg,spgs,spng,spngs,spring,springs,sprng,sprngs,spur,spurs,sq,sqr,sqre,sqrs,sqs,squ,square,squares,st,sta,station,statn,stn,str,stra,strav,strave,straven,stravenue,stravn,stream,street,streets,streme,strm,strt,strvn,strvnue,sts,sumit,sumitt,summit,ter,terr,terrace,throughway,tpk,tpke,tr,trace,traces,track,tracks,trafficway,trail,trails,trak,trce,trfy,trk,trks,trl,trls,trnpk,trpk,trwy,tunel,tunl,tunls,tunnel,tunnels,tunnl,turnpike,turnpk,un,underpass,union,unions,uns,upas,valley,valleys,vally,vdct,ver,vereda,via,viadct,viaduct,view,views,vill,villag,village,villages,ville,villg,villiage,vis,vist,vista,vl,vlg,vlgs,vlly,vly,vlys,vst,vsta,vw,vws,walk,walks,wall,way,ways,well,wells,wl,wls,wy,xing,xrd,".IndexOf("," + data_array(pre_tst) + ",")) <> -1)) _
+                ((",allee,alley,ally,aly,anex,annex,annx,anx,arc,arcade,av,ave,aven,avenida,avenu,avenue,avn,avnue,bayoo,bayou,bch,beach,bend,bg,bgs,blf,blfs,bluf,bluff,bluffs,blvd,bnd,bot,bottm,bottom,boul,boulevard,boulv,br,branch,brdge,brg,bridge,brk,brks,brnch,brook,brooks,btm,burg,burgs,byp,bypa,bypas,bypass,byps,byu,calle,cam,caminito,camino,camp,canyn,canyon,cape,causeway,causway,cen,cent,center,centers,centr,centre,cer,cerrada,cir,circ,circl,circle,circles,circulo,cirs,ck,clb,clf,clfs,cliff,cliffs,cll,club,cmn,cmp,cmt,cnter,cntr,cnyn,common,cor,corner,corners,cors,course,court,courts,cove,coves,cp,cpe,cr,crcl,crcle,crecent,creek,cres,crescent,cresent,crest,crk,crossing,crossroad,crscnt,crse,crsent,crsnt,crssing,crssng,crst,crt,cswy,ct,ctr,ctrs,cts,curv,curve,cv,cvs,cyn,dale,dam,div,divide,dl,dm,dr,driv,drive,drives,drs,drv,dv,dvd,ent,entrada,est,estate,estates,ests,exp,expr,express,expressway,expw,expy,ext,extension,extensions,extn,extnsn,exts,fall,falls,ferry,field,fields,flat,flats,fld,flds,fls,flt,flts,ford,fords,forest,forests,forg,forge,forges,fork,forks,fort,frd,frds,freeway,freewy,frg,frgs,frk,frks,frry,frst,frt,frway,frwy,fry,ft,fwy,garden,gardens,gardn,gateway,gatewy,gatway,gdn,gdns,glen,glens,gln,glns,grden,grdn,grdns,green,greens,grn,grns,grov,grove,groves,grv,grvs,gtway,gtwy,harb,harbor,harbors,harbr,haven,havn,hbr,hbrs,height,heights,hgts,highway,highwy,hill,hills,hiway,hiwy,hl,hllw,hls,hollow,hollows,holw,holws,hrbor,ht,hts,hvn,hway,hwy,inlet,inlt,is,island,islands,isle,isles,islnd,islnds,iss,jct,jction,jctn,jctns,jcts,junction,junctions,junctn,juncton,key,keys,knl,knls,knol,knoll,knolls,ky,kys,la,lake,lakes,land,landing,lane,lanes,lck,lcks,ldg,ldge,lf,lgt,lgts,light,lights,lk,lks,ln,lndg,lndng,loaf,lock,locks,lodg,lodge,loop,loops,mall,manor,manors,mdw,mdws,meadow,meadows,medows,mews,mill,mills,mission,missn,ml,mls,mnr,mnrs,mnt,mntain,mntn,mntns,motorway,mount,mountain,mountains,mountin,msn,mssn,mt,mtin,mtn,mtns,mtwy,nck,neck,opas,orch,orchard,orchrd,oval,overpass,ovl,park,parks,parkway,parkways,parkwy,paseo,pass,passage,path,paths,pike,pikes,pine,pines,pk,pkway,pkwy,pkwys,pky,pl,pla,place,placita,plain,plaines,plains,plaza,pln,plns,plz,plza,pne,pnes,point,points,port,ports,pr,prairie,prarie,prk,prr,prt,prts,psge,pso,pt,pts,rad,radial,radiel,radl,ramp,ranch,ranches,rancho,rapid,rapids,rch,rd,rdg,rdge,rdgs,rds,rest,ridge,ridges,riv,river,rivr,rnch,rnchs,road,roads,route,row,rpd,rpds,rst,rte,rue,run,rvr,shl,shls,shoal,shoals,shoar,shoars,shore,shores,shr,shrs,skwy,skyway,smt,spg,spgs,spng,spngs,spring,springs,sprng,sprngs,spur,spurs,sq,sqr,sqre,sqrs,sqs,squ,square,squares,st,sta,station,statn,stn,str,stra,strav,strave,straven,stravenue,stravn,stream,street,streets,streme,strm,strt,strvn,strvnue,sts,sumit,sumitt,summit,ter,terr,terrace,throughway,tpk,tpke,tr,trace,traces,track,tracks,trafficway,trail,trails,trak,trce,trfy,trk,trks,trl,trls,trnpk,trpk,trwy,tunel,tunl,tunls,tunnel,tunnels,tunnl,turnpike,turnpk,un,underpass,union,unions,uns,upas,valley,valleys,vally,vdct,ver,vereda,via,viadct,viaduct,view,views,vill,villag,village,villages,ville,villg,villiage,vis,vist,vista,vl,vlg,vlgs,vlly,vly,vlys,vst,vsta,vw,vws,walk,walks,wall,way,ways,well,wells,wl,wls,wy,xing,xrd,".IndexOf("," + data_array(last_idx) + ",")) <> -1)) _
              Then
                 'strip out any possible sfx
-                m_sfx = data_array(pre_tst)
+                m_sfx = data_array(last_idx)
                 ' The blanked last element is removed by the Trim after Join.
-                data_array(pre_tst) = ""
+                data_array(last_idx) = ""
 
 
                 ' Table entries read ",word>abbr,". The leading comma stops a match inside a
