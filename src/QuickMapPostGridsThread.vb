@@ -95,7 +95,7 @@ Public Class QuickMapPostGridsThread
 
       If theGrid.m_bModified Then
         Dim szStatus As String
-        Dim szSQL As String
+        Dim szProcedure As String
         Dim szSQLStatement As String
         Dim szBirth, szDeath As String
         Dim nRetry As Integer = 0
@@ -120,27 +120,27 @@ Public Class QuickMapPostGridsThread
           ' The gridlet procedure takes an extra numeric gridlet argument between the name and the
           ' birth date.
           If m_Data.m_AppData.Gridlets Then ' This is a "Gridlet" type of application
-            szSQL = "GS_PostQMGridSelection"
+            szProcedure = "GS_PostQMGridSelection"
             If Not m_Data.m_bPolygonRemarks Then ' We don't want to post remarks
-              szSQLStatement = String.Format("EXEC {0} '{1}',{2},'{3}','{4}','{5}',{6},'{7}','{8}'", szSQL, SqlQuote(m_Data.m_AppData.ServerUsername), m_Data.m_nMemberID, SqlQuote(m_Data.m_szST), SqlQuote(m_Data.m_szCO), SqlQuote(theGrid.m_szName), theGrid.m_nGridlet, szBirth, szDeath)
+              szSQLStatement = String.Format("EXEC {0} '{1}',{2},'{3}','{4}','{5}',{6},'{7}','{8}'", szProcedure, SqlQuote(m_Data.m_AppData.ServerUsername), m_Data.m_nMemberID, SqlQuote(m_Data.m_szST), SqlQuote(m_Data.m_szCO), SqlQuote(theGrid.m_szName), theGrid.m_nGridlet, szBirth, szDeath)
             Else ' We want to post remarks
               ' Empty remarks are sent as NULL, not ''. When remarks are on, m_szRemarks must not
               ' be Nothing, or the exception ends the whole run.
               If theGrid.m_szRemarks.Length > 0 Then
-                szSQLStatement = String.Format("EXEC {0} '{1}',{2},'{3}','{4}','{5}',{6},'{7}','{8}','{9}'", szSQL, SqlQuote(m_Data.m_AppData.ServerUsername), m_Data.m_nMemberID, SqlQuote(m_Data.m_szST), SqlQuote(m_Data.m_szCO), SqlQuote(theGrid.m_szName), theGrid.m_nGridlet, szBirth, szDeath, SqlQuote(theGrid.m_szRemarks))
+                szSQLStatement = String.Format("EXEC {0} '{1}',{2},'{3}','{4}','{5}',{6},'{7}','{8}','{9}'", szProcedure, SqlQuote(m_Data.m_AppData.ServerUsername), m_Data.m_nMemberID, SqlQuote(m_Data.m_szST), SqlQuote(m_Data.m_szCO), SqlQuote(theGrid.m_szName), theGrid.m_nGridlet, szBirth, szDeath, SqlQuote(theGrid.m_szRemarks))
               Else
-                szSQLStatement = String.Format("EXEC {0} '{1}',{2},'{3}','{4}','{5}',{6},'{7}','{8}',NULL", szSQL, SqlQuote(m_Data.m_AppData.ServerUsername), m_Data.m_nMemberID, SqlQuote(m_Data.m_szST), SqlQuote(m_Data.m_szCO), SqlQuote(theGrid.m_szName), theGrid.m_nGridlet, szBirth, szDeath)
+                szSQLStatement = String.Format("EXEC {0} '{1}',{2},'{3}','{4}','{5}',{6},'{7}','{8}',NULL", szProcedure, SqlQuote(m_Data.m_AppData.ServerUsername), m_Data.m_nMemberID, SqlQuote(m_Data.m_szST), SqlQuote(m_Data.m_szCO), SqlQuote(theGrid.m_szName), theGrid.m_nGridlet, szBirth, szDeath)
               End If
             End If
           Else
-            szSQL = "GS_PostGridSelection"
+            szProcedure = "GS_PostGridSelection"
             If Not m_Data.m_bPolygonRemarks Then ' We don't want to post remarks
-              szSQLStatement = String.Format("EXEC {0} '{1}',{2},'{3}','{4}','{5}','{6}','{7}'", szSQL, SqlQuote(m_Data.m_AppData.ServerUsername), m_Data.m_nMemberID, SqlQuote(m_Data.m_szST), SqlQuote(m_Data.m_szCO), SqlQuote(theGrid.m_szName), szBirth, szDeath)
+              szSQLStatement = String.Format("EXEC {0} '{1}',{2},'{3}','{4}','{5}','{6}','{7}'", szProcedure, SqlQuote(m_Data.m_AppData.ServerUsername), m_Data.m_nMemberID, SqlQuote(m_Data.m_szST), SqlQuote(m_Data.m_szCO), SqlQuote(theGrid.m_szName), szBirth, szDeath)
             Else ' We want to post remarks
               If theGrid.m_szRemarks.Length > 0 Then
-                szSQLStatement = String.Format("EXEC {0} '{1}',{2},'{3}','{4}','{5}','{6}','{7}','{8}'", szSQL, SqlQuote(m_Data.m_AppData.ServerUsername), m_Data.m_nMemberID, SqlQuote(m_Data.m_szST), SqlQuote(m_Data.m_szCO), SqlQuote(theGrid.m_szName), szBirth, szDeath, SqlQuote(theGrid.m_szRemarks))
+                szSQLStatement = String.Format("EXEC {0} '{1}',{2},'{3}','{4}','{5}','{6}','{7}','{8}'", szProcedure, SqlQuote(m_Data.m_AppData.ServerUsername), m_Data.m_nMemberID, SqlQuote(m_Data.m_szST), SqlQuote(m_Data.m_szCO), SqlQuote(theGrid.m_szName), szBirth, szDeath, SqlQuote(theGrid.m_szRemarks))
               Else
-                szSQLStatement = String.Format("EXEC {0} '{1}',{2},'{3}','{4}','{5}','{6}','{7}',NULL", szSQL, SqlQuote(m_Data.m_AppData.ServerUsername), m_Data.m_nMemberID, SqlQuote(m_Data.m_szST), SqlQuote(m_Data.m_szCO), SqlQuote(theGrid.m_szName), szBirth, szDeath)
+                szSQLStatement = String.Format("EXEC {0} '{1}',{2},'{3}','{4}','{5}','{6}','{7}',NULL", szProcedure, SqlQuote(m_Data.m_AppData.ServerUsername), m_Data.m_nMemberID, SqlQuote(m_Data.m_szST), SqlQuote(m_Data.m_szCO), SqlQuote(theGrid.m_szName), szBirth, szDeath)
               End If
             End If
           End If
