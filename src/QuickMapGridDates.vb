@@ -22,8 +22,7 @@ Public Class QuickMapGridDates
     ' ************************************************************************************************
     Private Sub QuickMapGridDates_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Dim DATE_DATA As CDateData = Nothing
-        DATE_DATA = m_DATES
+        Dim DATE_DATA As CDateData = m_DATES
 
         ' When a copy source is given, the fields load from it, but OK still saves into m_DATES.
         If m_DATES_COPYFROM Is Nothing = False Then
