@@ -23,7 +23,7 @@ Partial Public Class QuickMapGridEdit
 
         Dim lineheight As Single
         Dim column_width As Single
-        Dim column2_width As Single = 0
+        Dim chars_per_line As Single = 0
         Dim nNumColumns As Integer
 
         Dim start_left As Single
@@ -130,7 +130,7 @@ Partial Public Class QuickMapGridEdit
         nPageLastLine = e.MarginBounds.Height / lineheight
 
         ' How many characters fit across the page?
-        column2_width = e.MarginBounds.Width / (e.Graphics.MeasureString("AAAAA", print_font).Width - _
+        chars_per_line = e.MarginBounds.Width / (e.Graphics.MeasureString("AAAAA", print_font).Width - _
             e.Graphics.MeasureString("AAAA", print_font).Width)
 
 
@@ -450,7 +450,7 @@ Partial Public Class QuickMapGridEdit
 
     Private Sub PrintDocument_GridChangesReport_PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument_GridChangesReport.PrintPage
         Dim line_height As Single
-        Dim column2_width As Single = 0
+        Dim chars_per_line As Single = 0
 
         Dim nDataWidth_Date As Single
         Dim nColWidth_GridName As Single
@@ -530,7 +530,7 @@ Partial Public Class QuickMapGridEdit
         nPageLastLine = CSng(e.MarginBounds.Height) / line_height
 
         ' How many characters fit across the page?
-        column2_width = e.MarginBounds.Width / (e.Graphics.MeasureString("AAAAA", print_font).Width - _
+        chars_per_line = e.MarginBounds.Width / (e.Graphics.MeasureString("AAAAA", print_font).Width - _
             e.Graphics.MeasureString("AAAA", print_font).Width)
 
         ''''''''''''''''''' Page Header ''''''''''''''''''''''''''''''
