@@ -22,7 +22,7 @@ Partial Public Class QuickMapGridEdit
         Dim phi0, phi1, phi2, phi, phiPt, f, lambda0, lambda, fee, fnn, a, e, es, w, w1, w2, psi, psi0, psi1, psi2, psiPt, n, rhoF, rho0, rhoB, rho, northB, k0, theta As Double
 
         phi1 = DegreesToRadians(37)
-        phi2 = DegreesToRadians((39 + (30 / 60)))
+        phi2 = DegreesToRadians(39 + (30 / 60))
         phi0 = DegreesToRadians(36)
         lambda0 = DegreesToRadians(-79.5) ' Origin 79°30'00" West
         fnn = 0
