@@ -474,8 +474,8 @@ NoGrid:
         If Not m_FlashLn Is Nothing AndAlso m_FlashLn.PointCount > 0 Then
             Dim Gra As Graphics
             Dim I As Integer
-            ' Each highlight blinks three times, drawing and then refreshing to erase. This blocks
-            ' the UI thread for about 1.5 s for a line and 0.6 s for a point.
+            ' Each highlight blinks three times, drawing and then refreshing to erase. This keeps
+            ' the flasher thread busy for about 1.5 s for a line and 0.6 s for a point.
             For I = 1 To 3
                 Gra = Map.CreateGraphics
                 Using PenFlash As New Pen(Color.Cyan, 4)
